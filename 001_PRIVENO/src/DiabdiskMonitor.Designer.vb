@@ -1,0 +1,53 @@
+Partial Class DiabdiskMonitor
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TxtAvg5 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg1 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg4 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg3 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg3 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg2 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg2 As System.Windows.Forms.TextBox
+    Friend WithEvents TxtAvg1 As System.Windows.Forms.TextBox
+    Friend WithEvents Rdo10000 As System.Windows.Forms.RadioButton
+    Friend WithEvents GrpTime As System.Windows.Forms.GroupBox
+    Friend WithEvents Rdo5Min As System.Windows.Forms.RadioButton
+    Friend WithEvents Rdo2Min As System.Windows.Forms.RadioButton
+    Friend WithEvents CmdDrive7 As System.Windows.Forms.Button
+    Friend WithEvents CmdDrive8 As System.Windows.Forms.Button
+    Friend WithEvents LblVal8 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal8 As System.Windows.Forms.TextBox
+    Friend WithEvents LblVal7 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal7 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg8 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg8 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg7 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg7 As System.Windows.Forms.TextBox
+    Friend WithEvents LblVal12 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal12 As System.Windows.Forms.TextBox
+    Friend WithEvents LblVal11 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal11 As System.Windows.Forms.TextBox
+    Friend WithEvents LblVal10 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal10 As System.Windows.Forms.TextBox
+    Friend WithEvents LblVal9 As System.Windows.Forms.Label
+    Friend WithEvents TxtVal9 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg12 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg12 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg11 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg11 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg10 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg10 As System.Windows.Forms.TextBox
+    Friend WithEvents LblAvg9 As System.Windows.Forms.Label
+    Friend WithEvents TxtAvg9 As System.Windows.Forms.TextBox
+    Friend WithEvents CmdDrive9 As System.Windows.Forms.Button
+    Friend WithEvents Rdo20000 As System.Windows.Forms.RadioButton
+    Friend WithEvents CmdDrive10 As System.Windows.Forms.Button
+    Friend WithEvents CmdDrive11 As System.Windows.Forms.Button
+    Friend WithEvents CmdDrive12 As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewIn3DToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChartDiskUse As C1.Win.C1Chart.C1Chart
+End Class

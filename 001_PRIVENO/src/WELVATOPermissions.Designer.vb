@@ -1,0 +1,55 @@
+Partial Class WELVATOPermissions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GrdPerm As C1.Win.C1TrueDBGrid.C1TrueDBGrid
+    Friend WithEvents GrpModify As System.Windows.Forms.GroupBox
+    Friend WithEvents GrpReports As System.Windows.Forms.GroupBox
+    Friend WithEvents CmdeditRecord As System.Windows.Forms.Button
+    Friend WithEvents CmdAddNewRecord As System.Windows.Forms.Button
+    Friend WithEvents CmdDatabaseExceptions As System.Windows.Forms.Button
+    Friend WithEvents CboServers As System.Windows.Forms.ComboBox
+    Friend WithEvents CboDatabases As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents CmdServerExceptions As System.Windows.Forms.Button
+    Friend WithEvents GridMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ExcludeUserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcludeActionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcludeRecordToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExcludeRoleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IgnoreExceptionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportToExcelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportToFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LblMsg As System.Windows.Forms.Label
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CmdExcludeChecked As System.Windows.Forms.Button
+    Friend WithEvents CmdCheckAll As System.Windows.Forms.Button
+    Friend WithEvents CmdUncheckAll As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents ReportsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllServerAccessToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllServerAccessOrderByUserActionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllServerUpdateAccessOrderByDatabaseActionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllServerUpdateAccessOrderByUserActionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AllServerRoleAccessToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AccessByDatabaseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BindingSource1 As System.Windows.Forms.BindingSource
+    Friend WithEvents BindingNavigator1 As System.Windows.Forms.BindingNavigator
+    Friend WithEvents BindingNavigatorAddNewItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorCountItem As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents BindingNavigatorDeleteItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveFirstItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMovePreviousItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorPositionItem As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents BindingNavigatorSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BindingNavigatorMoveNextItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorMoveLastItem As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BindingNavigatorSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SaveToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AdministratorsGuideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpWithSecurityToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CboFilters As System.Windows.Forms.ComboBox
+End Class
