@@ -71,10 +71,10 @@ Public Class PerfHist_Service_Test
                     line = sr.ReadLine()
 
 
-                    If Strings.Left(line, 12) = "WELVATO Server=" Then
-                        ' "WELVATO Server=" is 12 characters long, so the value starts at position
-                        ' 13.
-                        strWELVATOServer = Mid(line, 13)
+                    If Strings.Left(line, 15) = "WELVATO Server=" Then
+                        ' "WELVATO Server=" is 15 characters long, so the value starts at position
+                        ' 16.
+                        strWELVATOServer = Mid(line, 16)
                     End If
 
                     ' Every section except [Servers] starts a new Config entry. Only 7 characters

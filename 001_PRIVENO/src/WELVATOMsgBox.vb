@@ -39,68 +39,68 @@ Public Class WELVATOMsgBox
                 Dim ctltype As Type = ctrl.GetType
 
                 If (ctltype Is GetType(TextBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(Button)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(ListBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(ComboBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(RadioButton)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(GroupBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(CheckBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(Panel)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(RichTextBox)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(MenuStrip)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(Label)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(ToolStrip)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(DateTimePicker)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(TabControl)) Then
@@ -116,44 +116,44 @@ Public Class WELVATOMsgBox
 
 
                                 If (ctltype3 Is GetType(TextBox)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
 
                                 If (ctltype3 Is GetType(Button)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
 
                                 If (ctltype3 Is GetType(ListBox)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
 
                                 If (ctltype3 Is GetType(ComboBox)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
 
                                 If (ctltype3 Is GetType(RadioButton)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
                                 If (ctltype3 Is GetType(CheckBox)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
                                 If (ctltype3 Is GetType(Label)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
                                 If (ctltype3 Is GetType(RichTextBox)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
                                 If (ctltype3 Is GetType(BindingNavigator)) Then
-                                    ctrl3.BackColor = BGSkin()
-                                    ctrl3.ForeColor = FGSkin()
+                                    ctrl3.BackColor = BGSkin
+                                    ctrl3.ForeColor = FGSkin
                                 End If
 
                                 If (ctltype3 Is GetType(GroupBox)) Then
@@ -162,57 +162,57 @@ Public Class WELVATOMsgBox
                                         Dim ctltype4 As Type = ctrl4.GetType
 
                                         If (ctltype4 Is GetType(TextBox)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
 
                                         If (ctltype4 Is GetType(Button)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
 
                                         If (ctltype4 Is GetType(ListBox)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
 
                                         If (ctltype4 Is GetType(ComboBox)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
 
                                         If (ctltype4 Is GetType(RadioButton)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
                                         If (ctltype4 Is GetType(CheckBox)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
                                         If (ctltype4 Is GetType(Label)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
                                         If (ctltype4 Is GetType(DateTimePicker)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
                                         If (ctltype4 Is GetType(GroupBox)) Then
-                                            ctrl4.BackColor = BGSkin()
-                                            ctrl4.ForeColor = FGSkin()
+                                            ctrl4.BackColor = BGSkin
+                                            ctrl4.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctrl4.BackColor = OddRowBGSkin()
-                                    ctrl4.ForeColor = OddRowFGSkin()
-                                    ctrl3.BackColor = OddRowBGSkin()
-                                    ctrl3.ForeColor = OddRowFGSkin()
+                                    ctrl4.BackColor = OddRowBGSkin
+                                    ctrl4.ForeColor = OddRowFGSkin
+                                    ctrl3.BackColor = OddRowBGSkin
+                                    ctrl3.ForeColor = OddRowFGSkin
                                 End If
 
                             Next
                             ' A tab page takes the odd-row colours, while the controls on it take
                             ' the plain skin colours.
-                            ctrl2.BackColor = OddRowBGSkin()
-                            ctrl2.ForeColor = OddRowFGSkin()
+                            ctrl2.BackColor = OddRowBGSkin
+                            ctrl2.ForeColor = OddRowFGSkin
                         End If
 
 
@@ -220,20 +220,20 @@ Public Class WELVATOMsgBox
                 End If
 
                 If (ctltype Is GetType(C1.Win.C1TrueDBGrid.C1TrueDBGrid)) Then
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(C1.Win.C1Chart.C1Chart)) Then
 
-                    ctrl.BackColor = BGSkin()
-                    ctrl.ForeColor = FGSkin()
+                    ctrl.BackColor = BGSkin
+                    ctrl.ForeColor = FGSkin
                 End If
 
                 If (ctltype Is GetType(C1.Win.C1Chart3D.C1Chart3D)) Then
 
-                    ctrl.BackColor = OddRowBGSkin()
-                    ctrl.ForeColor = OddRowFGSkin()
+                    ctrl.BackColor = OddRowBGSkin
+                    ctrl.ForeColor = OddRowFGSkin
                 End If
             Next
         End If

@@ -27,7 +27,7 @@ Partial Public Class WelvatoMain
                     ' Lines before "ServerNames=" are global settings. Every line after it is read
                     ' as server sections, so global keys placed later are ignored.
                     If ServerNameFound = False Then
-                        If Left(INIString, 17) = "Polling Interval=" Then
+                        If Strings.Left(INIString, 17) = "Polling Interval=" Then
                             ' The value is in seconds. Interval keeps seconds and Baseinterval
                             ' becomes milliseconds. A non-numeric value makes CLng throw and
                             ' aborts the whole read.
@@ -43,74 +43,74 @@ Partial Public Class WelvatoMain
                             Else
                                 BaseCycleCount = 5
                             End If
-                        ElseIf Left(INIString, 12) = "WELVATO Server=" Then
-                            strWELVATOServer = Mid(INIString, 13)
-                        ElseIf Left(INIString, 5) = "Font=" Then
+                        ElseIf Strings.Left(INIString, 15) = "WELVATO Server=" Then
+                            strWELVATOServer = Mid(INIString, 16)
+                        ElseIf Strings.Left(INIString, 5) = "Font=" Then
                             ' Font, Display and Skin keep a value that is already set, so only the
                             ' first one found is used.
                             If strFontSize = "" Then
                                 strFontSize = Mid(INIString, 6)
                             End If
-                        ElseIf Left(INIString, 12) = "ServerNames=" Then
+                        ElseIf Strings.Left(INIString, 12) = "ServerNames=" Then
                             ServerNameFound = True
                             strServerNames = Mid(INIString, 13)
-                        ElseIf Left(INIString, 8) = "Display=" Then
+                        ElseIf Strings.Left(INIString, 8) = "Display=" Then
                             If strDisplay = "" Then
                                 strDisplay = Mid(INIString, 9)
                             End If
-                        ElseIf Left(INIString, 5) = "Skin=" Then
+                        ElseIf Strings.Left(INIString, 5) = "Skin=" Then
                             If strSkin = "" Then
                                 strSkin = Mid(INIString, 6)
                             End If
-                        ElseIf Left(INIString, 13) = "Email Server=" Then
+                        ElseIf Strings.Left(INIString, 13) = "Email Server=" Then
                             strEmailServer = Mid(INIString, 14)
-                        ElseIf Left(INIString, 11) = "Email Port=" Then
+                        ElseIf Strings.Left(INIString, 11) = "Email Port=" Then
                             strEmailPort = Mid(INIString, 12)
-                        ElseIf Left(INIString, 11) = "Email User=" Then
+                        ElseIf Strings.Left(INIString, 11) = "Email User=" Then
                             strEmailUser = Mid(INIString, 12)
-                        ElseIf Left(INIString, 15) = "Email Password=" Then
+                        ElseIf Strings.Left(INIString, 15) = "Email Password=" Then
                             strEmailPassword = Mid(INIString, 16)
-                        ElseIf Left(INIString, 17) = "Email Recipients=" Then
+                        ElseIf Strings.Left(INIString, 17) = "Email Recipients=" Then
                             strRecipients = Mid(INIString, 18)
-                        ElseIf Left(INIString, 11) = "Email From=" Then
+                        ElseIf Strings.Left(INIString, 11) = "Email From=" Then
                             strFrom = Mid(INIString, 12)
-                        ElseIf Left(INIString, 19) = "Email Resend Delay=" Then
+                        ElseIf Strings.Left(INIString, 19) = "Email Resend Delay=" Then
                             strResendDelay = Mid(INIString, 20)
-                        ElseIf Left(INIString, 19) = "Email Check Server=" Then
+                        ElseIf Strings.Left(INIString, 19) = "Email Check Server=" Then
                             strChkServerDown = Mid(INIString, 20)
-                        ElseIf Left(INIString, 23) = "Email Check Job Failed=" Then
+                        ElseIf Strings.Left(INIString, 23) = "Email Check Job Failed=" Then
                             strChkJobFailed = Mid(INIString, 24)
-                        ElseIf Left(INIString, 24) = "Email Check Drive Space=" Then
+                        ElseIf Strings.Left(INIString, 24) = "Email Check Drive Space=" Then
                             strChkDriveSpace = Mid(INIString, 25)
-                        ElseIf Left(INIString, 20) = "Email Check Backups=" Then
+                        ElseIf Strings.Left(INIString, 20) = "Email Check Backups=" Then
                             strChkBackups = Mid(INIString, 21)
-                        ElseIf Left(INIString, 22) = "Email Check File Size=" Then
+                        ElseIf Strings.Left(INIString, 22) = "Email Check File Size=" Then
                             strChkFileSize = Mid(INIString, 23)
-                        ElseIf Left(INIString, 18) = "Email Check Agent=" Then
+                        ElseIf Strings.Left(INIString, 18) = "Email Check Agent=" Then
                             strChkAgentDown = Mid(INIString, 19)
-                        ElseIf Left(INIString, 19) = "Email Check Memory=" Then
+                        ElseIf Strings.Left(INIString, 19) = "Email Check Memory=" Then
                             strChkLowMemory = Mid(INIString, 20)
-                        ElseIf Left(INIString, 16) = "Email Check CPU=" Then
+                        ElseIf Strings.Left(INIString, 16) = "Email Check CPU=" Then
                             strChkCPU = Mid(INIString, 17)
-                        ElseIf Left(INIString, 19) = "Email Check Paging=" Then
+                        ElseIf Strings.Left(INIString, 19) = "Email Check Paging=" Then
                             strChkPaging = Mid(INIString, 20)
-                        ElseIf Left(INIString, 24) = "Email Check Replication=" Then
+                        ElseIf Strings.Left(INIString, 24) = "Email Check Replication=" Then
                             strChkReplication = Mid(INIString, 25)
-                        ElseIf Left(INIString, 13) = "SQLH2 Server=" Then
+                        ElseIf Strings.Left(INIString, 13) = "SQLH2 Server=" Then
                             strSQLH2Server = Mid(INIString, 14)
-                        ElseIf Left(INIString, 15) = "SQLH2 Database=" Then
+                        ElseIf Strings.Left(INIString, 15) = "SQLH2 Database=" Then
                             strSQLH2Database = Mid(INIString, 16)
                         End If
                     Else
                         ' Any header except one beginning "[Servers" starts a new server entry.
                         ' The name is the line without its first and last characters, so the
                         ' closing bracket must be the last character.
-                        If Left(INIString, 1) = "[" And Mid(INIString, 2, 7) <> "Servers" Then
+                        If Strings.Left(INIString, 1) = "[" And Mid(INIString, 2, 7) <> "Servers" Then
                             intArrayCnt = intArrayCnt + 1
                             ReDim Preserve strArray(intArrayCnt)
                             SvrCnt = SvrCnt + 1
                             strArray(intArrayCnt).ServerName = Mid(INIString, 2, Len(INIString) - 2)
-                        ElseIf Left(INIString, 7) = "CheckDB" Then
+                        ElseIf Strings.Left(INIString, 7) = "CheckDB" Then
                             ' Only the single character after "CheckDB=" is kept.
                             strArray(intArrayCnt).CheckDB = Mid(INIString, 9, 1)
                             If strArray(intArrayCnt).CheckDB = "N" Then
@@ -119,83 +119,83 @@ Partial Public Class WelvatoMain
                                 cmdFocusForText(Color.DimGray, strArray(intArrayCnt).ServerAlias)
 
                             End If
-                        ElseIf Left(INIString, 13) = "CheckFileSize" Then
+                        ElseIf Strings.Left(INIString, 13) = "CheckFileSize" Then
                             strArray(intArrayCnt).CheckFileSize = Mid(INIString, 15, 1)
-                        ElseIf Left(INIString, 10) = "CheckFiles" Then
+                        ElseIf Strings.Left(INIString, 10) = "CheckFiles" Then
                             strArray(intArrayCnt).CheckFiles = Mid(INIString, 12)
-                        ElseIf Left(INIString, 17) = "CheckAgentRunning" Then
+                        ElseIf Strings.Left(INIString, 17) = "CheckAgentRunning" Then
                             strArray(intArrayCnt).CheckAgentRunnning = Mid(INIString, 19)
-                        ElseIf Left(INIString, 13) = "DBChkFileSize" Then
+                        ElseIf Strings.Left(INIString, 13) = "DBChkFileSize" Then
                             strArray(intArrayCnt).DBChkFileSize = Mid(INIString, 15)
-                        ElseIf Left(INIString, 15) = "FileFullPercent" Then
+                        ElseIf Strings.Left(INIString, 15) = "FileFullPercent" Then
                             strArray(intArrayCnt).FileFullPercent = Mid(INIString, 17)
-                        ElseIf Left(INIString, 14) = "RamFullPercent" Then
+                        ElseIf Strings.Left(INIString, 14) = "RamFullPercent" Then
                             strArray(intArrayCnt).RamFullPercent = Mid(INIString, 16)
-                        ElseIf Left(INIString, 15) = "PagingPerSecond" Then
+                        ElseIf Strings.Left(INIString, 15) = "PagingPerSecond" Then
                             strArray(intArrayCnt).PagingPerSecond = Mid(INIString, 17)
-                        ElseIf Left(INIString, 8) = "CPUQueue" Then
+                        ElseIf Strings.Left(INIString, 8) = "CPUQueue" Then
                             strArray(intArrayCnt).CPUQueue = Mid(INIString, 10)
-                        ElseIf Left(INIString, 9) = "DiskQueue" Then
+                        ElseIf Strings.Left(INIString, 9) = "DiskQueue" Then
                             strArray(intArrayCnt).DiskQueue = Mid(INIString, 11)
-                        ElseIf Left(INIString, 12) = "DBChkBackups" Then
+                        ElseIf Strings.Left(INIString, 12) = "DBChkBackups" Then
                             strArray(intArrayCnt).DBChkBackups = Mid(INIString, 14)
-                        ElseIf Left(INIString, 16) = "DBChkReplication" Then
+                        ElseIf Strings.Left(INIString, 16) = "DBChkReplication" Then
                             strArray(intArrayCnt).DBChkReplication = Mid(INIString, 18)
-                        ElseIf Left(INIString, 11) = "FullBackups" Then
+                        ElseIf Strings.Left(INIString, 11) = "FullBackups" Then
                             strArray(intArrayCnt).FullBackups = Mid(INIString, 13)
-                        ElseIf Left(INIString, 11) = "TranBackups" Then
+                        ElseIf Strings.Left(INIString, 11) = "TranBackups" Then
                             strArray(intArrayCnt).TranBackups = Mid(INIString, 13)
-                        ElseIf Left(INIString, 13) = "FullBackupAge" Then
+                        ElseIf Strings.Left(INIString, 13) = "FullBackupAge" Then
                             strArray(intArrayCnt).FullBackupAge = Mid(INIString, 15)
-                        ElseIf Left(INIString, 13) = "TranBackupAge" Then
+                        ElseIf Strings.Left(INIString, 13) = "TranBackupAge" Then
                             strArray(intArrayCnt).TranBackupAge = Mid(INIString, 15)
-                        ElseIf Left(INIString, 6) = "CPUCnt" Then
+                        ElseIf Strings.Left(INIString, 6) = "CPUCnt" Then
                             ' CShort and, below, DriveFullPercent throw on non-numeric text. That
                             ' stops the read partway, leaving earlier servers loaded.
                             strArray(intArrayCnt).CPUCnt = CShort(Mid(INIString, 8))
-                        ElseIf Left(INIString, 9) = "ServerVer" Then
+                        ElseIf Strings.Left(INIString, 9) = "ServerVer" Then
                             strArray(intArrayCnt).ServerVer = Mid(INIString, 11)
-                        ElseIf Left(INIString, 14) = "ConnectTimeout" Then
+                        ElseIf Strings.Left(INIString, 14) = "ConnectTimeout" Then
                             strArray(intArrayCnt).ConnectTimeout = Mid(INIString, 16)
-                        ElseIf Left(INIString, 16) = "DriveFullPercent" Then
+                        ElseIf Strings.Left(INIString, 16) = "DriveFullPercent" Then
                             strArray(intArrayCnt).DriveFullPercent = CShort(Mid(INIString, 18))
-                        ElseIf Left(INIString, 8) = "MemTotal" Then
+                        ElseIf Strings.Left(INIString, 8) = "MemTotal" Then
                             strArray(intArrayCnt).MemTotal = Mid(INIString, 10)
-                        ElseIf Left(INIString, 7) = "NICName" Then
+                        ElseIf Strings.Left(INIString, 7) = "NICName" Then
                             strArray(intArrayCnt).NICName = Mid(INIString, 9)
-                        ElseIf Left(INIString, 12) = "NICBandwidth" Then
+                        ElseIf Strings.Left(INIString, 12) = "NICBandwidth" Then
                             strArray(intArrayCnt).NICBandwidth = Mid(INIString, 14)
-                        ElseIf Left(INIString, 15) = "CheckTableStats" Then
+                        ElseIf Strings.Left(INIString, 15) = "CheckTableStats" Then
                             strArray(intArrayCnt).CheckTableStats = Mid(INIString, 17)
-                        ElseIf Left(INIString, 9) = "CheckCube" Then
+                        ElseIf Strings.Left(INIString, 9) = "CheckCube" Then
                             strArray(intArrayCnt).CheckCube = Mid(INIString, 11)
-                        ElseIf Left(INIString, 12) = "ReplArticles" Then
+                        ElseIf Strings.Left(INIString, 12) = "ReplArticles" Then
                             strArray(intArrayCnt).ReplArticles = Mid(INIString, 14)
-                        ElseIf Left(INIString, 8) = "CheckRam" Then
+                        ElseIf Strings.Left(INIString, 8) = "CheckRam" Then
                             strArray(intArrayCnt).CheckRam = Mid(INIString, 10)
-                        ElseIf Left(INIString, 11) = "CheckPaging" Then
+                        ElseIf Strings.Left(INIString, 11) = "CheckPaging" Then
                             strArray(intArrayCnt).CheckPaging = Mid(INIString, 13)
-                        ElseIf Left(INIString, 12) = "CheckSplitIO" Then
+                        ElseIf Strings.Left(INIString, 12) = "CheckSplitIO" Then
                             strArray(intArrayCnt).CheckPageSplits = Mid(INIString, 14)
-                        ElseIf Left(INIString, 20) = "CheckDriveAccessTime" Then
+                        ElseIf Strings.Left(INIString, 20) = "CheckDriveAccessTime" Then
                             strArray(intArrayCnt).CheckDriveAccesstime = Mid(INIString, 22)
-                        ElseIf Left(INIString, 8) = "SplitMax" Then
+                        ElseIf Strings.Left(INIString, 8) = "SplitMax" Then
                             strArray(intArrayCnt).PageSplitMax = Mid(INIString, 10)
-                        ElseIf Left(INIString, 15) = "DriveAccessTime" Then
+                        ElseIf Strings.Left(INIString, 15) = "DriveAccessTime" Then
                             strArray(intArrayCnt).DriveAccessTimeMax = Mid(INIString, 17)
-                        ElseIf Left(INIString, 18) = "CheckFragmentation" Then
+                        ElseIf Strings.Left(INIString, 18) = "CheckFragmentation" Then
                             strArray(intArrayCnt).CheckFragmentation = Mid(INIString, 20)
-                        ElseIf Left(INIString, 20) = "FragmentationPercent" Then
+                        ElseIf Strings.Left(INIString, 20) = "FragmentationPercent" Then
                             strArray(intArrayCnt).FragmentationPercent = Mid(INIString, 22)
-                        ElseIf Left(INIString, 8) = "CheckCPU" Then
+                        ElseIf Strings.Left(INIString, 8) = "CheckCPU" Then
                             strArray(intArrayCnt).CheckCPU = Mid(INIString, 10)
-                        ElseIf Left(INIString, 14) = "CheckDiskQueue" Then
+                        ElseIf Strings.Left(INIString, 14) = "CheckDiskQueue" Then
                             strArray(intArrayCnt).CheckDiskQueue = Mid(INIString, 16)
-                        ElseIf Left(INIString, 16) = "CheckPermissions" Then
+                        ElseIf Strings.Left(INIString, 16) = "CheckPermissions" Then
                             strArray(intArrayCnt).checkpermissions = Mid(INIString, 18)
-                        ElseIf Left(INIString, 10) = "Connection" Then
+                        ElseIf Strings.Left(INIString, 10) = "Connection" Then
                             strArray(intArrayCnt).Connection = Mid(INIString, 12)
-                        ElseIf Left(INIString, 11) = "ServerAlias" Then
+                        ElseIf Strings.Left(INIString, 11) = "ServerAlias" Then
                             strArray(intArrayCnt).ServerAlias = Mid(INIString, 13)
                             ' The button is created as soon as the alias is read, before the rest
                             ' of the section is parsed.

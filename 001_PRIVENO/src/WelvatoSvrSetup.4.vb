@@ -27,8 +27,8 @@ Partial Public Class WelvatoSvrSetup
                     ' example, "Polling Interval=60" gives Mid(Line, 18) = "60".
                     If Strings.Left(Line, 17) = "Polling Interval=" Then
                         CboInterval.Text = Strings.Mid(Line, 18)
-                    ElseIf Strings.Left(Line, 12) = "WELVATO Server=" Then
-                        TxtWelvatoServer.Text = Strings.Mid(Line, 13)
+                    ElseIf Strings.Left(Line, 15) = "WELVATO Server=" Then
+                        TxtWelvatoServer.Text = Strings.Mid(Line, 16)
                     ElseIf Strings.Left(Line, 5) = "Font=" Then
                         ' A non-empty strFontSize is kept over the file's value, and the box shows
                         ' whichever one wins. Display, Skin and Email Resend Delay follow the same

@@ -119,8 +119,8 @@ Partial Public Class CalroZo
                         If Left(strRecord, 17) = "Polling Interval=" Then
                             ' CLng throws on a non-numeric value, which ends the read.
                             Interval = CLng(Mid(strRecord, 18))
-                        ElseIf Left(strRecord, 12) = "WELVATO Server=" Then
-                            strWELVATOServer = Mid(strRecord, 13)
+                        ElseIf Left(strRecord, 15) = "WELVATO Server=" Then
+                            strWELVATOServer = Mid(strRecord, 16)
                         ElseIf Left(strRecord, 5) = "Font=" Then
                             'this should get overloaded by another font size. So first time in we store it.
                             If strFontSize = "" Then

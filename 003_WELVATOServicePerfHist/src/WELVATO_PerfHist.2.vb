@@ -39,11 +39,11 @@ Partial Public Class WELVATO_PerfHist
                     ' ReadLine returns Nothing at end of file. Left, Mid and Len treat Nothing as
                     ' empty, so the last pass matches nothing before the loop ends.
                     line = sr.ReadLine()
-                    ' The key is 12 characters, so the value starts at character 13. The same
+                    ' The key is 15 characters, so the value starts at character 16. The same
                     ' server feeds both jobs.
-                    If Left(line, 12) = "WELVATO Server=" Then
-                        T1_WELVATOServer = Mid(line, 13)
-                        T2_WELVATOServer = Mid(line, 13)
+                    If Left(line, 15) = "WELVATO Server=" Then
+                        T1_WELVATOServer = Mid(line, 16)
+                        T2_WELVATOServer = Mid(line, 16)
                     End If
                     ' Any bracketed line opens a new entry unless its name starts with Servers.
                     ' Mid(line, 2, Len - 2) drops both brackets: a 7-character line keeps

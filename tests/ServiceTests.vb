@@ -1,0 +1,6 @@
+Public Class ServiceTests
+    <Fact>
+    Public Sub Placeholder()
+        Assert.True(True)
+    End Sub
+End Class
