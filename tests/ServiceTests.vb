@@ -1,6 +1,4 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class ServiceTests
-    <Fact>
-    Public Sub Placeholder()
-        Assert.True(True)
-    End Sub
 End Class
