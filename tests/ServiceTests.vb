@@ -1,4 +1,29 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class ServiceTests
+    <Fact>
+    Public Sub CalroZoReadsTheWelvatoServerAndTheServersOfTheIni()
+        Dim svc As New CalroZo.CalroZo
+        SetField(svc, "g_strINIFilePath", WriteIni(Path.GetTempFileName(), "127.0.0.1,14330", 25, "SQLA", "SQLB"))
+        CallPrivate(svc, "GetINISettings")
+        Assert.Equal("127.0.0.1,14330", GetField(svc, "strWELVATOServer"))
+        Assert.Equal(2S, GetField(svc, "SvrCnt"))
+        Dim servers As Array = GetField(svc, "strArray")
+        Assert.Equal("SQLB", GetField(servers.GetValue(1), "ServerName"))
+    End Sub
+
+    <Fact>
+    Public Sub CalroZoRecordsAServerThatAnswersOnNoPortDownAndMailsIt()
+        Dim smtp As New SmtpListener()
+        Dim down As String = "127.0.0.1," & ClosedPort()
+        Dim svc As New CalroZo.CalroZo
+        CType(GetField(svc, "EventLog1"), EventLog).Source = "WELVATO Database Scanner"
+        SetField(svc, "g_strINIFilePath", WriteIni(Path.GetTempFileName(), "127.0.0.1," & ClosedPort(), smtp.Port, down))
+        CallPrivate(svc, "GetINISettings")
+        SetField(svc, "T2_ProblemServers", "")
+        CallPrivate(svc, "GetDBStatus")
+        Assert.Equal("Failed", GetField(CType(GetField(svc, "strArray"), Array).GetValue(0), "CNError"))
+        Assert.True(smtp.Received.WaitOne(10000))
+        Assert.Contains("WELVATO Alert for server: " & down, smtp.Message)
+    End Sub
 End Class

@@ -321,7 +321,7 @@ Partial Public Class CalroZo
 
     Protected Sub InitializeGlobalVariables()
         ' WELVATO.INI is read from the folder the service executable runs from.
-        g_strINIFilePath = AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI"
+        g_strINIFilePath = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI")
         Baseinterval = 30000
         BaseCycleCount = 10
     End Sub

@@ -28,7 +28,7 @@ Partial Public Class WELVATO_PerfHist
 
             ' BaseDirectory is the executable's folder, so the INI is found there rather than in
             ' the service's current directory.
-            g_strINIFilePath = AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI"
+            g_strINIFilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI")
             EventLog1.WriteEntry("Source INI =" & g_strINIFilePath)
             T2_QueryDataRead = False
 

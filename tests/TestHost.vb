@@ -1,0 +1,116 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' What the tests share: the event log sent to files, private members reached by name, a sample INI
+''' written from samples/WELVATO.INI, and a small SMTP listener on loopback.
+''' </summary>
+Public Module TestHost
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Sub New()
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetTempPath(), "welvato-test-eventlog"))
+    End Sub
+
+    Public Function GetField(ByVal target As Object, ByVal name As String) As Object
+        Dim f As FieldInfo = target.GetType().GetField(name, Flags)
+        If f Is Nothing Then Return target.GetType().GetProperty(name, Flags).GetValue(target) ' a WithEvents field
+        Return f.GetValue(target)
+    End Function
+
+    Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        target.GetType().GetField(name, Flags).SetValue(target, value)
+    End Sub
+
+    Public Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Flags).Invoke(target, args)
+    End Function
+
+    ''' <summary>The first free loopback port: nothing answers on it once the listener stops.</summary>
+    Public Function ClosedPort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        ClosedPort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+
+    ''' <summary>The sample INI with its servers, WELVATO server and mail port replaced.</summary>
+    Public Function WriteIni(ByVal file As String, ByVal welvatoServer As String, ByVal mailPort As Integer, ByVal ParamArray servers() As String) As String
+        Dim sample As String = IO.File.ReadAllText(Path.Combine(SourceRoot(), "samples", "WELVATO.INI"))
+        Dim head As String = sample.Substring(0, sample.IndexOf("ServerNames=") + 13)
+        Dim section As String = sample.Substring(sample.IndexOf("[127.0.0.1,14330]"))
+        section = section.Substring(0, section.IndexOf("[127.0.0.1,14339]"))
+        head = head.Replace("127.0.0.1,14330", welvatoServer).Replace("Email Port=2525", "Email Port=" & mailPort)
+        For i As Integer = 0 To servers.Length - 1
+            head &= section.Replace("[127.0.0.1,14330]", "[" & servers(i) & "]").Replace("ServerAlias=UP1", "ServerAlias=SV" & i)
+        Next
+        IO.File.WriteAllText(file, head)
+        Return file
+    End Function
+
+    Public Function SourceRoot() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.File.Exists(Path.Combine(d, "WELVATO.sln"))
+            d = IO.Path.GetDirectoryName(d.TrimEnd("/"c))
+        Loop
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Answers one SMTP session on loopback (AUTH accepted) and keeps the message text; Received is
+    ''' set when the message has come in.
+    ''' </summary>
+    Public Class SmtpListener
+        Public ReadOnly Port As Integer
+        Public Message As String = ""
+        Public ReadOnly Received As New ManualResetEvent(False)
+        Private ReadOnly Listener As New TcpListener(IPAddress.Loopback, 0)
+
+        Public Sub New()
+            Listener.Start()
+            Port = CType(Listener.LocalEndpoint, IPEndPoint).Port
+            Dim t As New Thread(AddressOf Serve)
+            t.IsBackground = True
+            t.Start()
+        End Sub
+
+        Private Sub Serve()
+            Using c As TcpClient = Listener.AcceptTcpClient(), s As NetworkStream = c.GetStream()
+                Dim r As New StreamReader(s), w As New StreamWriter(s)
+                w.AutoFlush = True
+                w.Write("220 localhost" & vbCrLf)
+                Dim line As String = r.ReadLine()
+                Do Until line Is Nothing
+                    Dim cmd As String = line.ToUpperInvariant()
+                    If cmd.StartsWith("EHLO") Then
+                        w.Write("250-localhost" & vbCrLf & "250 AUTH LOGIN PLAIN" & vbCrLf)
+                    ElseIf cmd.StartsWith("AUTH LOGIN") Then
+                        w.Write("334 VXNlcm5hbWU6" & vbCrLf) : r.ReadLine()
+                        w.Write("334 UGFzc3dvcmQ6" & vbCrLf) : r.ReadLine()
+                        w.Write("235 ok" & vbCrLf)
+                    ElseIf cmd.StartsWith("AUTH") Then
+                        w.Write("235 ok" & vbCrLf)
+                    ElseIf cmd = "DATA" Then
+                        w.Write("354 go" & vbCrLf)
+                        line = r.ReadLine()
+                        Do Until line = "."
+                            Message &= line & vbLf
+                            line = r.ReadLine()
+                        Loop
+                        w.Write("250 ok" & vbCrLf)
+                        Received.Set()
+                    ElseIf cmd = "QUIT" Then
+                        w.Write("221 bye" & vbCrLf)
+                        Exit Do
+                    Else
+                        w.Write("250 ok" & vbCrLf)
+                    End If
+                    line = r.ReadLine()
+                Loop
+            End Using
+            Listener.Stop()
+        End Sub
+    End Class
+End Module
