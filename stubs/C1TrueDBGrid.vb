@@ -43,9 +43,7 @@ Namespace C1.Win.C1TrueDBGrid
         Private m_dirty, m_updated As Boolean
 
         Public ReadOnly Property Columns As New C1DataColumnCollection
-        Public ReadOnly Property Splits As SplitCollection
-        Public ReadOnly Property EvenRowStyle As Style
-        Public ReadOnly Property OddRowStyle As Style
+        Public ReadOnly Property Splits As New List(Of Split)
         Public ReadOnly Property Images As New List(Of Image)
         Public ReadOnly Property PreviewInfo As New GridPreviewInfo
         Public ReadOnly Property PrintInfo As New GridPrintInfo
@@ -70,9 +68,7 @@ Namespace C1.Win.C1TrueDBGrid
             lblCaption.Visible = False
             Controls.Add(g)
             Controls.Add(lblCaption)
-            Splits = New SplitCollection(Me)
-            EvenRowStyle = New Style(g.RowsDefaultCellStyle)
-            OddRowStyle = New Style(g.AlternatingRowsDefaultCellStyle)
+            Splits.Add(New Split(Me))
             AddHandler g.Click, Sub(s, e) OnClick(e)
             AddHandler g.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler g.MouseClick, Sub(s, e) OnMouseClick(e)
@@ -89,6 +85,19 @@ Namespace C1.Win.C1TrueDBGrid
             g.ContextMenuStrip = ContextMenuStrip
             MyBase.OnContextMenuStripChanged(e)
         End Sub
+
+        ''' <summary>Even rows (0, 2, ...) and odd rows take these colours.</summary>
+        Public ReadOnly Property EvenRowStyle As DataGridViewCellStyle
+            Get
+                Return g.RowsDefaultCellStyle
+            End Get
+        End Property
+
+        Public ReadOnly Property OddRowStyle As DataGridViewCellStyle
+            Get
+                Return g.AlternatingRowsDefaultCellStyle
+            End Get
+        End Property
 
         Public Property Caption As String
             Get
@@ -181,9 +190,11 @@ Namespace C1.Win.C1TrueDBGrid
                     Columns(i).Prop = props(i)
                 Next
             End If
+            ' Mono's DataGridView binds nothing if DataMember changes while DataSource is Nothing.
             g.DataSource = Nothing
-            g.DataMember = member
+            g.DataMember = ""
             g.DataSource = source
+            g.DataMember = member
             ApplyLayout()
         End Sub
 
@@ -404,20 +415,6 @@ Namespace C1.Win.C1TrueDBGrid
         End Property
     End Class
 
-    Public Class SplitCollection
-        Private ReadOnly m_split As Split
-
-        Friend Sub New(ByVal grid As C1TrueDBGrid)
-            m_split = New Split(grid)
-        End Sub
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Split
-            Get
-                Return m_split
-            End Get
-        End Property
-    End Class
-
     Public Class Split
         Private ReadOnly m_grid As C1TrueDBGrid
 
@@ -453,32 +450,6 @@ Namespace C1.Win.C1TrueDBGrid
             Set(ByVal value As Boolean)
                 m_col.Locked = value
                 m_grid.ApplyLayout()
-            End Set
-        End Property
-    End Class
-
-    Public Class Style
-        Private ReadOnly m_style As DataGridViewCellStyle
-
-        Friend Sub New(ByVal style As DataGridViewCellStyle)
-            m_style = style
-        End Sub
-
-        Public Property BackColor As Color
-            Get
-                Return m_style.BackColor
-            End Get
-            Set(ByVal value As Color)
-                m_style.BackColor = value
-            End Set
-        End Property
-
-        Public Property ForeColor As Color
-            Get
-                Return m_style.ForeColor
-            End Get
-            Set(ByVal value As Color)
-                m_style.ForeColor = value
             End Set
         End Property
     End Class
