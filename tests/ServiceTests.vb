@@ -26,4 +26,15 @@ Public Class ServiceTests
         Assert.True(smtp.Received.WaitOne(10000))
         Assert.Contains("WELVATO Alert for server: " & down, smtp.Message)
     End Sub
+
+    <Fact>
+    Public Sub PerfHistReadsTheWelvatoServerAndTheServersOfTheIniAtItsStart()
+        Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
+        WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25, "SQLA", "SQLB")
+        CallPrivate(svc, "OnStart", New Object() {New String() {}})
+        Assert.Equal(StandIn(), GetField(svc, "T1_WELVATOServer"))
+        Dim servers As Array = GetField(svc, "T2_strArray")
+        Assert.Equal("SQLA", GetField(servers.GetValue(1), "ServerName"))
+        Assert.Equal("SQLB", GetField(servers.GetValue(2), "ServerName"))
+    End Sub
 End Class

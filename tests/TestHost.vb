@@ -50,6 +50,23 @@ Public Module TestHost
         Return file
     End Function
 
+    Private StandInPort As Integer
+
+    ''' <summary>
+    ''' Starts the SQL Server stand-in of stubs/ on a free loopback port (once) and gives its address;
+    ''' NTLM_USER_FILE lets Integrated Security log in to it.
+    ''' </summary>
+    Public Function StandIn() As String
+        If StandInPort = 0 Then
+            Environment.SetEnvironmentVariable("NTLM_USER_FILE", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "ntlm_user"))
+            StandInPort = ClosedPort()
+            Dim p As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe") & " " & StandInPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.StandardOutput.ReadLine()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
+        End If
+        Return "127.0.0.1," & StandInPort
+    End Function
+
     Public Function SourceRoot() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until IO.File.Exists(Path.Combine(d, "WELVATO.sln"))
