@@ -23,27 +23,19 @@ Public Class ChartTests
 
     <Fact>
     Public Sub BaselineRefreshNamesTheCheckedOfItsEightSeriesAndSizesThemToTheRows()
-        Dim port As Integer = ClosedPort()
-        Dim exe As String = Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe")
-        Dim sql As Process = Process.Start(New ProcessStartInfo("mono", exe & " " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Try
-            sql.StandardOutput.ReadLine() ' listening
-            Using f As New PRIVENO.WELVATO_Baseline_Charts
-                SetField(f, "WELVATO_CN", New SqlConnection("Data Source=127.0.0.1," & port & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=10"))
-                CType(GetField(f, "DTM_QryStartDate"), DateTimePicker).Value = #1/1/2020#
-                CType(GetField(f, "DTM_QryEndDate"), DateTimePicker).Value = #1/2/2020#
-                CType(GetField(f, "ChkCPUUsed"), CheckBox).Checked = True
-                CallPrivate(f, "Button1_Click", Nothing, EventArgs.Empty)
-                Dim s As Object = CType(GetField(f, "ChartCurve"), C1.Win.C1Chart.C1Chart).ChartGroups(0).ChartData.SeriesList
-                ' The stand-in answers with no rows: checked series hold just the two margin points.
-                Assert.Equal("Total Time in Seconds", s(0).Label)
-                Assert.Equal("CPU % Utilization", s(4).Label)
-                Assert.Equal(2, s(4).PointData.Length)
-                Assert.Equal("series 7", s(7).Label)
-                Assert.Equal(0, s(7).PointData.Length)
-            End Using
-        Finally
-            If Not sql.HasExited Then sql.Kill()
-        End Try
+        Using f As New PRIVENO.WELVATO_Baseline_Charts
+            SetField(f, "WELVATO_CN", New SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=10"))
+            CType(GetField(f, "DTM_QryStartDate"), DateTimePicker).Value = #1/1/2020#
+            CType(GetField(f, "DTM_QryEndDate"), DateTimePicker).Value = #1/2/2020#
+            CType(GetField(f, "ChkCPUUsed"), CheckBox).Checked = True
+            CallPrivate(f, "Button1_Click", Nothing, EventArgs.Empty)
+            Dim s As Object = CType(GetField(f, "ChartCurve"), C1.Win.C1Chart.C1Chart).ChartGroups(0).ChartData.SeriesList
+            ' The stand-in answers with no rows: checked series hold just the two margin points.
+            Assert.Equal("Total Time in Seconds", s(0).Label)
+            Assert.Equal("CPU % Utilization", s(4).Label)
+            Assert.Equal(2, s(4).PointData.Length)
+            Assert.Equal("series 7", s(7).Label)
+            Assert.Equal(0, s(7).PointData.Length)
+        End Using
     End Sub
 End Class
