@@ -3,6 +3,16 @@ Imports System.Windows.Forms
 Imports PRIVENO
 
 Public Class DBStatsTests
+    Private Shared ReadOnly ModLocal As Type = GetType(WelvatoMain).Assembly.GetType("PRIVENO.ModLocal")
+
+    ''' <summary>Sets globals of ModLocal (a Friend module) by name: name, value, name, value ...</summary>
+    Private Shared Sub SetGlobals(ByVal ParamArray pairs() As Object)
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            Dim f As Reflection.FieldInfo = ModLocal.GetField(pairs(i))
+            f.SetValue(Nothing, Convert.ChangeType(pairs(i + 1), f.FieldType))
+        Next
+    End Sub
+
     ''' <summary>Closes each message box the forms raise where their hosts are missing, keeping its text.</summary>
     Private Shared Function BoxCloser(ByVal notes As List(Of String)) As Timer
         Dim t As New Timer With {.Interval = 50}
@@ -18,7 +28,7 @@ Public Class DBStatsTests
     <Fact>
     Public Sub AServerButtonOpensTheStatsWindowOfItsServer()
         Dim main As New WelvatoMain
-        g_strINIFilePath = WriteIni(Path.GetTempFileName(), "127.0.0.1," & ClosedPort(), 25, "SQLA", "SQLB\INST")
+        SetGlobals("g_strINIFilePath", WriteIni(Path.GetTempFileName(), "127.0.0.1," & ClosedPort(), 25, "SQLA", "SQLB\INST"))
         CallPrivate(main, "GetINISettings")
         Dim title As String = Nothing, extras As Boolean = True
         Dim t As New Timer With {.Interval = 50}
@@ -35,44 +45,66 @@ Public Class DBStatsTests
         GetField(main, "Timer1").Enabled = False
         main.Dispose()
         Assert.Equal("SQLB\INST", title)
-        Assert.Equal("INST", CurrentInstance)
+        Assert.Equal("INST", ModLocal.GetField("CurrentInstance").GetValue(Nothing))
         Assert.False(extras)
     End Sub
 
     <Fact>
     Public Sub EachToolButtonOpensItsForm()
-        CurrentDBInstance = "127.0.0.1," & ClosedPort() : CurrentDB = "127.0.0.1" : CurrentInstance = "NA" : CurrentConnection = "" : CurrentTimeOut = "2"
-        strWELVATOServer = CurrentDBInstance : CurrentNICName = "" : CurrentCPUCnt = 1 : CurrentTotMem = 1024 : CurrentSQLVer = "9" : currentDrives = "C" : CurrentDiskCnt = 1
-        CurrentCheckCube = "Y" : CurrentCheckTableStats = "Y" : CurrentArticles = "Orders,Sales,PUB,100"
-        Dim names() As String = {"WelvatoCPUMonitor", "WelvatoMemMonitor", "WelvatoSQLMonitor", "DiabdiskMonitor", "WelvatoCubeMonitor", "WELVATOQkDiagnostics2", "WELVATOTop10Dash", "WELVATOReplication", "WelvatoTableStatistics", "WelvatoJobFailMain",
+        Dim server As String = StandIn()
+        SetGlobals("CurrentDBInstance", server, "CurrentDB", "127.0.0.1", "CurrentInstance", "NA", "CurrentConnection", "", "CurrentTimeOut", "5", "strWELVATOServer", server, "CurrentNICName", "",
+                   "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25, server), "CurrentCPUCnt", 1, "CurrentTotMem", 1024, "CurrentSQLVer", "2008", "currentDrives", "C", "CurrentDiskCnt", 1,
+                   "CurrentCheckCube", "Y", "CurrentCheckTableStats", "Y", "CurrentArticles", "Orders,Sales,PUB,100")
+        ' In button order. WelvatoJobFailMain (Failed Jobs, 10th) is left out: its OleDb connection's finalizer ends the process under Mono.
+        Dim names() As String = {"WelvatoCPUMonitor", "WelvatoMemMonitor", "WelvatoSQLMonitor", "DiabdiskMonitor", "WelvatoCubeMonitor", "WELVATOQkDiagnostics2", "WELVATOTop10Dash", "WELVATOReplication", "WelvatoTableStatistics", "",
                                  "WELVATO_MyQuery_Editor", "DIABSQLCodeCheck", "WELVATOSearch", "WELVATOBaseline", "WELVATO_Perf_Hist_Cnfg", "WELVATO_VMWare_Performance", "PerfHist_Service_Test", "WELVATOMsgBox", "ExecutionPlan", "WelvatoTrcit"}
         Dim notes As New List(Of String), missing As New List(Of String)
         Dim t As Timer = BoxCloser(notes)
+        Dim thrown As Threading.ThreadExceptionEventHandler = Sub(o, e) notes.Add(e.Exception.GetType.Name & ": " & e.Exception.Message)
+        AddHandler Application.ThreadException, thrown
         Dim stats As New WelvatoDBStats
         stats.Show()
+        Dim hog As New DataTable ' a resource hogs row picked: the plan, SQL text, code check and trace take it
+        hog.Columns.Add("spid") : hog.Columns.Add("User") : hog.Columns.Add("Command") : hog.Columns.Add("Database")
+        hog.Rows.Add("55", "sa", "select name from sysobjects", "master")
+        GetField(stats, "GrdStats").DataSource = hog
         For i As Integer = 0 To names.Length - 1
-            Try
-                GetField(stats, "FlowTools").Controls(i).PerformClick()
-            Catch ex As Exception
-                notes.Add(names(i) & " threw " & ex.GetBaseException().Message)
-            End Try
-            If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType.Name = names(i)) Then missing.Add(names(i))
+            If names(i) = "" Then Continue For
+            notes.Add(names(i))
+            GetField(stats, "FlowTools").Controls(i).PerformClick()
+            Dim opened As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType.Name = names(i))
+            If opened Is Nothing Then missing.Add(names(i)) : Continue For
+            ' Top 10 closes itself in Load where the counters fail and then starts its timer, whose error ends the program.
+            If i = 6 Then GetField(opened, "Timer1").Enabled = False
+            opened.Dispose()
         Next
         t.Stop()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            Try : f.Dispose() : Catch : End Try
-        Next
+        RemoveHandler Application.ThreadException, thrown
+        stats.Dispose()
+        Assert.Equal("master|sa|55", ModLocal.GetField("ExecPlanDB").GetValue(Nothing) & "|" & ModLocal.GetField("CurrentLogin").GetValue(Nothing) & "|" & ModLocal.GetField("CurrentSpid").GetValue(Nothing))
         Assert.True(missing.Count = 0, "Not opened: " & String.Join(", ", missing) & vbLf & String.Join(vbLf, notes))
     End Sub
 
     <Fact>
+    Public Sub AQueryRunsOnTheServerAndShowsItsRows()
+        SetGlobals("CurrentDBInstance", StandIn(), "CurrentConnection", "", "CurrentTimeOut", "5")
+        ModLocal.GetMethod("BldBlockingSpidQry").Invoke(Nothing, Nothing)
+        Using stats As New WelvatoDBStats
+            stats.Show()
+            GetField(stats, "CmdBlocking").PerformClick()
+            Assert.Equal("Blocking: 0 rows", GetField(stats, "LblStatus").Text)
+            Assert.IsType(Of DataTable)(GetField(stats, "GrdStats").DataSource)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AQueryOnAServerThatIsDownShowsTheConnectionFailure()
-        CurrentDBInstance = "127.0.0.1," & ClosedPort() : CurrentConnection = "" : CurrentTimeOut = "2"
-        BldspWho2qry()
-        Dim stats As New WelvatoDBStats
-        stats.Show()
-        GetField(stats, "CmdWho").PerformClick()
-        Assert.Equal(CurrentDBInstance & ": Connection Failed", GetField(stats, "LblStatus").Text)
-        stats.Dispose()
+        Dim server As String = "127.0.0.1," & ClosedPort()
+        SetGlobals("CurrentDBInstance", server, "CurrentConnection", "", "CurrentTimeOut", "2")
+        Using stats As New WelvatoDBStats
+            stats.Show()
+            GetField(stats, "CmdWho").PerformClick()
+            Assert.Equal(server & ": Connection Failed", GetField(stats, "LblStatus").Text)
+        End Using
     End Sub
 End Class

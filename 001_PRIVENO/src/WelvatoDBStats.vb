@@ -46,6 +46,7 @@ Public Class WelvatoDBStats
             Case "CmdServiceTest" : frm = New PerfHist_Service_Test
             Case "CmdSQLText" : frm = New WELVATOMsgBox
             Case "CmdExecPlan"
+                If SQLMessage = "" Then LblStatus.Text = "Exec. Plan: pick a Resource Hogs row with a Command first" : Exit Sub
                 ExecPlanServer = CurrentDBInstance
                 ExecPlanDB = CurrentDatabase
                 ExecPlanText = SQLMessage
