@@ -538,11 +538,11 @@ Partial Public Class WELVATO_MyQuery_Editor
     ''' Undo here and the redo, clipboard, select-all, find and zoom commands below all act on
     ''' whichever editor TempRTextBox refers to when the menu item is used.
     ''' </summary>
-    Private Sub UndoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoToolStripMenuItem.Click
+    Private Sub UndoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UndoToolStripMenuItem.Click, ToolStripUndo.Click
         TempRTextBox.UndoRedo.Undo()
     End Sub
 
-    Private Sub RedoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedoToolStripMenuItem.Click
+    Private Sub RedoToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RedoToolStripMenuItem.Click, ToolStripRedo.Click
         TempRTextBox.UndoRedo.Redo()
     End Sub
     Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CutToolStripMenuItem.Click
@@ -568,10 +568,10 @@ Partial Public Class WELVATO_MyQuery_Editor
             ExecuteQuery()
         End If
     End Sub
-    Private Sub FindToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FindToolStripMenuItem.Click
+    Private Sub FindToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FindToolStripMenuItem.Click, ToolStripSearch.Click
         TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.ShowFind)
     End Sub
-    Private Sub ZoomInToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomInToolStripMenuItem.Click
+    Private Sub ZoomInToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomInToolStripMenuItem.Click, ToolStripZoomIN.Click
         TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.ZoomIn)
     End Sub
 

@@ -1,0 +1,55 @@
+Imports System.Data
+Imports System.Windows.Forms
+Imports PRIVENO
+
+Public Class QueryEditorTests
+    Private Const Server As String = "127.0.0.1,14330" ' the SQL Server stand-in of samples/WELVATO.INI
+
+    ''' <summary>The editor as a server's window opens it, on the stand-in.</summary>
+    Private Function OpenEditor() As WELVATO_MyQuery_Editor
+        strWELVATOServer = Server
+        strSkin = "Default"
+        g_strINIFilePath = WriteIni(Path.GetTempFileName(), Server, 25, Server)
+        Dim editor As New WELVATO_MyQuery_Editor
+        editor.Show()
+        Return editor
+    End Function
+
+    <Fact>
+    Public Sub ExecuteRunsTheTabTextOnTheChosenServerAndShowsItsRowsInTheTabGrid()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            GetField(editor, "CboServer").SelectedItem = Server
+            GetField(editor, "RTextBox1").Text = "select name from sys.databases"
+            GetField(editor, "ToolCmdExec").PerformClick()
+            Assert.IsType(Of DataTable)(GetField(editor, "DGMyQuery1").DataSource)
+            Assert.Equal("Query executed: 0 rows.", GetField(editor, "LblMessage").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AQueryFileSavedAndOpenedAgainKeepsItsText()
+        Dim file As String = Path.GetTempFileName()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            GetField(editor, "RTextBox1").Text = "select *" & vbLf & "from sys.objects -- all"
+            CallPrivate(editor, "SaveQueryFile", file)
+            GetField(editor, "RTextBox1").Text = ""
+            CallPrivate(editor, "OpenQueryFile", file)
+            Assert.Equal("select *" & vbLf & "from sys.objects -- all", GetField(editor, "RTextBox1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ANewTabGetsItsOwnEditorTreeAndGridAndClosingItGoesBackToTheFirst()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            GetField(editor, "ToolStripBtnAddTab").PerformClick()
+            Dim tab As TabPage = GetField(editor, "TabControl2").SelectedTab
+            Assert.Equal("Tab2", tab.Name)
+            Assert.Same(tab.Controls("RTextbox2"), GetField(editor, "TempRTextBox"))
+            Assert.Same(GetField(editor, "TreeView2"), tab.Controls(1))
+            Assert.NotNull(GetField(editor, "TabPage1").Controls("DGMyQuery2"))
+            GetField(editor, "ToolStripBtnDropTab").PerformClick()
+            Assert.Equal(1, GetField(editor, "TabControl2").TabCount)
+            Assert.Same(GetField(editor, "RTextBox1"), GetField(editor, "TempRTextBox"))
+        End Using
+    End Sub
+End Class
