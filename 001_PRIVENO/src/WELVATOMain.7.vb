@@ -334,7 +334,7 @@ Partial Public Class WelvatoMain
         'Begin Action code for chkFailedJobs
         'retrieve the Failed job for every server in the FailedJobs Table
         Dim dtaClientFailedJobs As OleDbDataAdapter
-        Dim CNFailJobServer As New OleDb.OleDbConnection
+        Dim CNFailJobServer As OleDb.OleDbConnection
 
         Dim dtaRetreiveHistory As OleDbDataAdapter
         Dim strServerName As String
@@ -349,13 +349,14 @@ Partial Public Class WelvatoMain
         Dim cmdLastUpdate As New OleDbCommand
         Dim cmdInsert As New OleDbCommand
         Dim CNMaint As OleDb.OleDbConnection
-        CNMaint = New OleDb.OleDbConnection
         Dim strGetClientFailedJobs As String
         Dim intConnectTimeout As Integer
         Dim strMessage As String
         Dim strJobName As String
 
         Try
+            CNFailJobServer = New OleDb.OleDbConnection
+            CNMaint = New OleDb.OleDbConnection
 
             '* Changed from the local WELVATO_FailedJobs Table to the WELVATO_FailedJobsClientConfig Table
             '* Connection to the Enterprise WELVATO Server
@@ -576,15 +577,13 @@ SkipCheck:
         Dim intCount As Integer
         Dim Week As DateTime
 
-        CNCheck = New OleDb.OleDbConnection
-
         Week = DateAdd(DateInterval.Day, -7, Now)
         Dim AcceptableDate As String = Week.ToString("yyyyMMdd")
 
         Dim AcceptableDateInt = CInt(AcceptableDate)
 
         Try
-
+            CNCheck = New OleDb.OleDbConnection
 
             '* Connection to the Enterprise WELVATO Server, from the client 
 

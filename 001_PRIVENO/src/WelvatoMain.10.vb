@@ -286,7 +286,7 @@ Partial Public Class WelvatoMain
             ButtonLocation = 0 ' This determines where to record next button
             AutoScroll = False
             ContextMenuStrip1.Items.Item("AutoScrollToolStripMenuItem").Enabled = True
-            ContextMenuStrip1.Items.Item("AutoSizeToolStripmenuItem").Enabled = True
+            ContextMenuStrip1.Items.Item("AutoSizeToolStripMenuItem").Enabled = True
 
             ' Width starts at 70 and grows by setBtnWidth for each button other than CFG. For
             ' example, 5 server buttons with setBtnWidth 60 give 70 + 300 = 370.
@@ -361,7 +361,7 @@ Partial Public Class WelvatoMain
         ' Both menu items stay disabled while only errors are shown. ToolBarShowAll and
         ' ToolBarAlphaOnly enable them again.
         ContextMenuStrip1.Items.Item("AutoScrollToolStripMenuItem").Enabled = False
-        ContextMenuStrip1.Items.Item("AutoSizeToolStripmenuItem").Enabled = False ' When autosize on does not resize correctly
+        ContextMenuStrip1.Items.Item("AutoSizeToolStripMenuItem").Enabled = False ' When autosize on does not resize correctly
         'This is rePopulating toolbar so all buttons will be empty that have errors and Gaps would   occur if previous Errors were cured
 
         Width = 70
@@ -454,7 +454,7 @@ Partial Public Class WelvatoMain
             ButtonLocation = 0 ' This determines where to record next button
             AutoScroll = False
             ContextMenuStrip1.Items.Item("AutoScrollToolStripMenuItem").Enabled = True
-            ContextMenuStrip1.Items.Item("AutoSizeToolStripmenuItem").Enabled = True
+            ContextMenuStrip1.Items.Item("AutoSizeToolStripMenuItem").Enabled = True
 
             For Each AllControls In Controls
                 ctrlType = AllControls.GetType

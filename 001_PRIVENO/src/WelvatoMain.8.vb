@@ -305,20 +305,19 @@ Partial Public Class WelvatoMain
         Dim cmdExecPerm As New OleDbCommand
         Dim sExcepPerm As String
         Dim SecndTableCreate, SecndInsert As String
-        CNExcep = New OleDbConnection
-
-        ' OLE DB Services = -2 turns off OLE DB session pooling for this connection. The batch's
-        ' #temp tables then live in a session that no other caller reuses.
-        If AlternateConnection <> "" Then
-            CNExcep.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & DatabaseName & ";Persist Security Info = False;" _
-                    & "Data Source=" & CurrentDB & ";User ID = " & AltUser & ";Password = " & AltPwd
-        Else
-            CNExcep.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & DatabaseName _
-             & ";Integrated Security=SSPI;Data Source=" & CurrentDB
-        End If
 
         Try
+            CNExcep = New OleDbConnection
 
+            ' OLE DB Services = -2 turns off OLE DB session pooling for this connection. The batch's
+            ' #temp tables then live in a session that no other caller reuses.
+            If AlternateConnection <> "" Then
+                CNExcep.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & DatabaseName & ";Persist Security Info = False;" _
+                        & "Data Source=" & CurrentDB & ";User ID = " & AltUser & ";Password = " & AltPwd
+            Else
+                CNExcep.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & DatabaseName _
+                 & ";Integrated Security=SSPI;Data Source=" & CurrentDB
+            End If
 
             CNExcep.Open()
 

@@ -383,7 +383,7 @@ Partial Public Class WelvatoMain
     ''' Holds 21 names, indices 0 through 20.
     ''' </summary>
     Dim DBNames(20) As String
-    Dim CNError As String
+    Dim CNError As Boolean
     Dim DBError As Boolean
     Dim DBErrPending As Boolean
     Dim DBBkError As Boolean
