@@ -6,8 +6,11 @@ Imports PRIVENO
 Public Class CodeCheckTests
     ''' <summary>The checker opened on a script, connected to the stand-in, with Check Code clicked.</summary>
     Private Function Check(ByVal script As String) As DIABSQLCodeCheck
-        strSkin = "Default"
-        MyQueryServer = "127.0.0.1,14330" : MyQueryDatabase = "master" : MyQueryScript = script
+        Dim globals As Type = GetType(DIABSQLCodeCheck).Assembly.GetType("PRIVENO.ModLocal")
+        globals.GetField("strSkin").SetValue(Nothing, "Default")
+        globals.GetField("MyQueryServer").SetValue(Nothing, StandIn())
+        globals.GetField("MyQueryDatabase").SetValue(Nothing, "master")
+        globals.GetField("MyQueryScript").SetValue(Nothing, script)
         Dim checker As New DIABSQLCodeCheck
         checker.Show()
         GetField(checker, "CmdConnect").PerformClick()
@@ -26,10 +29,12 @@ Public Class CodeCheckTests
     End Sub
 
     <Fact>
-    Public Sub TwoJoinedTablesAreListedWithTheirAliases()
-        Using checker As DIABSQLCodeCheck = Check("select o.id, i.qty" & vbLf & "from Orders o /* the orders */" & vbLf & "inner join Items i on i.orderid = o.id" & vbLf & "where o.id = 5")
+    Public Sub TwoJoinedTablesAreListedWithTheirAliasesAndACommentIsLeftOutOfTheirRelation()
+        Using checker As DIABSQLCodeCheck = Check("select o.id, i.qty" & vbLf & "from Orders o" & vbLf & "inner join Items i on i.orderid = /* key */ o.id" & vbLf & "where o.id = 5")
             Dim tables As DataTable = GetField(checker, "DG_TableNames").DataSource
             Assert.Equal({"Orders o", "Items i"}, tables.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)).ToArray())
+            Dim relations As DataTable = GetField(checker, "DG_Relations").DataSource
+            Assert.Equal({"i.orderid = o.id", "o.id = 5"}, relations.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " = " & r(1)).ToArray())
         End Using
     End Sub
 

@@ -3,13 +3,15 @@ Imports System.Windows.Forms
 Imports PRIVENO
 
 Public Class QueryEditorTests
-    Private Const Server As String = "127.0.0.1,14330" ' the SQL Server stand-in of samples/WELVATO.INI
+    Private Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
+        GetType(WELVATO_MyQuery_Editor).Assembly.GetType("PRIVENO.ModLocal").GetField(name).SetValue(Nothing, value)
+    End Sub
 
-    ''' <summary>The editor as a server's window opens it, on the stand-in.</summary>
+    ''' <summary>The editor as a server's window opens it: the stand-in is the WELVATO server and the INI's server.</summary>
     Private Function OpenEditor() As WELVATO_MyQuery_Editor
-        strWELVATOServer = Server
-        strSkin = "Default"
-        g_strINIFilePath = WriteIni(Path.GetTempFileName(), Server, 25, Server)
+        SetGlobal("strWELVATOServer", StandIn())
+        SetGlobal("strSkin", "Default")
+        SetGlobal("g_strINIFilePath", WriteIni(Path.GetTempFileName(), StandIn(), 25, StandIn()))
         Dim editor As New WELVATO_MyQuery_Editor
         editor.Show()
         Return editor
@@ -18,7 +20,7 @@ Public Class QueryEditorTests
     <Fact>
     Public Sub ExecuteRunsTheTabTextOnTheChosenServerAndShowsItsRowsInTheTabGrid()
         Using editor As WELVATO_MyQuery_Editor = OpenEditor()
-            GetField(editor, "CboServer").SelectedItem = Server
+            GetField(editor, "CboServer").SelectedItem = StandIn()
             GetField(editor, "RTextBox1").Text = "select name from sys.databases"
             GetField(editor, "ToolCmdExec").PerformClick()
             Assert.IsType(Of DataTable)(GetField(editor, "DGMyQuery1").DataSource)
