@@ -1005,7 +1005,7 @@ Public Class WELVATO_Wizard_Setup
         End Try
     End Sub
 
-    Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdCancel.Click
         If WizardCalled Then
             Me.Close()
         Else
