@@ -1,5 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports PRIVENO
@@ -42,12 +40,8 @@ Public Class SvrSetupTests
         Return boxes
     End Function
 
-    Shared Function Ctl(ByVal frm As Object, ByVal name As String) As Object
-        Return frm.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm, Nothing)
-    End Function
-
     Shared Sub Click(ByVal frm As Object, ByVal name As String)
-        Dim c As Object = Ctl(frm, name)
+        Dim c As Object = GetField(frm, name)
         c.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
@@ -65,8 +59,8 @@ Public Class SvrSetupTests
                  Dim frm As New WelvatoSvrSetup
                  frm.Show()
                  Click(frm, "CmdAddNewServer")
-                 Ctl(frm, "TxtServer").Text = "NEWSQL"
-                 Ctl(frm, "TxtServerAlias").Text = "NW1"
+                 GetField(frm, "TxtServer").Text = "NEWSQL"
+                 GetField(frm, "TxtServerAlias").Text = "NW1"
                  Click(frm, "CmdSaveNewServer")
                  Click(frm, "CmdSave")
                  frm.Dispose()
@@ -76,7 +70,7 @@ Public Class SvrSetupTests
         Assert.Equal("ServerAlias=NW1", lines(Array.IndexOf(lines, "[NEWSQL]") + 1))
         OnUi(Sub()
                  Dim main As New WelvatoMain
-                 GetType(WelvatoMain).GetMethod("GetINISettings", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, Nothing)
+                 CallPrivate(main, "GetINISettings")
                  Assert.Single(main.Controls.Find("CMDNW1", False))
                  main.Dispose()
              End Sub)
@@ -103,8 +97,8 @@ Public Class SvrSetupTests
                  Dim wiz As New WELVATO_Wizard_Setup
                  wiz.Show()
                  wiz.setgrid()
-                 Ctl(wiz, "TxtWELVATOServer").Text = "WELSQL"
-                 Ctl(wiz, "TxtNewServer").Text = "NEWSQL"
+                 GetField(wiz, "TxtWELVATOServer").Text = "WELSQL"
+                 GetField(wiz, "TxtNewServer").Text = StandIn()
                  Click(wiz, "CmdAddServer")
                  Click(wiz, "CmdBuildIniFile")
                  wiz.Dispose()
@@ -117,46 +111,20 @@ Public Class SvrSetupTests
 
     <Fact>
     Public Sub TestMailReachesTheSmtpServer()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim got As String = ""
-        ' A small SMTP server: 250 to every command, the message kept from DATA to the lone dot.
-        Dim server = Threading.Tasks.Task.Run(
-            Sub()
-                Using c = listener.AcceptTcpClient(), r As New StreamReader(c.GetStream()), w As New StreamWriter(c.GetStream())
-                    w.NewLine = vbCrLf
-                    w.AutoFlush = True
-                    w.WriteLine("220 test")
-                    Dim line = r.ReadLine()
-                    While line IsNot Nothing AndAlso Not line.StartsWith("QUIT")
-                        If line = "DATA" Then
-                            w.WriteLine("354 go on")
-                            line = r.ReadLine()
-                            While line <> "."
-                                got &= line & vbLf
-                                line = r.ReadLine()
-                            End While
-                        End If
-                        w.WriteLine("250 ok")
-                        line = r.ReadLine()
-                    End While
-                    w.WriteLine("221 bye")
-                End Using
-            End Sub)
+        Dim smtp As New SmtpListener()
         Dim boxes = OnUi(Sub()
                              Dim frm As New WelvatoSvrSetup
-                             Ctl(frm, "TxtEmailServer").Text = "127.0.0.1"
-                             Ctl(frm, "TxtEmailPort").Text = CStr(CType(listener.LocalEndpoint, IPEndPoint).Port)
-                             Ctl(frm, "TxtEmailUser").Text = "welvato"
-                             Ctl(frm, "TxtEmailPassword").Text = "pw"
-                             Ctl(frm, "TxtFrom").Text = "welvato@localhost"
-                             Ctl(frm, "TxtRecipients").Text = "dba@localhost"
+                             GetField(frm, "TxtEmailServer").Text = "127.0.0.1"
+                             GetField(frm, "TxtEmailPort").Text = CStr(smtp.Port)
+                             GetField(frm, "TxtEmailUser").Text = "welvato"
+                             GetField(frm, "TxtEmailPassword").Text = "pw"
+                             GetField(frm, "TxtFrom").Text = "welvato@localhost"
+                             GetField(frm, "TxtRecipients").Text = "dba@localhost"
                              Click(frm, "CmdTestEmail")
                              frm.Dispose()
                          End Sub)
-        server.Wait(10000)
-        listener.Stop()
+        smtp.Received.WaitOne(10000)
         Assert.Equal("Success;", boxes)
-        Assert.Contains("Subject: WELVATO Test Email Message", got)
+        Assert.Contains("Subject: WELVATO Test Email Message", smtp.Message)
     End Sub
 End Class
