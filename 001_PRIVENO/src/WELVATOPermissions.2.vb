@@ -6,13 +6,12 @@ Partial Public Class WELVATOPermissions
         'the purpose of this form is to enable the dba to grant or 
         'revoke individual or group permissions
 
-        CNPerm = New OleDb.OleDbConnection
-        ' The OLE DB connection points at the WELVATO catalog on strWELVATOServer with Windows
-        ' authentication. It is separate from the two SqlClient connections closed in FormClosed.
-        CNPerm.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=WELVATO;Integrated Security=SSPI;" & "Data Source= " & strWELVATOServer
-
         ' A failed open is only reported, and the rest of Load still runs.
         Try
+            CNPerm = New OleDb.OleDbConnection
+            ' The OLE DB connection points at the WELVATO catalog on strWELVATOServer with Windows
+            ' authentication. It is separate from the two SqlClient connections closed in FormClosed.
+            CNPerm.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=WELVATO;Integrated Security=SSPI;" & "Data Source= " & strWELVATOServer
             CNPerm.Open()
 
         Catch ex As Exception
