@@ -6,19 +6,33 @@ Imports PRIVENO
 ''' The security audit window (WELVATOPermissions). Its database work goes through OleDb, whose
 ''' constructors throw NotImplementedException under Mono, so each job ends there. Under Mono a
 ''' handler's unhandled exception ends the application unless Application.ThreadException is
-''' handled: the tests handle it and keep what comes in.
+''' handled: the tests handle it and keep what comes in. Message boxes are closed as they open and
+''' their texts kept. The WELVATO server and the destination server (CurrentDB) are the SQL Server
+''' stand-in.
 ''' </summary>
 Public Class PermissionsTests
     Implements IDisposable
 
     Private ReadOnly Unhandled As New List(Of Exception)
     Private ReadOnly Keep As Threading.ThreadExceptionEventHandler = Sub(s, e) Unhandled.Add(e.Exception)
+    Private ReadOnly Boxes As New List(Of String)
+    Private ReadOnly Dismisser As New Windows.Forms.Timer With {.Interval = 100}
 
     Public Sub New()
         AddHandler Application.ThreadException, Keep
+        AddHandler Dismisser.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                           Boxes.Add(CStr(GetField(box, "msgbox_text")))
+                                           box.Close()
+                                       Next
+                                   End Sub
+        Dismisser.Start()
+        ModLocal("strWELVATOServer") = StandIn()
+        ModLocal("CurrentDB") = StandIn()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Dismisser.Dispose()
         RemoveHandler Application.ThreadException, Keep
     End Sub
 
@@ -33,15 +47,16 @@ Public Class PermissionsTests
     End Property
 
     ''' <summary>
-    ''' Once a form of type T is open (its modal loop runs this timer), runs act on it and closes it;
-    ''' act's exception goes into the returned list.
+    ''' Once a form of type T is shown (its Load over; its modal loop runs this timer), runs act on it
+    ''' and closes it; act's exception goes into the returned list.
     ''' </summary>
     Friend Shared Function WhenShown(Of T As Form)(ByVal act As Action(Of T)) As List(Of Exception)
         Dim errs As New List(Of Exception)
+        Dim shown As Reflection.FieldInfo = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         Dim tm As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                If f Is Nothing Then Return
+                                If f Is Nothing OrElse Not CBool(shown.GetValue(f)) Then Return
                                 tm.Stop()
                                 Try
                                     act(f)
@@ -55,22 +70,24 @@ Public Class PermissionsTests
     End Function
 
     <Fact>
-    Public Sub OpensWithItsControlsFromSvrSetupAndItsLoadEndsAtOleDb()
+    Public Sub OpensFromSvrSetupFilledAndReportsItsOleDbConnection()
         Dim setup As New WelvatoSvrSetup
-        Dim filters As Integer, reports As Integer, gridMenu As Object = Nothing
+        Dim filters As Integer, reports As Integer, gridMenu As Object = Nothing, msg As String = Nothing
         Dim errs = WhenShown(Of WELVATOPermissions)(Sub(f)
+                                                       msg = CType(GetField(f, "LblMsg"), Label).Text
                                                        filters = CType(GetField(f, "CboFilters"), ComboBox).Items.Count
                                                        reports = CType(GetField(f, "ReportsToolStripMenuItem"), ToolStripMenuItem).DropDownItems.Count
                                                        gridMenu = CType(GetField(f, "GrdPerm"), Control).ContextMenuStrip
                                                        Assert.Same(f, CType(GetField(f, "GrdPerm"), Control).Parent)
                                                    End Sub)
-        CType(GetField(setup, "TxtWelvatoServer"), TextBox).Text = "127.0.0.1,14330"
+        CType(GetField(setup, "TxtWelvatoServer"), TextBox).Text = ModLocal("strWELVATOServer")
         CallPrivate(setup, "CmdSetupSecurity_Click", setup, EventArgs.Empty)
         Assert.Empty(errs)
+        Assert.StartsWith("It is easier to add new records", msg)
         Assert.Equal(9, filters)
         Assert.Equal(6, reports)
         Assert.NotNull(gridMenu)
-        Assert.Contains(Unhandled, Function(ex) TypeOf ex Is NotImplementedException AndAlso ex.StackTrace.Contains("WELVATOPermissions_Load"))
+        Assert.Equal({"Unable to open a connection to WELVATO Error = OleDb is not implemented.", "Unable to load Server list box. Error = OleDb is not implemented."}, Boxes)
     End Sub
 
     <Fact>
