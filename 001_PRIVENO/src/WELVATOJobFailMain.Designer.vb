@@ -65,6 +65,7 @@ Partial Class WelvatoJobFailMain
         Me.Lblmsg = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.ManageServersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MnuConfigureEmail = New System.Windows.Forms.ToolStripMenuItem()
         CType(Me.GrdHistory, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.ContextMenuStrip1.SuspendLayout()
         Me.Menu1.SuspendLayout()
@@ -256,7 +257,7 @@ Partial Class WelvatoJobFailMain
         '
         'ToolsToolStripMenuItem
         '
-        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.JobFiltersToolStripMenuItem, Me.ManageServersToolStripMenuItem})
+        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.JobFiltersToolStripMenuItem, Me.ManageServersToolStripMenuItem, Me.MnuConfigureEmail})
         Me.ToolsToolStripMenuItem.Name = "ToolsToolStripMenuItem"
         Me.ToolsToolStripMenuItem.Size = New System.Drawing.Size(48, 20)
         Me.ToolsToolStripMenuItem.Text = "Tools"
@@ -429,6 +430,12 @@ Partial Class WelvatoJobFailMain
         Me.ManageServersToolStripMenuItem.Size = New System.Drawing.Size(157, 22)
         Me.ManageServersToolStripMenuItem.Text = "Manage Servers"
         '
+        'MnuConfigureEmail
+        '
+        Me.MnuConfigureEmail.Name = "MnuConfigureEmail"
+        Me.MnuConfigureEmail.Size = New System.Drawing.Size(157, 22)
+        Me.MnuConfigureEmail.Text = "Manage Email"
+        '
         'WelvatoJobFailMain
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -508,5 +515,6 @@ Partial Class WelvatoJobFailMain
     Friend WithEvents JobFiltersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SetFilterForThisJobToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ManageServersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuConfigureEmail As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -425,7 +425,7 @@ Public Class WelvatoJobFailMain
   End Sub
 #End Region
 #Region " Sub MnuConfigureEmail_Click "
-  Private Sub MnuConfigureEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub MnuConfigureEmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuConfigureEmail.Click
     Dim frmCfgEmail As New WelvatoJobFailCfgEmail
     frmCfgEmail.ShowDialog()
     frmCfgEmail.Dispose()

@@ -354,6 +354,8 @@ Public Class WELVATO_Job_Filters
             Else
                 Current_Job_Filter_Instance = ""
             End If
+            ' A new filter has no job yet; a name left from an earlier edit would reopen that filter.
+            Current_Job_Filter_name = ""
 
             j.ShowDialog()
             j.Dispose()

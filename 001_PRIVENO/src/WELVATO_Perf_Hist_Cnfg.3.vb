@@ -1,0 +1,253 @@
+Imports System.Data.SqlClient
+Imports System.ServiceProcess
+
+Partial Public Class WELVATO_Perf_Hist_Cnfg
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Fills the server drop-downs from the tables the collector service reads: the Windows servers
+    ''' for the history chart, the new counter rows and a SQL Server's host, and the SQL Servers for
+    ''' the query history. Like the reads in Load, it runs on PerfCN and catches nothing.
+    ''' </summary>
+    Private Sub LoadDropDowns()
+        Dim PerfCMD As New SqlCommand("select WinServer from WELVATO_Perfmon_Servers order by WinServer", PerfCN)
+        Dim DR As SqlDataReader
+
+        CboServer.Items.Clear()
+        CboACServers.Items.Clear()
+        TxtSQLServer_WinServer.Items.Clear()
+        DR = PerfCMD.ExecuteReader()
+        Do While DR.Read()
+            CboServer.Items.Add(DR("WinServer"))
+            CboACServers.Items.Add(DR("WinServer"))
+            TxtSQLServer_WinServer.Items.Add(DR("WinServer"))
+        Loop
+        DR.Close()
+
+        CboQryServers.Items.Clear()
+        PerfCMD.CommandText = "select SQLServer from WELVATO_Perfmon_SQL_Servers order by SQLServer"
+        DR = PerfCMD.ExecuteReader()
+        Do While DR.Read()
+            CboQryServers.Items.Add(DR("SQLServer"))
+        Loop
+        DR.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The grids and their navigators share one BindingSource each, so Add and Delete on the
+    ''' navigator change the grid's rows; Save sends them. A table the server returns no columns
+    ''' for is not made by Fill, and the grid is then left empty.
+    ''' </summary>
+    Private Sub Load_Servers()
+        DA_Servers = New SqlDataAdapter("select WinServer, WinServerEnabled from WELVATO_Perfmon_Servers order by WinServer", PerfCN)
+        DA_Servers.Fill(DS, "Servers")
+        BindingSource_Servers.DataSource = DS.Tables("Servers")
+        BindingNavigator_Servers.BindingSource = BindingSource_Servers
+        GrdServers.DataSource = BindingSource_Servers
+    End Sub
+
+    Private Sub Load_SQLServers()
+        DA_SQLServers = New SqlDataAdapter("select SQLServer, WinServer, SQLServerEnabled from WELVATO_Perfmon_SQL_Servers order by SQLServer", PerfCN)
+        DA_SQLServers.Fill(DS, "SQLServers")
+        BindingSource_SQLServers.DataSource = DS.Tables("SQLServers")
+        BindingNavigator_SQLServers.BindingSource = BindingSource_SQLServers
+        GrdSQLServer.DataSource = BindingSource_SQLServers
+    End Sub
+
+    Private Sub Load_Server_Counters()
+        DA_Server_Counters = New SqlDataAdapter("select Server_Counter_ID, WinServer, Category, Counter, Instance from WELVATO_Perfmon_Server_Counters order by WinServer, Category, Counter, Instance", PerfCN)
+        DA_Server_Counters.Fill(DS, "ServerCounters")
+        BindingSource_ServerCounter2.DataSource = DS.Tables("ServerCounters")
+        BindingNavigator_ServerCounter2.BindingSource = BindingSource_ServerCounter2
+        GrdServerCounter2.DataSource = BindingSource_ServerCounter2
+    End Sub
+
+    ''' <summary>
+    ''' Writes the Setup tab into the single row of WELVATO_Perfmon_Configuration, which the
+    ''' service reads on each tick.
+    ''' </summary>
+    Private Sub CmdSetupSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSetupSave.Click
+        Dim PerfCMD As New SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = @Timer_Interval, Service_enabled = @Service_enabled, Query_Data_Collection_enabled = @Query_Data_Collection_enabled, Query_Data_retention = @Query_Data_retention, Performance_History_retention = @Performance_History_retention", PerfCN)
+        Try
+            PerfCMD.Parameters.AddWithValue("@Timer_Interval", CInt(CboTimerInterval.Text))
+            PerfCMD.Parameters.AddWithValue("@Service_enabled", ChkServiceEnabled.Checked)
+            PerfCMD.Parameters.AddWithValue("@Query_Data_Collection_enabled", ChkQueryCollection.Checked)
+            PerfCMD.Parameters.AddWithValue("@Query_Data_retention", CInt(TxtQueryRetention.Text))
+            PerfCMD.Parameters.AddWithValue("@Performance_History_retention", CInt(TextPerformanceHistoryRetention.Text))
+            PerfCMD.ExecuteNonQuery()
+        Catch ex As Exception
+            MsgBox("Problem saving the settings Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Starts or stops the local collector service that Load found, and shows its new state.
+    ''' </summary>
+    Private Sub CmdStartService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdStartService.Click
+        Try
+            If controller.Status = ServiceControllerStatus.Running Then
+                controller.Stop()
+                controller.WaitForStatus(ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(30))
+                LblServiceStatus.Text = "Service is Stopped"
+                CmdStartService.Text = "Start Service"
+            Else
+                controller.Start()
+                controller.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromSeconds(30))
+                LblServiceStatus.Text = "Service is Running"
+                CmdStartService.Text = "Stop Service"
+            End If
+        Catch ex As Exception
+            MsgBox("Problem starting or stopping the WELVATO History Collector Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The servers and SQL Servers are saved through command builders, which take the key from
+    ''' the table (WinServer, SQLServer). The drop-downs are refilled so a new server can be picked.
+    ''' </summary>
+    Private Sub SaveToolStripButton_Servers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton_Servers.Click
+        Try
+            BindingSource_Servers.EndEdit()
+            cmdBuilder = New SqlCommandBuilder(DA_Servers)
+            DA_Servers.Update(DS, "Servers")
+            LoadDropDowns()
+        Catch ex As Exception
+            MsgBox("Problem saving the servers Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    Private Sub SQLServerSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SQLServerSave.Click
+        Try
+            BindingSource_SQLServers.EndEdit()
+            cmdbuilderSettings = New SqlCommandBuilder(DA_SQLServers)
+            DA_SQLServers.Update(DS, "SQLServers")
+            LoadDropDowns()
+        Catch ex As Exception
+            MsgBox("Problem saving the SQL Servers Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the performance objects of the server picked under Add New Records.
+    ''' </summary>
+    Private Sub CboACServers_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboACServers.SelectedIndexChanged
+        CboACObjects.Items.Clear()
+        Try
+            For Each Cat As PerformanceCounterCategory In PerformanceCounterCategory.GetCategories(CboACServers.Text)
+                CboACObjects.Items.Add(Cat.CategoryName)
+            Next
+        Catch ex As Exception
+            MsgBox("Problem reading the performance objects of " & CboACServers.Text & " Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the counters and instances of the object picked. A multi-instance object gives its
+    ''' counters only for an instance, so the first one is asked.
+    ''' </summary>
+    Private Sub CboACObjects_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboACObjects.SelectedIndexChanged
+        Dim Cat As PerformanceCounterCategory
+        Dim Instances() As String
+        CboACCounters.Items.Clear()
+        CboACInstances.Items.Clear()
+        Try
+            Cat = New PerformanceCounterCategory(CboACObjects.Text, CboACServers.Text)
+            Instances = Cat.GetInstanceNames()
+            CboACInstances.Items.AddRange(Instances)
+            For Each Ctr As PerformanceCounter In If(Instances.Length = 0, Cat.GetCounters(), Cat.GetCounters(Instances(0)))
+                CboACCounters.Items.Add(Ctr.CounterName)
+            Next
+        Catch ex As Exception
+            MsgBox("Problem reading the counters of " & CboACObjects.Text & " Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Builds a counter row from the Add New Records drop-downs; Save sends it.
+    ''' </summary>
+    Private Sub BindingNavigatorAddNewItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BindingNavigatorAddNewItem2.Click
+        Try
+            DS.Tables("ServerCounters").Rows.Add(Nothing, CboACServers.Text, CboACObjects.Text, CboACCounters.Text, CboACInstances.Text)
+        Catch ex As Exception
+            MsgBox("Problem adding the counter Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Inserts the rows added and deletes the rows removed, by Server_Counter_ID. The service picks
+    ''' the new counters up on its next tick.
+    ''' </summary>
+    Private Sub SaveServerCounters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveServerCounters.Click
+        insertcmd = New SqlCommand("insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) values (@WinServer, @Category, @Counter, @Instance)", PerfCN)
+        insertcmd.Parameters.Add("@WinServer", SqlDbType.VarChar, 250, "WinServer")
+        insertcmd.Parameters.Add("@Category", SqlDbType.VarChar, 250, "Category")
+        insertcmd.Parameters.Add("@Counter", SqlDbType.VarChar, 250, "Counter")
+        insertcmd.Parameters.Add("@Instance", SqlDbType.VarChar, 250, "Instance")
+        CmdServerCounters = New SqlCommand("delete from WELVATO_Perfmon_Server_Counters where Server_Counter_ID = @Server_Counter_ID", PerfCN)
+        CmdServerCounters.Parameters.Add("@Server_Counter_ID", SqlDbType.Int, 4, "Server_Counter_ID")
+        DA_Server_Counters.InsertCommand = insertcmd
+        DA_Server_Counters.DeleteCommand = CmdServerCounters
+        Try
+            BindingSource_ServerCounter2.EndEdit()
+            DA_Server_Counters.Update(DS, "ServerCounters")
+        Catch ex As Exception
+            MsgBox("Problem saving the counters Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the picked server's counters in the four counter drop-downs of the history chart,
+    ''' each on its own view so each keeps its own choice. None is chosen at first.
+    ''' </summary>
+    Private Sub CboServer_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboServer.SelectedIndexChanged
+        Try
+            DA2 = New SqlDataAdapter("select Server_Counter_ID, Category + ' \ ' + Counter + ' \ ' + isnull(Instance, '') as Counter_Name from WELVATO_Perfmon_Server_Counters where WinServer = @WinServer order by 2", PerfCN)
+            DA2.SelectCommand.Parameters.AddWithValue("@WinServer", CboServer.Text)
+            DS2 = New DataSet
+            DA2.Fill(DS2, "Counters")
+            For Each Cbo As ComboBox In New ComboBox() {CboCounter, CboCounter2, CboCounter3, CboCounter4}
+                Cbo.DataSource = Nothing
+                Cbo.DisplayMember = "Counter_Name"
+                Cbo.ValueMember = "Server_Counter_ID"
+                Cbo.DataSource = New DataView(DS2.Tables("Counters"))
+                Cbo.SelectedIndex = -1
+            Next
+        Catch ex As Exception
+            MsgBox("Problem loading the counters of " & CboServer.Text & " Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draws the history of each chosen counter between the start and end date and time, one
+    ''' series per counter drop-down; X is the reading's date as an OLE date.
+    ''' </summary>
+    Private Sub CmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRefresh.Click
+        Dim Cbos() As ComboBox = {CboCounter, CboCounter2, CboCounter3, CboCounter4}
+        Dim HistCMD As New SqlCommand("select Read_Date, Result from WELVATO_Perfmon_Data_History where Server_Counter_ID = @Server_Counter_ID and Read_Date between @StartDate and @EndDate order by Read_Date", PerfCN)
+        Dim DT As DataTable
+        Try
+            For i As Integer = 0 To 3
+                DT = New DataTable
+                If Cbos(i).SelectedValue IsNot Nothing Then
+                    HistCMD.Parameters.Clear()
+                    HistCMD.Parameters.AddWithValue("@Server_Counter_ID", Cbos(i).SelectedValue)
+                    HistCMD.Parameters.AddWithValue("@StartDate", DTMStart.Value.Date + DTMStartTime.Value.TimeOfDay)
+                    HistCMD.Parameters.AddWithValue("@EndDate", DTMEnd.Value.Date + DTMEndTime.Value.TimeOfDay)
+                    DT.Load(HistCMD.ExecuteReader())
+                End If
+                With C1Chart1.ChartGroups(0).ChartData.SeriesList(i)
+                    .Label = Cbos(i).Text
+                    .X.Length = DT.Rows.Count
+                    .Y.Length = DT.Rows.Count
+                    For r As Integer = 0 To DT.Rows.Count - 1
+                        .X(r) = CDate(DT.Rows(r)("Read_Date")).ToOADate()
+                        .Y(r) = CDbl(DT.Rows(r)("Result"))
+                    Next
+                End With
+            Next
+        Catch ex As Exception
+            MsgBox("Problem loading the performance history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+End Class
