@@ -7,30 +7,30 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
     ''' <summary>
     ''' Fills the server drop-downs from the tables the collector service reads: the Windows servers
     ''' for the history chart, the new counter rows and a SQL Server's host, and the SQL Servers for
-    ''' the query history. Like the reads in Load, it runs on PerfCN and catches nothing.
+    ''' the query history. Like the reads in Load, it runs on PerfCN and catches nothing; Fill opens
+    ''' PerfCN itself if it is closed.
     ''' </summary>
     Private Sub LoadDropDowns()
-        Dim PerfCMD As New SqlCommand("select WinServer from WELVATO_Perfmon_Servers order by WinServer", PerfCN)
-        Dim DR As SqlDataReader
+        Dim DA As New SqlDataAdapter("select WinServer from WELVATO_Perfmon_Servers order by WinServer", PerfCN)
+        Dim DT As New DataTable
+        Dim DT2 As New DataTable
 
+        DA.Fill(DT)
         CboServer.Items.Clear()
         CboACServers.Items.Clear()
         TxtSQLServer_WinServer.Items.Clear()
-        DR = PerfCMD.ExecuteReader()
-        Do While DR.Read()
-            CboServer.Items.Add(DR("WinServer"))
-            CboACServers.Items.Add(DR("WinServer"))
-            TxtSQLServer_WinServer.Items.Add(DR("WinServer"))
-        Loop
-        DR.Close()
+        For Each Row As DataRow In DT.Rows
+            CboServer.Items.Add(Row("WinServer"))
+            CboACServers.Items.Add(Row("WinServer"))
+            TxtSQLServer_WinServer.Items.Add(Row("WinServer"))
+        Next
 
+        DA.SelectCommand.CommandText = "select SQLServer from WELVATO_Perfmon_SQL_Servers order by SQLServer"
+        DA.Fill(DT2)
         CboQryServers.Items.Clear()
-        PerfCMD.CommandText = "select SQLServer from WELVATO_Perfmon_SQL_Servers order by SQLServer"
-        DR = PerfCMD.ExecuteReader()
-        Do While DR.Read()
-            CboQryServers.Items.Add(DR("SQLServer"))
-        Loop
-        DR.Close()
+        For Each Row As DataRow In DT2.Rows
+            CboQryServers.Items.Add(Row("SQLServer"))
+        Next
     End Sub
 
     ''' <summary>

@@ -1,0 +1,62 @@
+Imports System.Data
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+
+Public Class PerfHistConfigTests
+    ''' <summary>The settings window with PerfCN and DS as its Load makes them before the loaders.</summary>
+    Private Function Cnfg(ByVal server As String) As PRIVENO.WELVATO_Perf_Hist_Cnfg
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        SetField(f, "PerfCN", New SqlConnection("Data Source=" & server & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=5"))
+        SetField(f, "DS", New DataSet)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub EachLoaderFillsItsListOrGridFromWelvato()
+        Dim f = Cnfg(StandIn())
+        Dim servers As ComboBox = GetField(f, "CboACServers")
+        servers.Items.Add("left over")
+        CallPrivate(f, "LoadDropDowns")
+        Assert.Equal(0, servers.Items.Count)
+        For Each p As String() In {New String() {"Load_Servers", "GrdServers", "Servers"},
+                                   New String() {"Load_SQLServers", "GrdSQLServer", "SQLServers"},
+                                   New String() {"Load_Server_Counters", "GrdServerCounter2", "ServerCounter2"}}
+            CallPrivate(f, p(0))
+            Dim source As BindingSource = GetField(f, "BindingSource_" & p(2))
+            Assert.Same(source, GetField(f, p(1)).DataSource)
+            Assert.Same(source, CType(GetField(f, "BindingNavigator_" & p(2)), BindingNavigator).BindingSource)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EachLoaderLetsTheConnectionErrorThroughAsLoadsReadsDo()
+        Dim f = Cnfg("127.0.0.1," & ClosedPort())
+        For Each loader As String In {"LoadDropDowns", "Load_Servers", "Load_SQLServers", "Load_Server_Counters"}
+            Dim ex = Assert.Throws(Of TargetInvocationException)(Sub() CallPrivate(f, loader))
+            Assert.IsType(Of SqlException)(ex.InnerException)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SavingCountersSendsTheRowBuiltFromTheAddNewDropDowns()
+        Dim f = Cnfg(StandIn())
+        ' The stand-in returns no columns, so the table is made as a real server's answer would make it.
+        Dim t As DataTable = CType(GetField(f, "DS"), DataSet).Tables.Add("ServerCounters")
+        For Each c As String In {"Server_Counter_ID", "WinServer", "Category", "Counter", "Instance"}
+            t.Columns.Add(c)
+        Next
+        CallPrivate(f, "Load_Server_Counters")
+        Dim server As ComboBox = GetField(f, "CboACServers")
+        server.Items.Add(".")
+        server.SelectedIndex = 0
+        CType(GetField(f, "CboACObjects"), ComboBox).SelectedItem = "Processor"
+        CType(GetField(f, "CboACCounters"), ComboBox).SelectedItem = "% Processor Time"
+        CType(GetField(f, "CboACInstances"), ComboBox).SelectedItem = "_Total"
+        CType(GetField(f, "BindingNavigatorAddNewItem2"), ToolStripButton).PerformClick()
+        CType(GetField(f, "SaveServerCounters"), ToolStripButton).PerformClick()
+        Assert.Equal(DataRowState.Unchanged, t.Rows(0).RowState)
+        Dim sent As SqlParameterCollection = CType(GetField(f, "insertcmd"), SqlCommand).Parameters
+        Assert.Equal({".", "Processor", "% Processor Time", "_Total"}, sent.Cast(Of SqlParameter).Select(Function(p) CStr(p.Value)))
+    End Sub
+End Class
