@@ -1,0 +1,130 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports PRIVENO
+
+' WelvatoSvrSetup and the setup wizard, driven through their buttons.
+Public Class SvrSetupTests
+    Shared ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Shared ReadOnly Ini As String = Dir & "WELVATO.INI"
+    Shared ReadOnly Bkp As String = Dir & "WELVATO_INI_"
+    Shared ReadOnly OldIni As String = String.Join(vbCrLf, "[Servers]", "Polling Interval=30", "WELVATO Server=", "Font=9",
+        "SQLH2 Database=", "ServerNames=", "[OLDSQL]", "ServerAlias=OL1", "CPUCnt=2", "DriveFullPercent=90", "MemTotal=512000000", "")
+
+    ' Runs f on a UI thread where every message box is answered Yes; gives back the boxes' captions.
+    Shared Function OnUi(ByVal f As Action) As String
+        Dim boxes As String = "", err As Exception = Nothing
+        Dim t As New Threading.Thread(
+            Sub()
+                Dim tm As New Timer With {.Interval = 200}
+                AddHandler tm.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms
+                                            If box.GetType().Name.Contains("MessageBox") Then
+                                                boxes &= box.Text & ";"
+                                                box.DialogResult = DialogResult.Yes
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+                tm.Start()
+                Try
+                    f()
+                Catch ex As Exception
+                    err = ex
+                End Try
+                tm.Dispose()
+            End Sub)
+        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If err IsNot Nothing Then Throw New Exception(err.ToString())
+        Return boxes
+    End Function
+
+    Shared Sub Click(ByVal frm As Object, ByVal name As String)
+        Dim c As Object = GetField(frm, name)
+        c.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Shared Sub FreshIni()
+        For Each f In Directory.GetFiles(Path.GetDirectoryName(Bkp), Path.GetFileName(Bkp) & "*.bkp")
+            File.Delete(f)
+        Next
+        File.WriteAllText(Ini, OldIni)
+    End Sub
+
+    <Fact>
+    Public Sub AddedServerIsSavedAndMainGivesItsButton()
+        FreshIni()
+        OnUi(Sub()
+                 Dim frm As New WelvatoSvrSetup
+                 frm.Show()
+                 Click(frm, "CmdAddNewServer")
+                 GetField(frm, "TxtServer").Text = "NEWSQL"
+                 GetField(frm, "TxtServerAlias").Text = "NW1"
+                 Click(frm, "CmdSaveNewServer")
+                 Click(frm, "CmdSave")
+                 frm.Dispose()
+             End Sub)
+        Dim lines = File.ReadAllLines(Ini)
+        Assert.True(Array.IndexOf(lines, "ServerNames=") < Array.IndexOf(lines, "[OLDSQL]"))
+        Assert.Equal("ServerAlias=NW1", lines(Array.IndexOf(lines, "[NEWSQL]") + 1))
+        OnUi(Sub()
+                 Dim main As New WelvatoMain
+                 CallPrivate(main, "GetINISettings")
+                 Assert.Single(main.Controls.Find("CMDNW1", False))
+                 main.Dispose()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RollBackRestoresTheSavedIni()
+        FreshIni()
+        OnUi(Sub()
+                 Dim frm As New WelvatoSvrSetup
+                 frm.Show()
+                 Click(frm, "CmdSave")
+                 Assert.NotEqual(OldIni, File.ReadAllText(Ini))
+                 Click(frm, "CmdRollBack")
+                 frm.Dispose()
+             End Sub)
+        Assert.Equal(OldIni, File.ReadAllText(Ini))
+    End Sub
+
+    <Fact>
+    Public Sub WizardWritesIniAndKeepsTheOldOne()
+        FreshIni()
+        OnUi(Sub()
+                 Dim wiz As New WELVATO_Wizard_Setup
+                 wiz.Show()
+                 wiz.setgrid()
+                 GetField(wiz, "TxtWELVATOServer").Text = "WELSQL"
+                 GetField(wiz, "TxtNewServer").Text = StandIn()
+                 Click(wiz, "CmdAddServer")
+                 Click(wiz, "CmdBuildIniFile")
+                 wiz.Dispose()
+             End Sub)
+        Assert.Equal(OldIni, File.ReadAllText(Directory.GetFiles(Path.GetDirectoryName(Bkp), Path.GetFileName(Bkp) & "*.bkp").Single()))
+        Dim lines = File.ReadAllLines(Ini)
+        Assert.Contains("WELVATO Server=WELSQL", lines)
+        Assert.Contains("ServerNames=", lines)
+    End Sub
+
+    <Fact>
+    Public Sub TestMailReachesTheSmtpServer()
+        Dim smtp As New SmtpListener()
+        Dim boxes = OnUi(Sub()
+                             Dim frm As New WelvatoSvrSetup
+                             GetField(frm, "TxtEmailServer").Text = "127.0.0.1"
+                             GetField(frm, "TxtEmailPort").Text = CStr(smtp.Port)
+                             GetField(frm, "TxtEmailUser").Text = "welvato"
+                             GetField(frm, "TxtEmailPassword").Text = "pw"
+                             GetField(frm, "TxtFrom").Text = "welvato@localhost"
+                             GetField(frm, "TxtRecipients").Text = "dba@localhost"
+                             Click(frm, "CmdTestEmail")
+                             frm.Dispose()
+                         End Sub)
+        smtp.Received.WaitOne(10000)
+        Assert.Equal("Success;", boxes)
+        Assert.Contains("Subject: WELVATO Test Email Message", smtp.Message)
+    End Sub
+End Class
