@@ -1,4 +1,5 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestHost.HostSetup>
 
 Public Class ServiceTests
     <Fact>

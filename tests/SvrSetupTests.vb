@@ -4,39 +4,31 @@ Imports PRIVENO
 
 ' WelvatoSvrSetup and the setup wizard, driven through their buttons.
 Public Class SvrSetupTests
-    Shared ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
-    Shared ReadOnly Ini As String = Dir & "WELVATO.INI"
-    Shared ReadOnly Bkp As String = Dir & "WELVATO_INI_"
+    Shared ReadOnly Property Dir As String
+        Get
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Get
+    End Property
+    Shared ReadOnly Property Ini As String
+        Get
+            Return Dir & "WELVATO.INI"
+        End Get
+    End Property
+    Shared ReadOnly Property Bkp As String
+        Get
+            Return Dir & "WELVATO_INI_"
+        End Get
+    End Property
     Shared ReadOnly OldIni As String = String.Join(vbCrLf, "[Servers]", "Polling Interval=30", "WELVATO Server=", "Font=9",
         "SQLH2 Database=", "ServerNames=", "[OLDSQL]", "ServerAlias=OL1", "CPUCnt=2", "DriveFullPercent=90", "MemTotal=512000000", "")
 
-    ' Runs f on a UI thread where every message box is answered Yes; gives back the boxes' captions.
+    ' Runs f while every message box is answered Yes; gives back the boxes' captions.
     Shared Function OnUi(ByVal f As Action) As String
-        Dim boxes As String = "", err As Exception = Nothing
-        Dim t As New Threading.Thread(
-            Sub()
-                Dim tm As New Timer With {.Interval = 200}
-                AddHandler tm.Tick, Sub()
-                                        For Each box As Form In Application.OpenForms
-                                            If box.GetType().Name.Contains("MessageBox") Then
-                                                boxes &= box.Text & ";"
-                                                box.DialogResult = DialogResult.Yes
-                                                Exit For
-                                            End If
-                                        Next
-                                    End Sub
-                tm.Start()
-                Try
-                    f()
-                Catch ex As Exception
-                    err = ex
-                End Try
-                tm.Dispose()
-            End Sub)
-        t.SetApartmentState(Threading.ApartmentState.STA)
-        t.Start()
-        t.Join()
-        If err IsNot Nothing Then Throw New Exception(err.ToString())
+        Dim boxes As String = ""
+        WithDialogs("MessageBoxForm", f, Sub(box)
+                                             boxes &= box.Text & ";"
+                                             box.DialogResult = DialogResult.Yes
+                                         End Sub)
         Return boxes
     End Function
 

@@ -12,7 +12,25 @@ Public Module TestHost
 
     Sub New()
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetTempPath(), "welvato-test-eventlog"))
+        ' xunit runs in the test host's own domain (xunit.runner.json), so the program finds an entry
+        ' assembly; its base folder, where it reads WELVATO.INI, is pointed at the test's output.
+        Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Flags).GetValue(AppDomain.CurrentDomain)
+        setup.ApplicationBase = Path.GetDirectoryName(GetType(TestHost).Assembly.Location) & "/"
+        ' As the program's own handler does, an exception that a form's handler leaves is kept and
+        ' the forms stay open (Mono would close them).
+        AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, e) ThreadErrors.Add(e.Exception)
     End Sub
+
+    Public ReadOnly ThreadErrors As New List(Of Exception)
+
+    ''' <summary>Readies the host above before each test, whatever the test touches first.</summary>
+    Public Class HostSetup
+        Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+        Public Overrides Sub Before(ByVal methodUnderTest As Reflection.MethodInfo)
+            ClosedPort()
+        End Sub
+    End Class
 
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
         Dim f As FieldInfo = target.GetType().GetField(name, Flags)
@@ -65,6 +83,36 @@ Public Module TestHost
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
         End If
         Return "127.0.0.1," & StandInPort
+    End Function
+
+    ''' <summary>
+    ''' Runs open while a dialog of type T (a modal form or, with "MessageBoxForm", a message box)
+    ''' comes up: each one found is handed to seen, then closed. Gives the forms seen.
+    ''' </summary>
+    Public Function WithDialogs(ByVal typeName As String, ByVal open As Action, Optional ByVal seen As Action(Of System.Windows.Forms.Form) = Nothing) As List(Of System.Windows.Forms.Form)
+        Dim found As New List(Of System.Windows.Forms.Form)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
+                                   If f.GetType().Name = typeName AndAlso f.Visible AndAlso Not found.Contains(f) Then
+                                       found.Add(f)
+                                       If seen IsNot Nothing Then seen(f)
+                                       f.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            open()
+        Finally
+            t.Stop()
+        End Try
+        Return found
+    End Function
+
+    ''' <summary>The text of a message box that WithDialogs closed.</summary>
+    Public Function MessageText(ByVal box As System.Windows.Forms.Form) As String
+        Return GetField(box, "msgbox_text")
     End Function
 
     Public Function SourceRoot() As String

@@ -1,0 +1,96 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports PRIVENO
+
+''' <summary>
+''' The program's start and its main window's jobs, on a sample INI whose WELVATO server and first
+''' server are the SQL Server stand-in, and whose second server answers on no port.
+''' </summary>
+Public Class MainWindowTests
+    Private ReadOnly Down As String = "127.0.0.1," & ClosedPort()
+
+    ''' <summary>Starts WelvatoMain the way My.Application does and runs its Load.</summary>
+    Private Function StartMain() As WelvatoMain
+        WriteIni(AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI", StandIn(), 25, StandIn(), Down)
+        Dim app As Object = Activator.CreateInstance(GetType(WelvatoMain).Assembly.GetType("PRIVENO.My.MyApplication"), True)
+        CallPrivate(app, "OnCreateMainForm")
+        Dim main As WelvatoMain = GetField(app, "MainForm")
+        main.Show()
+        Return main
+    End Function
+
+    Private Function Button(ByVal main As WelvatoMain, ByVal name As String) As Control
+        Return main.Controls.Cast(Of Control).Single(Function(c) c.Name = name)
+    End Function
+
+    <Fact>
+    Public Sub TheStartShowsOneButtonPerServerAndOnePollMarksTheUnreachableOneDown()
+        Dim main As WelvatoMain = StartMain()
+        Try
+            Assert.Equal({"CMDSV0", "CMDSV1"}, main.Controls.OfType(Of Button).Select(Function(b) b.Name).Where(Function(n) n.StartsWith("CMDSV")).ToArray())
+            Assert.True(CType(GetField(main, "Timer1"), Timer).Enabled)
+            CallPrivate(main, "GetDBStatus")
+            Assert.Equal(Color.Red, Button(main, "CMDSV1").BackColor)
+            Assert.NotEqual(Color.Red, Button(main, "CMDSV0").BackColor)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFontSizeChangeRebuildsTheToolBarWithItsButtons()
+        Dim main As WelvatoMain = StartMain()
+        Try
+            Dim before As Control = Button(main, "CMDSV0")
+            CType(GetField(main, "SmallToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Assert.NotSame(before, Button(main, "CMDSV0"))
+            Assert.Equal(22, Button(main, "CMDSV1").Height)
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ViewWelvatoLogListsTheProgramsOwnStartEntry()
+        Dim main As WelvatoMain = StartMain()
+        Dim rows As Integer = -1
+        Try
+            WithDialogs("WELVATO_Event_Log", Sub() CType(GetField(main, "ViewWELVATOLogToolStripMenuItem"), ToolStripMenuItem).PerformClick(),
+                        Sub(f)
+                            CType(GetField(f, "CmdShowWELVATOEvents"), Button).PerformClick()
+                            Dim t As DataTable = CType(GetField(f, "GrdLogs"), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource
+                            rows = t.Select("Message = 'WELVATO Application has started'").Length
+                        End Sub)
+        Finally
+            main.Close()
+        End Try
+        Assert.True(rows > 0)
+    End Sub
+
+    <Fact>
+    Public Sub ServerGroupReportsRunsTheReportOnEachTickedServer()
+        Dim main As WelvatoMain = StartMain()
+        Dim errors As String = Nothing
+        Try
+            WithDialogs("WELVATOServerCompare", Sub() CType(GetField(main, "CompareServersToolStripMenuItem"), ToolStripMenuItem).PerformClick(),
+                        Sub(f)
+                            CType(GetField(f, "CboReport"), ComboBox).Text = "Full Backups"
+                            errors = CType(GetField(f, "TxtError"), TextBox).Text
+                        End Sub)
+        Finally
+            main.Close()
+        End Try
+        Assert.Contains("Server: " & Down, errors)
+        Assert.DoesNotContain("Server: " & StandIn(), errors)
+    End Sub
+
+    <Fact>
+    Public Sub AWrongUnlockKeyIsRefused()
+        Using info As New WELVATOHostSystemInformation
+            info.Show()
+            CType(GetField(info, "TxtUserPassword"), TextBox).Text = New WELVATOScrambleIT("not the key").EncryptData("not the machine")
+            Dim boxes = WithDialogs("MessageBoxForm", Sub() info.CmdValidate_Click(Nothing, EventArgs.Empty))
+            Assert.Contains(boxes, Function(b) MessageText(b).Contains("could not be decrypted") OrElse MessageText(b) = "Sorry this key does not match")
+        End Using
+    End Sub
+End Class
