@@ -1,7 +1,10 @@
-Imports System.Linq
 Imports System.Windows.Forms
 Imports PRIVENO
 
+''' <summary>
+''' The server window (WelvatoDBStats): opened by a server button, its tools, and its four session
+''' queries through DBConnect.
+''' </summary>
 Public Class DBStatsTests
     Private Shared ReadOnly ModLocal As Type = GetType(WelvatoMain).Assembly.GetType("PRIVENO.ModLocal")
 
@@ -13,35 +16,17 @@ Public Class DBStatsTests
         Next
     End Sub
 
-    ''' <summary>Closes each message box the forms raise where their hosts are missing, keeping its text.</summary>
-    Private Shared Function BoxCloser(ByVal notes As List(Of String)) As Timer
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms
-                                   If f.GetType.Name = "MessageBoxForm" Then notes.Add(f.Text & ": " & GetField(f, "msgbox_text")) : f.Close() : Exit For
-                               Next
-                           End Sub
-        t.Start()
-        Return t
-    End Function
-
     <Fact>
     Public Sub AServerButtonOpensTheStatsWindowOfItsServer()
         Dim main As New WelvatoMain
         SetGlobals("g_strINIFilePath", WriteIni(Path.GetTempFileName(), "127.0.0.1," & ClosedPort(), 25, "SQLA", "SQLB\INST"))
         CallPrivate(main, "GetINISettings")
         Dim title As String = Nothing, extras As Boolean = True
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.OfType(Of WelvatoDBStats)().FirstOrDefault()
-                               If f Is Nothing Then Return
-                               title = f.Text
-                               extras = GetField(f, "CmdCube").Visible Or GetField(f, "CmdTableStats").Visible Or GetField(f, "CmdReplication").Visible
-                               f.Close()
-                           End Sub
-        t.Start()
-        CallPrivate(main, "NewButton_Click", main.Controls("CMDSV1"), EventArgs.Empty)
-        t.Stop()
+        WithDialogs("WelvatoDBStats", Sub() CallPrivate(main, "NewButton_Click", main.Controls("CMDSV1"), EventArgs.Empty),
+                    Sub(f)
+                        title = f.Text
+                        extras = GetField(f, "CmdCube").Visible Or GetField(f, "CmdTableStats").Visible Or GetField(f, "CmdReplication").Visible
+                    End Sub)
         GetField(main, "Timer1").Enabled = False
         main.Dispose()
         Assert.Equal("SQLB\INST", title)
@@ -53,36 +38,34 @@ Public Class DBStatsTests
     Public Sub EachToolButtonOpensItsForm()
         Dim server As String = StandIn()
         SetGlobals("CurrentDBInstance", server, "CurrentDB", "127.0.0.1", "CurrentInstance", "NA", "CurrentConnection", "", "CurrentTimeOut", "5", "strWELVATOServer", server, "CurrentNICName", "",
-                   "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25, server), "CurrentCPUCnt", 1, "CurrentTotMem", 1024, "CurrentSQLVer", "2008", "currentDrives", "C", "CurrentDiskCnt", 1,
+                   "g_strINIFilePath", WriteIni(AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI", server, 25, server), "CurrentCPUCnt", 1, "CurrentTotMem", 1024, "CurrentSQLVer", "2008", "currentDrives", "C", "CurrentDiskCnt", 1,
                    "CurrentCheckCube", "Y", "CurrentCheckTableStats", "Y", "CurrentArticles", "Orders,Sales,PUB,100")
         ' In button order. WelvatoJobFailMain (Failed Jobs, 10th) is left out: its OleDb connection's finalizer ends the process under Mono.
         Dim names() As String = {"WelvatoCPUMonitor", "WelvatoMemMonitor", "WelvatoSQLMonitor", "DiabdiskMonitor", "WelvatoCubeMonitor", "WELVATOQkDiagnostics2", "WELVATOTop10Dash", "WELVATOReplication", "WelvatoTableStatistics", "",
                                  "WELVATO_MyQuery_Editor", "DIABSQLCodeCheck", "WELVATOSearch", "WELVATOBaseline", "WELVATO_Perf_Hist_Cnfg", "WELVATO_VMWare_Performance", "PerfHist_Service_Test", "WELVATOMsgBox", "ExecutionPlan", "WelvatoTrcit"}
-        Dim notes As New List(Of String), missing As New List(Of String)
-        Dim t As Timer = BoxCloser(notes)
-        Dim thrown As Threading.ThreadExceptionEventHandler = Sub(o, e) notes.Add(e.Exception.GetType.Name & ": " & e.Exception.Message)
-        AddHandler Application.ThreadException, thrown
+        Dim missing As New List(Of String)
         Dim stats As New WelvatoDBStats
         stats.Show()
         Dim hog As New DataTable ' a resource hogs row picked: the plan, SQL text, code check and trace take it
         hog.Columns.Add("spid") : hog.Columns.Add("User") : hog.Columns.Add("Command") : hog.Columns.Add("Database")
         hog.Rows.Add("55", "sa", "select name from sysobjects", "master")
         GetField(stats, "GrdStats").DataSource = hog
-        For i As Integer = 0 To names.Length - 1
-            If names(i) = "" Then Continue For
-            notes.Add(names(i))
-            GetField(stats, "FlowTools").Controls(i).PerformClick()
-            Dim opened As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType.Name = names(i))
-            If opened Is Nothing Then missing.Add(names(i)) : Continue For
-            ' Top 10 closes itself in Load where the counters fail and then starts its timer, whose error ends the program.
-            If i = 6 Then GetField(opened, "Timer1").Enabled = False
-            opened.Dispose()
-        Next
-        t.Stop()
-        RemoveHandler Application.ThreadException, thrown
+        ' Message boxes of hosts missing here are answered; exceptions the forms leave go to ThreadErrors.
+        WithDialogs("MessageBoxForm",
+                    Sub()
+                        For i As Integer = 0 To names.Length - 1
+                            If names(i) = "" Then Continue For
+                            GetField(stats, "FlowTools").Controls(i).PerformClick()
+                            Dim opened As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType.Name = names(i))
+                            If opened Is Nothing Then missing.Add(names(i)) : Continue For
+                            ' Top 10 closes itself in Load where the counters fail and then starts its timer, whose error ends the program.
+                            If i = 6 Then GetField(opened, "Timer1").Enabled = False
+                            opened.Dispose()
+                        Next
+                    End Sub)
         stats.Dispose()
         Assert.Equal("master|sa|55", ModLocal.GetField("ExecPlanDB").GetValue(Nothing) & "|" & ModLocal.GetField("CurrentLogin").GetValue(Nothing) & "|" & ModLocal.GetField("CurrentSpid").GetValue(Nothing))
-        Assert.True(missing.Count = 0, "Not opened: " & String.Join(", ", missing) & vbLf & String.Join(vbLf, notes))
+        Assert.Empty(missing)
     End Sub
 
     <Fact>
