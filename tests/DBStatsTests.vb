@@ -8,14 +8,6 @@ Imports PRIVENO
 Public Class DBStatsTests
     Private Shared ReadOnly ModLocal As Type = GetType(WelvatoMain).Assembly.GetType("PRIVENO.ModLocal")
 
-    ''' <summary>Sets globals of ModLocal (a Friend module) by name: name, value, name, value ...</summary>
-    Private Shared Sub SetGlobals(ByVal ParamArray pairs() As Object)
-        For i As Integer = 0 To pairs.Length - 1 Step 2
-            Dim f As Reflection.FieldInfo = ModLocal.GetField(pairs(i))
-            f.SetValue(Nothing, Convert.ChangeType(pairs(i + 1), f.FieldType))
-        Next
-    End Sub
-
     <Fact>
     Public Sub AServerButtonOpensTheStatsWindowOfItsServer()
         Dim main As New WelvatoMain

@@ -1,14 +1,10 @@
 Imports System.Windows.Forms
 
 Public Class JobFailTests
-    Private Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
-        GetType(PRIVENO.WelvatoJobFailMain).Assembly.GetType("PRIVENO.ModLocal").GetField(name).SetValue(Nothing, value)
-    End Sub
-
     <Fact>
     Public Sub FilterEditorShowsTheFilterItIsOpenedFor()
-        SetGlobal("Current_Job_Filter_Instance", "SQLA")
-        SetGlobal("Current_Job_Filter_name", "Nightly backup")
+        SetGlobals("Current_Job_Filter_Instance", "SQLA")
+        SetGlobals("Current_Job_Filter_name", "Nightly backup")
         Using f As New PRIVENO.WELVATO_Job_Filter_Editor
             f.Show()
             Assert.Equal("SQLA", CType(GetField(f, "TxtInstance"), TextBox).Text)
@@ -20,8 +16,8 @@ Public Class JobFailTests
 
     <Fact>
     Public Sub FilterEditorWillNotSaveAFilterWithoutAJobName()
-        SetGlobal("Current_Job_Filter_Instance", "SQLA")
-        SetGlobal("Current_Job_Filter_name", "")
+        SetGlobals("Current_Job_Filter_Instance", "SQLA")
+        SetGlobals("Current_Job_Filter_name", "")
         Using f As New PRIVENO.WELVATO_Job_Filter_Editor
             f.Show()
             CType(GetField(f, "CmdSave"), Button).PerformClick()
@@ -31,14 +27,14 @@ Public Class JobFailTests
 
     <Fact>
     Public Sub EmailEditShowsTheHeldRowForUpdtAndAnEmptyOneForNew()
-        SetGlobal("Hold_UpdtSave_Flag", "UPDT")
-        SetGlobal("Hold_Server", "SQLA")
-        SetGlobal("Hold_Database", "Sales")
-        SetGlobal("Hold_Enabled", True)
-        SetGlobal("Hold_Email", "dba@example.com")
-        SetGlobal("Hold_PosConfirmation", True)
+        SetGlobals("Hold_UpdtSave_Flag", "UPDT")
+        SetGlobals("Hold_Server", "SQLA")
+        SetGlobals("Hold_Database", "Sales")
+        SetGlobals("Hold_Enabled", True)
+        SetGlobals("Hold_Email", "dba@example.com")
+        SetGlobals("Hold_PosConfirmation", True)
         For Each flag As String In {"UPDT", "NEW"}
-            SetGlobal("Hold_UpdtSave_Flag", flag)
+            SetGlobals("Hold_UpdtSave_Flag", flag)
             Using f As New PRIVENO.WelvatoJobFailEmailEdit
                 f.Show()
                 Dim shown = {"TxtServer", "TxtDatabase", "TxtEmail"}.Select(Function(n) CType(GetField(f, n), TextBox).Text).ToList()

@@ -3,15 +3,11 @@ Imports System.Windows.Forms
 Imports PRIVENO
 
 Public Class QueryEditorTests
-    Private Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
-        GetType(WELVATO_MyQuery_Editor).Assembly.GetType("PRIVENO.ModLocal").GetField(name).SetValue(Nothing, value)
-    End Sub
-
     ''' <summary>The editor as a server's window opens it: the stand-in is the WELVATO server and the INI's server.</summary>
     Private Function OpenEditor() As WELVATO_MyQuery_Editor
-        SetGlobal("strWELVATOServer", StandIn())
-        SetGlobal("strSkin", "Default")
-        SetGlobal("g_strINIFilePath", WriteIni(Path.GetTempFileName(), StandIn(), 25, StandIn()))
+        SetGlobals("strWELVATOServer", StandIn())
+        SetGlobals("strSkin", "Default")
+        SetGlobals("g_strINIFilePath", WriteIni(Path.GetTempFileName(), StandIn(), 25, StandIn()))
         Dim editor As New WELVATO_MyQuery_Editor
         editor.Show()
         Return editor

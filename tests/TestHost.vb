@@ -38,6 +38,14 @@ Public Module TestHost
         Return f.GetValue(target)
     End Function
 
+    ''' <summary>Sets globals of the program's ModLocal (a Friend module) by name: name, value, name, value ...</summary>
+    Public Sub SetGlobals(ByVal ParamArray pairs() As Object)
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            Dim f As FieldInfo = GetType(PRIVENO.WelvatoMain).Assembly.GetType("PRIVENO.ModLocal").GetField(pairs(i))
+            f.SetValue(Nothing, Convert.ChangeType(pairs(i + 1), f.FieldType))
+        Next
+    End Sub
+
     Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
         target.GetType().GetField(name, Flags).SetValue(target, value)
     End Sub
