@@ -40,7 +40,7 @@ Namespace C1.Win.C1TrueDBGrid
         Private m_cm As CurrencyManager
         Private m_source As Object
         Private m_unbound As DataTable
-        Private m_dirty, m_updated As Boolean
+        Private m_dirty, m_updated, m_inside As Boolean
 
         Public ReadOnly Property Columns As New C1DataColumnCollection
         Public ReadOnly Property Splits As New List(Of Split)
@@ -73,6 +73,21 @@ Namespace C1.Win.C1TrueDBGrid
             AddHandler g.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler g.MouseClick, Sub(s, e) OnMouseClick(e)
             AddHandler g.MouseEnter, Sub(s, e) OnMouseEnter(e)
+            AddHandler g.MouseLeave, Sub(s, e) OnMouseLeave(e)
+        End Sub
+
+        ' MouseEnter once when the pointer comes onto the grid, MouseLeave once when it leaves it:
+        ' not for each move between the grid and its inner parts, nor for a resize under the pointer.
+        Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
+            If m_inside Then Return
+            m_inside = True
+            MyBase.OnMouseEnter(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
+            If Not m_inside OrElse ClientRectangle.Contains(PointToClient(Cursor.Position)) Then Return
+            m_inside = False
+            MyBase.OnMouseLeave(e)
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -1,8 +1,9 @@
-' Stand-in for Microsoft.Office.Interop.Excel (no Excel here): the Application that the code's New reaches,
-' whose Workbooks.Open opens nothing. The code's other path, CreateInstance from Excel's CLSID, finds no
-' class here and fails inside the caller's Try, which reports it.
+' Stand-in for Microsoft.Office.Interop.Excel (no Excel here): the Application that the code's New and
+' CreateObject("Excel.Application") reach (there is no COM: the VB runtime makes the program's class of
+' that ProgId), whose Workbooks.Open opens nothing.
 Namespace Microsoft.Office.Interop.Excel
 
+    <System.Runtime.InteropServices.ProgId("Excel.Application")>
     Public Class Application
         Public Property Visible As Boolean
         Public ReadOnly Property Workbooks As New Workbooks

@@ -73,6 +73,17 @@ Public Class DBStatsTests
     End Sub
 
     <Fact>
+    Public Sub TheTraceWindowConnectsToItsServerAndStartsItsTrace()
+        Dim server As String = StandIn()
+        SetGlobals("CurrentDBInstance", server, "CurrentTimeOut", "5", "CurrentTraceType", "All", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25, server))
+        Using trace As New WelvatoTrcit
+            trace.Show()
+            Assert.Equal(Data.ConnectionState.Open, CType(GetField(trace, "TRCN"), Data.SqlClient.SqlConnection).State)
+            Assert.False(GetField(trace, "CmdStartTrace").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AQueryOnAServerThatIsDownShowsTheConnectionFailure()
         Dim server As String = "127.0.0.1," & ClosedPort()
         SetGlobals("CurrentDBInstance", server, "CurrentConnection", "", "CurrentTimeOut", "2")

@@ -85,6 +85,42 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub TheFullCycleComesBackEveryBaseCycleCountPolls()
+        Dim main As WelvatoMain = StartMain()
+        Try
+            Dim timer As Timer = GetField(main, "Timer1")
+            Dim polls As New List(Of Integer) ' the polls that ran a full cycle: it alone sets the interval again
+            For poll As Integer = 1 To 21
+                timer.Interval = 1
+                CallPrivate(main, "Timer1_Tick", timer, EventArgs.Empty)
+                If timer.Interval = 30000 Then polls.Add(poll)
+            Next
+            Assert.Equal({1, 11, 21}, polls.ToArray())
+        Finally
+            main.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportToExcelWritesTheReportAndOpensItInExcel()
+        Dim main As WelvatoMain = StartMain()
+        Dim boxes As List(Of Form) = Nothing
+        Dim file As String = Path.Combine(Environment.CurrentDirectory, "WELVATO_Temp.txt")
+        IO.File.Delete(file)
+        Try
+            WithDialogs("WELVATOServerCompare", Sub() CType(GetField(main, "CompareServersToolStripMenuItem"), ToolStripMenuItem).PerformClick(),
+                        Sub(f)
+                            CType(GetField(f, "CboReport"), ComboBox).Text = "Full Backups"
+                            boxes = WithDialogs("MessageBoxForm", Sub() CType(GetField(f, "ExportToExcelToolStripMenuItem"), ToolStripMenuItem).PerformClick())
+                        End Sub)
+        Finally
+            main.Close()
+        End Try
+        Assert.Empty(boxes)
+        Assert.True(IO.File.Exists(file))
+    End Sub
+
+    <Fact>
     Public Sub AWrongUnlockKeyIsRefused()
         Using info As New WELVATOHostSystemInformation
             info.Show()

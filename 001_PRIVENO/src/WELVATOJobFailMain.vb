@@ -593,12 +593,8 @@ Public Class WelvatoJobFailMain
         FileIO.FileSystem.DeleteFile(currdir & "\WELVATO_Temp.txt")
       End If
       GrdHistory.ExportToDelimitedFile(currdir & "\WELVATO_Temp.txt", C1.Win.C1TrueDBGrid.RowSelectorEnum.None, "^", "", "", True)
-      Dim oType As System.Type
-      Dim myGuid As System.Guid
-      myGuid = New Guid("00024500-0000-0000-C000-000000000046")
       '   Instantiate the Excel object.
-      oType = System.Type.GetTypeFromCLSID(myGuid)
-      ExcelApp = System.Activator.CreateInstance(oType)
+      ExcelApp = CreateObject("Excel.Application")
 
       ExcelApp.Workbooks.Open(currdir & "\WELVATO_Temp.txt", , , 6, , , , , "^")
       ExcelApp.Visible = True

@@ -776,13 +776,10 @@ Public Class WELVATOServerCompare
             ' The grid is written caret-delimited so commas and tabs in cell text do not break
             ' columns. Any earlier temp file in the current directory is deleted first.
             GrdReports.ExportToDelimitedFile(str & "\WELVATO_Temp.txt", RowSelectorEnum.AllRows, "^", "", "", True)
-            Dim appclass As Type
-            ' Excel is created late-bound from its CLSID. If the registered class is not Excel,
+            ' Excel is created late-bound from its ProgId. If the registered class is not Excel,
             ' the cast fails and the Catch reports it.
-            Dim clsid As Guid = New Guid("00024500-0000-0000-C000-000000000046")
-            appclass = Type.GetTypeFromCLSID(clsid)
             Dim appXL As Microsoft.Office.Interop.Excel.Application
-            appXL = CType(Activator.CreateInstance(appclass), Microsoft.Office.Interop.Excel.Application)
+            appXL = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
             ' Format 6 with Delimiter "^" makes Excel split columns on the caret, matching the
             ' export below. A caret inside cell text will therefore split that cell.
             appXL.Workbooks.Open(str & "\WELVATO_Temp.txt", , , 6, , , , , "^")

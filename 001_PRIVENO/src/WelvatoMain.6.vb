@@ -839,12 +839,13 @@ Partial Public Class WelvatoMain
         blninprocess = False
 
         ' Only a full cycle resets CycleCount and restarts the timer. A lighter pass leaves the
-        ' timer as it was.
+        ' timer as it was. Each pass is counted, so the full cycle comes every BaseCycleCount passes.
         If CycleCount >= ModLocal.BaseCycleCount Then
             CycleCount = 0
             Timer1.Interval = ModLocal.Baseinterval
             Timer1.Enabled = True
         End If
+        CycleCount += 1
 
     End Sub
 #End Region

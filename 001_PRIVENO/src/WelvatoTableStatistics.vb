@@ -385,12 +385,9 @@ Public Class WelvatoTableStatistics
             GrdTblStats.ExportToDelimitedFile(strPath & "\WELVATO_Temp.txt", C1.Win.C1TrueDBGrid.RowSelectorEnum.AllRows,
                                               "^", "", "", True)
 
-            Dim xlApp As Type
-            Dim xlguid As New System.Guid("00024500-0000-0000-C000-000000000046")
-            xlApp = Type.GetTypeFromCLSID(xlguid)
-            ' Excel is created late-bound from the CLSID above and assigned to the Interop
+            ' Excel is created late-bound from its ProgId and assigned to the Interop
             ' Application variable.
-            objXLS = Activator.CreateInstance(xlApp)
+            objXLS = CreateObject("Excel.Application")
             ' The fourth argument (Format) and the ninth (Delimiter) together make Excel split
             ' each line on '^'.
             objXLS.Workbooks.Open(strPath & "\WELVATO_Temp.txt",,,6,,,,,"^")

@@ -52,12 +52,12 @@ Public Class WelvatoTrcit
             AltUser = GetUserFromString(AlternateConnection)
             AltPwd = GetPWDFromString(AlternateConnection)
             If AlternateConnection.Contains("np:") Then
-                strConnection = "Data Source=np:" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=False;Asynchronous Processing = true;Connect Timeout=" & CurrentTimeOut & ";User ID = " & AltUser & ";Pwd = " & AltPwd
+                strConnection = "Data Source=np:" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=False;Connect Timeout=" & CurrentTimeOut & ";User ID = " & AltUser & ";Pwd = " & AltPwd
             Else
-                strConnection = "Data Source=" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=False;Asynchronous Processing = true;Connect Timeout=" & CurrentTimeOut & ";User ID = " & AltUser & ";Pwd = " & AltPwd
+                strConnection = "Data Source=" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=False;Connect Timeout=" & CurrentTimeOut & ";User ID = " & AltUser & ";Pwd = " & AltPwd
             End If
         Else
-            strConnection = "Data Source=" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=True;Asynchronous Processing = true;Connect Timeout=" & CurrentTimeOut
+            strConnection = "Data Source=" & CurrentDBInstance & ";Initial Catalog=master;Integrated Security=True;Connect Timeout=" & CurrentTimeOut
         End If
         TRCN = New SqlConnection
         TRCN.ConnectionString = strConnection
@@ -1433,8 +1433,7 @@ Public Class WelvatoTrcit
         Dim xlApp2 As Microsoft.Office.Interop.Excel.Application
         Try
             GrdWelvatoTrace.ExportToDelimitedFile(strdir & "\WELVATO_Temp.txt", C1.Win.C1TrueDBGrid.RowSelectorEnum.AllRows, "^", "", "", True)
-            Dim o As System.Guid = New System.Guid("00024500-0000-0000-C000-000000000046")
-            xlApp2 = CType(System.Activator.CreateInstance(System.Type.GetTypeFromCLSID(o)), Microsoft.Office.Interop.Excel.Application)
+            xlApp2 = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
             ' Format 6 tells Excel to use the custom delimiter passed as the last argument, so it
             ' must stay the same as the export delimiter. Excel is left running and visible for
             ' the user; it is not closed here.
