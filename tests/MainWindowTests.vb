@@ -93,4 +93,18 @@ Public Class MainWindowTests
             Assert.Contains(boxes, Function(b) MessageText(b).Contains("could not be decrypted") OrElse MessageText(b) = "Sorry this key does not match")
         End Using
     End Sub
+
+    <Fact>
+    Public Sub InServiceModeAPollFindsTheScannerRunningUnderMonoServiceAndGoesOn()
+        Dim main As WelvatoMain = StartMain()
+        Dim lock As String = MonoService("CalroZo.exe", "WELVATO Database Scanner")
+        Try
+            SetField(main, "rundiabasservice", True)
+            Assert.Empty(WithDialogs("MessageBoxForm", Sub() CallPrivate(main, "Timer1_Tick", main, EventArgs.Empty)))
+            Assert.True(CType(GetField(main, "Timer1"), Timer).Enabled)
+        Finally
+            StopService(lock)
+            main.Close()
+        End Try
+    End Sub
 End Class

@@ -59,4 +59,19 @@ Public Class PerfHistConfigTests
         Dim sent As SqlParameterCollection = CType(GetField(f, "insertcmd"), SqlCommand).Parameters
         Assert.Equal({".", "Processor", "% Processor Time", "_Total"}, sent.Cast(Of SqlParameter).Select(Function(p) CStr(p.Value)))
     End Sub
+
+    <Fact>
+    Public Sub SettingsWindowOpensOnTheStandInAndShowsTheCollectorRunning()
+        SetGlobals("strWELVATOServer", StandIn())
+        WriteIni(AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI", StandIn(), ClosedPort())
+        Dim lock As String = MonoService("WELVATOServicePerfHist.exe", "WELVATO History Collector")
+        ThreadErrors.Clear()
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        WithDialogs("MessageBoxForm", AddressOf f.Show)
+        StopService(lock)
+        Assert.Empty(ThreadErrors)
+        Assert.Equal("Service is Running", GetField(f, "LblServiceStatus").Text)
+        Assert.Equal(Environment.UserName, GetField(f, "TxtServiceAccount").Text)
+        f.Dispose()
+    End Sub
 End Class

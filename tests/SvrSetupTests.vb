@@ -119,4 +119,23 @@ Public Class SvrSetupTests
         Assert.Equal("Success;", boxes)
         Assert.Contains("Subject: WELVATO Test Email Message", smtp.Message)
     End Sub
+
+    <Fact>
+    Public Sub ConfigWindowShowsTheScannerRunningUnderMonoServiceAndStoppedAfterStopService()
+        FreshIni()
+        Dim lock As String = MonoService("CalroZo.exe", "WELVATO Database Scanner")
+        Dim shown As String = "", account As String = ""
+        Dim boxes = OnUi(Sub()
+                             Dim frm As New WelvatoSvrSetup
+                             frm.Show()
+                             shown = GetField(frm, "LblServiceStatus").Text
+                             account = GetField(frm, "TxtScanHistAcct").Text
+                             Click(frm, "CmdStartService")
+                             shown &= ";" & GetField(frm, "LblServiceStatus").Text
+                             frm.Dispose()
+                         End Sub)
+        StopService(lock)
+        Assert.Equal("Service is Running;Service is Stopped", shown)
+        Assert.Equal(Environment.UserName, account)
+    End Sub
 End Class

@@ -94,6 +94,28 @@ Public Module TestHost
     End Function
 
     ''' <summary>
+    ''' Runs a service of the test output under mono-service as the README does, its lock file named
+    ''' as the service-controller stand-in looks for it; gives the lock file.
+    ''' </summary>
+    Public Function MonoService(ByVal exe As String, ByVal serviceName As String) As String
+        Dim lock As String = Path.Combine(Path.GetTempPath(), serviceName.Replace(" ", "_") & ".lock")
+        File.Delete(lock)
+        Process.Start(New ProcessStartInfo("mono-service", "-l:" & lock & " -d:. " & exe) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}).WaitForExit()
+        For i As Integer = 1 To 100
+            If File.Exists(lock) AndAlso File.ReadAllText(lock) <> "" Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return lock
+    End Function
+
+    ''' <summary>Ends the service if it runs and removes its lock file and the stand-in's record of it.</summary>
+    Public Sub StopService(ByVal lock As String)
+        If File.Exists(lock) Then Process.Start("kill", File.ReadAllText(lock).Trim()).WaitForExit()
+        File.Delete(lock)
+        File.Delete(Path.ChangeExtension(lock, ".service"))
+    End Sub
+
+    ''' <summary>
     ''' Runs open while a dialog of type T (a modal form or, with "MessageBoxForm", a message box)
     ''' comes up: each one found is handed to seen, then closed. Gives the forms seen.
     ''' </summary>
