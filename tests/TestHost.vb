@@ -108,11 +108,20 @@ Public Module TestHost
         Return lock
     End Function
 
-    ''' <summary>Ends the service if it runs and removes its lock file and the stand-in's record of it.</summary>
+    ''' <summary>
+    ''' Ends the service (if it still runs) and waits till its process is gone, so that nothing it
+    ''' writes as it stops reaches the next test; removes its lock file and the stand-in's record.
+    ''' </summary>
     Public Sub StopService(ByVal lock As String)
-        If File.Exists(lock) Then Process.Start("kill", File.ReadAllText(lock).Trim()).WaitForExit()
+        Dim record As String = Path.ChangeExtension(lock, ".service")
+        Dim pid As String = If(File.Exists(lock), File.ReadAllText(lock), File.ReadAllLines(record)(0)).Trim()
+        Process.Start("kill", pid).WaitForExit()
+        For i As Integer = 1 To 100
+            If Not Directory.Exists("/proc/" & pid) Then Exit For
+            Thread.Sleep(100)
+        Next
         File.Delete(lock)
-        File.Delete(Path.ChangeExtension(lock, ".service"))
+        File.Delete(record)
     End Sub
 
     ''' <summary>
