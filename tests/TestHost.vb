@@ -94,6 +94,37 @@ Public Module TestHost
     End Function
 
     ''' <summary>
+    ''' Runs a service of the test output under mono-service as the README does, its lock file named
+    ''' as the service-controller stand-in looks for it; gives the lock file.
+    ''' </summary>
+    Public Function MonoService(ByVal exe As String, ByVal serviceName As String) As String
+        Dim lock As String = Path.Combine(Path.GetTempPath(), serviceName.Replace(" ", "_") & ".lock")
+        File.Delete(lock)
+        Process.Start(New ProcessStartInfo("mono-service", "-l:" & lock & " -d:. " & exe) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}).WaitForExit()
+        For i As Integer = 1 To 100
+            If File.Exists(lock) AndAlso File.ReadAllText(lock) <> "" Then Exit For
+            Thread.Sleep(100)
+        Next
+        Return lock
+    End Function
+
+    ''' <summary>
+    ''' Ends the service (if it still runs) and waits till its process is gone, so that nothing it
+    ''' writes as it stops reaches the next test; removes its lock file and the stand-in's record.
+    ''' </summary>
+    Public Sub StopService(ByVal lock As String)
+        Dim record As String = Path.ChangeExtension(lock, ".service")
+        Dim pid As String = If(File.Exists(lock), File.ReadAllText(lock), File.ReadAllLines(record)(0)).Trim()
+        Process.Start("kill", pid).WaitForExit()
+        For i As Integer = 1 To 100
+            If Not Directory.Exists("/proc/" & pid) Then Exit For
+            Thread.Sleep(100)
+        Next
+        File.Delete(lock)
+        File.Delete(record)
+    End Sub
+
+    ''' <summary>
     ''' Runs open while a dialog of type T (a modal form or, with "MessageBoxForm", a message box)
     ''' comes up: each one found is handed to seen, then closed. Gives the forms seen.
     ''' </summary>
