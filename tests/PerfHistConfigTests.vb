@@ -39,6 +39,25 @@ Public Class PerfHistConfigTests
     End Sub
 
     <Fact>
+    Public Sub SavedSettingsAreWhatTheCollectorsStartReads()
+        Dim f = Cnfg(StandIn())
+        CType(GetField(f, "PerfCN"), SqlConnection).Open()
+        CType(GetField(f, "CboTimerInterval"), ComboBox).Text = "5"
+        CType(GetField(f, "ChkServiceEnabled"), CheckBox).Checked = True
+        CType(GetField(f, "ChkQueryCollection"), CheckBox).Checked = True
+        CType(GetField(f, "TxtQueryRetention"), TextBox).Text = "7"
+        CType(GetField(f, "TextPerformanceHistoryRetention"), TextBox).Text = "30"
+        CallPrivate(f, "CmdSetupSave_Click", Nothing, EventArgs.Empty)
+        WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
+        Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
+        CallPrivate(svc, "OnStart", New Object() {New String() {}})
+        Assert.Equal(5S, GetField(svc, "PerfTimer"))
+        Dim running As Boolean = GetField(svc, "T1_Timer").Enabled And GetField(svc, "T2_Timer").Enabled
+        CallPrivate(svc, "OnStop")
+        Assert.True(running)
+    End Sub
+
+    <Fact>
     Public Sub SavingCountersSendsTheRowBuiltFromTheAddNewDropDowns()
         Dim f = Cnfg(StandIn())
         ' The stand-in returns no columns, so the table is made as a real server's answer would make it.

@@ -29,6 +29,27 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub AServerThatCalroZoFindsDownIsTheMessageTheMainWindowInServiceModeShows()
+        Dim down As String = "127.0.0.1," & ClosedPort()
+        Dim ini As String = WriteIni(Path.GetTempFileName(), StandIn(), ClosedPort(), down)
+        Dim svc As New CalroZo.CalroZo
+        CType(GetField(svc, "EventLog1"), EventLog).Source = "WELVATO Database Scanner"
+        SetField(svc, "g_strINIFilePath", ini)
+        CallPrivate(svc, "GetINISettings")
+        SetField(svc, "T2_ProblemServers", "")
+        SetField(svc, "T2DIABCN", New Data.SqlClient.SqlConnection())
+        CallPrivate(svc, "GetDBStatus")
+        Using main As New PRIVENO.WelvatoMain
+            SetGlobals("g_strINIFilePath", ini)
+            CallPrivate(main, "GetINISettings")
+            CallPrivate(main, "GetDBStatusFromService")
+            Dim button As Windows.Forms.Control = main.Controls.Find("CMDSV0", False).Single()
+            Assert.Equal(Drawing.Color.Red, button.BackColor)
+            Assert.Contains("SQL Server Instance is off-line", CType(GetField(main, "ToolTip1"), Windows.Forms.ToolTip).GetToolTip(button))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PerfHistReadsTheWelvatoServerAndTheServersOfTheIniAtItsStart()
         Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
         WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25, "SQLA", "SQLB")
@@ -37,5 +58,6 @@ Public Class ServiceTests
         Dim servers As Array = GetField(svc, "T2_strArray")
         Assert.Equal("SQLA", GetField(servers.GetValue(1), "ServerName"))
         Assert.Equal("SQLB", GetField(servers.GetValue(2), "ServerName"))
+        CallPrivate(svc, "OnStop")
     End Sub
 End Class

@@ -102,6 +102,29 @@ Public Class SvrSetupTests
     End Sub
 
     <Fact>
+    Public Sub SavedScannerSettingsAreWhatCalroZosStartReads()
+        WriteIni(Ini, StandIn(), 25, "127.0.0.1," & ClosedPort())
+        OnUi(Sub()
+                 Dim frm As New WelvatoSvrSetup
+                 frm.Show()
+                 GetField(frm, "RdoCollectAsService").Checked = True
+                 GetField(frm, "CboScanShortInterval").Text = "3"
+                 GetField(frm, "CboScanLongInterval").Text = "45"
+                 Click(frm, "CmdSaveScanHist")
+                 frm.Dispose()
+             End Sub)
+        Dim svc As New CalroZo.CalroZo
+        CallPrivate(svc, "OnStart", New Object() {New String() {}})
+        Dim timer As Timers.Timer = GetField(svc, "Timer1")
+        Dim running As Boolean = timer.Enabled
+        timer.Enabled = False
+        CType(GetField(svc, "Timer3"), Timers.Timer).Enabled = False
+        Assert.True(running)
+        Assert.Equal(180000L, GetField(svc, "intScannerShortInterval"))
+        Assert.Equal(2700000L, GetField(svc, "intScannerLongInterval"))
+    End Sub
+
+    <Fact>
     Public Sub TestMailReachesTheSmtpServer()
         Dim smtp As New SmtpListener()
         Dim boxes = OnUi(Sub()

@@ -80,13 +80,13 @@ Public Module TestHost
 
     ''' <summary>
     ''' Starts the SQL Server stand-in of stubs/ on a free loopback port (once) and gives its address;
-    ''' NTLM_USER_FILE lets Integrated Security log in to it.
+    ''' NTLM_USER_FILE lets Integrated Security log in to it. Its database is a new temporary file.
     ''' </summary>
     Public Function StandIn() As String
         If StandInPort = 0 Then
             Environment.SetEnvironmentVariable("NTLM_USER_FILE", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "ntlm_user"))
             StandInPort = ClosedPort()
-            Dim p As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe") & " " & StandInPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim p As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe") & " " & StandInPort & " " & Path.GetTempFileName()) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             p.StandardOutput.ReadLine()
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
         End If

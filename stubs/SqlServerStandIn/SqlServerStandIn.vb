@@ -1,19 +1,39 @@
 ' Stand-in for Microsoft SQL Server: a plain TDS listener on 127.0.0.1 (port from the command line)
-' that lets SqlClient connections get past Open() where no SQL Server can be had.
+' that keeps the WELVATO database in one SQLite file (Mono.Data.Sqlite).
 ' It speaks TDS far enough for SqlClient (Mono's included): pre-login without encryption, LOGIN7 with
 ' a SQL login or Integrated Security (SPNEGO/NTLM: it answers with an NTLM challenge and checks no
-' password), SQL batch, RPC, bulk load, attention. Every request gets a successful empty answer
-' (DONE, no rows): it executes nothing, keeps nothing and returns no data.
-' Start: mono SqlServerStandIn.exe <port>
+' password), SQL batch, RPC, bulk load, attention. Each SQL batch, and each sp_executesql RPC with its
+' parameters bound by name (nvarchar, varchar, int, bigint, bit, float, datetime), runs on the SQLite
+' database: its result sets go back as columns and rows (text as nvarchar, int/bigint, bit, float,
+' datetime, NULL) with the DONE row count. A leading USE [WELVATO] is dropped, and T-SQL's
+' IF [NOT] EXISTS (select ...) BEGIN ... END [ELSE BEGIN ... END] runs the block that the EXISTS picks.
+' Anything SQLite can't run (other T-SQL, TOP, system views, msdb, DMVs, other procedures), and bulk
+' load, gets a successful empty answer (DONE, no rows).
+' The database is the file given second on the command line, or WELVATO-<port>.db beside the exe; a
+' database without tables first gets WELVATO.sql (the WELVATO tables and the rows the program's own
+' table creation inserts).
+' Start: mono SqlServerStandIn.exe <port> [database file]
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Threading
+Imports Mono.Data.Sqlite
 
 Module SqlServerStandIn
+    Dim Db As SqliteConnection
 
     Sub Main(args As String())
+        Dim dbFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO-" & args(0) & ".db")
+        If args.Length > 1 Then dbFile = args(1)
+        Db = New SqliteConnection("Data Source=" & dbFile)
+        Db.Open()
+        Dim cmd As New SqliteCommand("select count(*) from sqlite_master", Db)
+        If CLng(cmd.ExecuteScalar()) = 0 Then
+            cmd.CommandText = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.sql"))
+            cmd.ExecuteNonQuery()
+        End If
         Dim listener As New TcpListener(IPAddress.Loopback, CInt(args(0)))
         listener.Start()
         Console.WriteLine("SqlServerStandIn listening on 127.0.0.1," & args(0))
@@ -47,9 +67,9 @@ Module SqlServerStandIn
                             Send(s, LoginAck(login))
                         Case &H6 ' attention
                             Send(s, Done(&HFD, &H20))
-                        Case &H3 ' RPC
-                            Send(s, Done(&HFE, 0))
-                        Case Else ' SQL batch, bulk load, transaction manager ...
+                        Case &H1, &H3 ' SQL batch, RPC
+                            Send(s, Answer(type, msg))
+                        Case Else ' bulk load, transaction manager ...
                             Send(s, Done(&HFD, 0))
                     End Select
                     msg = ReadMessage(s, type)
@@ -83,15 +103,206 @@ Module SqlServerStandIn
         Return True
     End Function
 
-    ' Sends a tabular-result message (type 4) as one packet.
+    ' Sends a tabular-result message (type 4) in packets of at most 4096 bytes; the last has status 1.
     Sub Send(s As Stream, data As Byte())
-        Dim pkt(data.Length + 7) As Byte
-        pkt(0) = 4 : pkt(1) = 1
-        pkt(2) = CByte(pkt.Length >> 8) : pkt(3) = CByte(pkt.Length And &HFF)
-        pkt(6) = 1
-        Array.Copy(data, 0, pkt, 8, data.Length)
-        s.Write(pkt, 0, pkt.Length)
+        Dim at As Integer = 0
+        Do
+            Dim n As Integer = Math.Min(4088, data.Length - at)
+            Dim pkt(n + 7) As Byte
+            pkt(0) = 4 : pkt(1) = If(at + n = data.Length, 1, 0)
+            pkt(2) = CByte(pkt.Length >> 8) : pkt(3) = CByte(pkt.Length And &HFF)
+            pkt(6) = 1
+            Array.Copy(data, at, pkt, 8, n)
+            s.Write(pkt, 0, pkt.Length)
+            at += n
+        Loop While at < data.Length
     End Sub
+
+    ' A batch (its text after ALL_HEADERS) or an sp_executesql RPC (procedure 10 or by name: the
+    ' statement, the declarations, then the parameters) run on the database. Result sets end in
+    ' DONE or, in an RPC, DONEINPROC; the answer ends in DONE or DONEPROC with the rows changed.
+    Function Answer(type As Byte, msg As Byte()) As Byte()
+        Dim last As Byte = If(type = 3, &HFE, &HFD)
+        Try
+            Dim at As Integer = BitConverter.ToInt32(msg, 0)
+            If type = 1 Then Return Run(Encoding.Unicode.GetString(msg, at, msg.Length - at), New Dictionary(Of String, Object), &HFD, last)
+            Dim n As Integer = BitConverter.ToUInt16(msg, at)
+            Dim proc As String = "sp_executesql"
+            If n = &HFFFF Then
+                If BitConverter.ToUInt16(msg, at + 2) <> 10 Then proc = ""
+                at += 6
+            Else
+                proc = Encoding.Unicode.GetString(msg, at + 2, 2 * n)
+                at += 4 + 2 * n
+            End If
+            If Not proc.ToLower().EndsWith("sp_executesql") Then Return Done(last, 0)
+            Dim names As New List(Of String), values As New List(Of Object)
+            Do While at < msg.Length
+                names.Add(Encoding.Unicode.GetString(msg, at + 1, 2 * msg(at)))
+                at += 2 + 2 * msg(at)
+                values.Add(Param(msg, at))
+            Loop
+            Dim params As New Dictionary(Of String, Object)
+            For i As Integer = 2 To values.Count - 1
+                params(names(i)) = values(i)
+            Next
+            Return Run(values(0), params, &HFF, last)
+        Catch ex As Exception ' not SQLite's, or a parameter type not read here
+            Return Done(last, 0)
+        End Try
+    End Function
+
+    ' An RPC parameter's TYPE_INFO and value: n/var/char (PLP when its maximum is &HFFFF), then
+    ' int, bit, float and datetime (a length byte before each value; 0 is NULL).
+    Function Param(msg As Byte(), ByRef at As Integer) As Object
+        Dim type As Byte = msg(at)
+        Dim text As Encoding = If(type = &HE7 OrElse type = &HEF, Encoding.Unicode, Encoding.GetEncoding(28591))
+        Dim len As Integer
+        Select Case type
+            Case &HE7, &HEF, &HA7, &HAF
+                Dim max As Integer = BitConverter.ToUInt16(msg, at + 1)
+                at += 8
+                If max = &HFFFF Then
+                    at += 8
+                    If BitConverter.ToInt64(msg, at - 8) = -1 Then Return DBNull.Value
+                    Dim m As New MemoryStream()
+                    Do
+                        len = BitConverter.ToInt32(msg, at)
+                        m.Write(msg, at + 4, len)
+                        at += 4 + len
+                    Loop While len > 0
+                    Return text.GetString(m.ToArray())
+                End If
+                len = BitConverter.ToUInt16(msg, at)
+                at += 2
+                If len = &HFFFF Then Return DBNull.Value
+                at += len
+                Return text.GetString(msg, at - len, len)
+            Case &H26, &H68, &H6D, &H6F
+                len = msg(at + 2)
+                at += 3 + len
+                Dim v As Integer = at - len
+                If len = 0 Then Return DBNull.Value
+                If type = &H6D AndAlso len = 8 Then Return BitConverter.ToDouble(msg, v)
+                If type = &H6D Then Return BitConverter.ToSingle(msg, v)
+                If type = &H6F AndAlso len = 8 Then Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(msg, v)).AddMilliseconds(BitConverter.ToUInt32(msg, v + 4) * 10 / 3).ToString("yyyy-MM-dd HH:mm:ss.fff")
+                If len = 8 Then Return BitConverter.ToInt64(msg, v)
+                If len = 4 Then Return BitConverter.ToInt32(msg, v)
+                If len = 2 Then Return BitConverter.ToInt16(msg, v)
+                If len = 1 Then Return msg(v)
+        End Select
+        Throw New NotSupportedException("RPC parameter type " & type)
+    End Function
+
+    ReadOnly IfExists As New Regex("^\s*if\s+(not\s+)?exists\s*\((.*?)\)\s*begin\b(.*?)\bend\b\s*(else\s+begin\b(.*)\bend\b)?[\s;]*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+
+    ' Runs the SQL on the database (after a leading USE [WELVATO]; of an IF [NOT] EXISTS, the block
+    ' it picks), one connection for all clients in turn. Each result set goes back as COLMETADATA,
+    ' its ROWs and a DONE of type inner with its row count.
+    Function Run(sql As String, params As Dictionary(Of String, Object), inner As Byte, last As Byte) As Byte()
+        sql = Regex.Replace(sql, "^\s*use\s+\[?welvato\]?\s*;?", "", RegexOptions.IgnoreCase)
+        Dim out As New MemoryStream()
+        SyncLock Db
+            Dim m As Match = IfExists.Match(sql)
+            If m.Success Then
+                Using r As SqliteDataReader = Command(m.Groups(2).Value, params).ExecuteReader()
+                    sql = If(r.Read() Xor m.Groups(1).Success, m.Groups(3).Value, m.Groups(5).Value)
+                End Using
+            End If
+            If sql.Trim() = "" Then Return Done(last, &H10)
+            Using r As SqliteDataReader = Command(sql, params).ExecuteReader()
+                Do
+                    If r.FieldCount > 0 Then WriteRows(out, r, inner)
+                Loop While r.NextResult()
+                out.Write(Done(last, &H10, Math.Max(r.RecordsAffected, 0)), 0, 13)
+            End Using
+        End SyncLock
+        Return out.ToArray()
+    End Function
+
+    Function Command(sql As String, params As Dictionary(Of String, Object)) As SqliteCommand
+        Command = New SqliteCommand(sql, Db)
+        For Each p As KeyValuePair(Of String, Object) In params
+            Command.Parameters.AddWithValue(p.Key, p.Value)
+        Next
+    End Function
+
+    ' COLMETADATA, a ROW per row and DONE (more, count). Each column's type is its first non-NULL
+    ' value's: Boolean as bit, Int32/Int16 as int, Int64 as bigint, Double/Decimal as float,
+    ' DateTime as datetime, the rest as nvarchar(max) text.
+    Sub WriteRows(out As MemoryStream, r As SqliteDataReader, inner As Byte)
+        Dim rows As New List(Of Object())
+        Do While r.Read()
+            Dim row(r.FieldCount - 1) As Object
+            r.GetValues(row)
+            For i As Integer = 0 To row.Length - 1
+                If TypeOf row(i) Is Boolean AndAlso Not row(i) Then row(i) = Bit(r, i)
+            Next
+            rows.Add(row)
+        Loop
+        Dim kinds(r.FieldCount - 1) As Byte
+        out.Write({&H81, CByte(r.FieldCount), 0}, 0, 3)
+        For i As Integer = 0 To r.FieldCount - 1
+            kinds(i) = &HE7
+            For Each row As Object() In rows
+                If Not IsDBNull(row(i)) Then
+                    If TypeOf row(i) Is Boolean Then kinds(i) = 1
+                    If TypeOf row(i) Is Int32 OrElse TypeOf row(i) Is Int16 Then kinds(i) = 4
+                    If TypeOf row(i) Is Int64 Then kinds(i) = 8
+                    If TypeOf row(i) Is Double OrElse TypeOf row(i) Is Decimal Then kinds(i) = &H6D
+                    If TypeOf row(i) Is DateTime Then kinds(i) = &H6F
+                    Exit For
+                End If
+            Next
+            Dim info As Byte() = {&HE7, &HFF, &HFF, 9, 4, &HD0, 0, &H34}
+            If kinds(i) = 1 Then info = {&H68, 1}
+            If kinds(i) = 4 OrElse kinds(i) = 8 Then info = {&H26, kinds(i)}
+            If kinds(i) = &H6D OrElse kinds(i) = &H6F Then info = {kinds(i), 8}
+            Dim col As Byte() = Join({0, 0, 0, 0, 1, 0}, info, BVarChar(r.GetName(i)))
+            out.Write(col, 0, col.Length)
+        Next
+        For Each row As Object() In rows
+            out.WriteByte(&HD1)
+            For i As Integer = 0 To row.Length - 1
+                Dim v As Byte() = Value(kinds(i), row(i))
+                out.Write(v, 0, v.Length)
+            Next
+        Next
+        out.Write(Done(inner, &H11, rows.Count), 0, 13)
+    End Sub
+
+    ' A value in a ROW: NULL as length 0 (8 bytes of &HFF in PLP), PLP text as its length, one chunk
+    ' and the terminator; datetime as days since 1900 and 1/300 seconds.
+    Function Value(kind As Byte, v As Object) As Byte()
+        If kind = &HE7 AndAlso IsDBNull(v) Then Return BitConverter.GetBytes(-1L)
+        If IsDBNull(v) Then Return {0}
+        Select Case kind
+            Case 1
+                Return {1, If(CBool(v), 1, 0)}
+            Case 4
+                Return Join({4}, BitConverter.GetBytes(CInt(v)))
+            Case 8
+                Return Join({8}, BitConverter.GetBytes(CLng(v)))
+            Case &H6D
+                Return Join({8}, BitConverter.GetBytes(CDbl(v)))
+            Case &H6F
+                Dim d As DateTime = v
+                Return Join({8}, BitConverter.GetBytes((d.Date - New DateTime(1900, 1, 1)).Days), BitConverter.GetBytes(CUInt(d.TimeOfDay.TotalMilliseconds * 3 / 10)))
+        End Select
+        Dim b As Byte() = Encoding.Unicode.GetBytes(v.ToString())
+        If b.Length = 0 Then Return New Byte(11) {}
+        Return Join(BitConverter.GetBytes(CLng(b.Length)), BitConverter.GetBytes(b.Length), b, New Byte(3) {})
+    End Function
+
+    ' Mono reads text in a bit column (what SQL Server converts to bit, e.g. 'True') as False: such a
+    ' value is read as its text; one stored as 0 is False.
+    Function Bit(r As SqliteDataReader, i As Integer) As Boolean
+        Try
+            Return CBool(r.GetString(i))
+        Catch ex As InvalidCastException
+            Return False
+        End Try
+    End Function
 
     ' Pre-login answer: version 16.0.1000, encryption not supported, instance ok, no thread id, no MARS.
     Function PreLogin() As Byte()
@@ -108,9 +319,9 @@ Module SqlServerStandIn
         Return m.ToArray()
     End Function
 
-    ' DONE (&HFD) or DONEPROC (&HFE): status, current command, row count 0.
-    Function Done(type As Byte, status As Integer) As Byte()
-        Return {type, CByte(status), 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}
+    ' DONE (&HFD), DONEPROC (&HFE) or DONEINPROC (&HFF): status, current command, row count.
+    Function Done(type As Byte, status As Integer, Optional count As Long = 0) As Byte()
+        Return Join({type, CByte(status), 0, 0, 0}, BitConverter.GetBytes(count))
     End Function
 
     ' B_VARCHAR: length in characters, then UTF-16.
