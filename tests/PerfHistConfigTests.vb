@@ -53,7 +53,7 @@ Public Class PerfHistConfigTests
         CallPrivate(svc, "OnStart", New Object() {New String() {}})
         Assert.Equal(5S, GetField(svc, "PerfTimer"))
         Dim running As Boolean = GetField(svc, "T1_Timer").Enabled And GetField(svc, "T2_Timer").Enabled
-        CallPrivate(svc, "OnStop")
+        GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False
         Assert.True(running)
     End Sub
 

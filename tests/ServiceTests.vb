@@ -43,6 +43,7 @@ Public Class ServiceTests
             SetGlobals("g_strINIFilePath", ini)
             CallPrivate(main, "GetINISettings")
             CallPrivate(main, "GetDBStatusFromService")
+            GetField(main, "Timer1").Enabled = False
             Dim button As Windows.Forms.Control = main.Controls.Find("CMDSV0", False).Single()
             Assert.Equal(Drawing.Color.Red, button.BackColor)
             Assert.Contains("SQL Server Instance is off-line", CType(GetField(main, "ToolTip1"), Windows.Forms.ToolTip).GetToolTip(button))
@@ -58,6 +59,6 @@ Public Class ServiceTests
         Dim servers As Array = GetField(svc, "T2_strArray")
         Assert.Equal("SQLA", GetField(servers.GetValue(1), "ServerName"))
         Assert.Equal("SQLB", GetField(servers.GetValue(2), "ServerName"))
-        CallPrivate(svc, "OnStop")
+        GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False ' the new database enables the collector
     End Sub
 End Class

@@ -119,6 +119,11 @@ Public Class SvrSetupTests
         Dim running As Boolean = timer.Enabled
         timer.Enabled = False
         CType(GetField(svc, "Timer3"), Timers.Timer).Enabled = False
+        ' The other tests' main windows poll as an application.
+        Using cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";User ID=sa;Password=x")
+            cn.Open()
+            Call New Data.SqlClient.SqlCommand("update CalroZo_Configuration set RunWELVATOAsService = 0", cn).ExecuteNonQuery()
+        End Using
         Assert.True(running)
         Assert.Equal(180000L, GetField(svc, "intScannerShortInterval"))
         Assert.Equal(2700000L, GetField(svc, "intScannerLongInterval"))

@@ -11,7 +11,8 @@ Public Module TestHost
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Sub New()
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetTempPath(), "welvato-test-eventlog"))
+        ' Beside the tests, not shared with other checkouts' runs, whose entries would take the same file names.
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "eventlog"))
         ' xunit runs in the test host's own domain (xunit.runner.json), so the program finds an entry
         ' assembly; its base folder, where it reads WELVATO.INI, is pointed at the test's output.
         Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Flags).GetValue(AppDomain.CurrentDomain)
