@@ -11,7 +11,8 @@ Public Module TestHost
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Sub New()
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetTempPath(), "welvato-test-eventlog"))
+        ' Beside the tests, not shared with other checkouts' runs, whose entries would take the same file names.
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "eventlog"))
         ' xunit runs in the test host's own domain (xunit.runner.json), so the program finds an entry
         ' assembly; its base folder, where it reads WELVATO.INI, is pointed at the test's output.
         Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Flags).GetValue(AppDomain.CurrentDomain)
@@ -80,13 +81,13 @@ Public Module TestHost
 
     ''' <summary>
     ''' Starts the SQL Server stand-in of stubs/ on a free loopback port (once) and gives its address;
-    ''' NTLM_USER_FILE lets Integrated Security log in to it.
+    ''' NTLM_USER_FILE lets Integrated Security log in to it. Its database is a new temporary file.
     ''' </summary>
     Public Function StandIn() As String
         If StandInPort = 0 Then
             Environment.SetEnvironmentVariable("NTLM_USER_FILE", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "ntlm_user"))
             StandInPort = ClosedPort()
-            Dim p As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe") & " " & StandInPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim p As Process = Process.Start(New ProcessStartInfo("mono", Path.Combine(SourceRoot(), "stubs", "SqlServerStandIn", "bin", "Debug", "net48", "SqlServerStandIn.exe") & " " & StandInPort & " " & Path.GetTempFileName()) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             p.StandardOutput.ReadLine()
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
         End If
