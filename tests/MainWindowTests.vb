@@ -143,4 +143,25 @@ Public Class MainWindowTests
             main.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub InServiceModeAPassWithTheWelvatoServerDownLeavesPollingOnAndTheNextReadsTheScannersMessages()
+        Dim main As WelvatoMain = StartMain()
+        Try
+            Using cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+                cn.Open()
+                Dim cmd As New Data.SqlClient.SqlCommand("insert into WELVATO_Server_Messages (ServerInstance, message_ID, ServerName, rank, Message) values (@s, 1, @s, 7, 'down')", cn)
+                cmd.Parameters.AddWithValue("@s", Down)
+                cmd.ExecuteNonQuery()
+            End Using
+            SetGlobals("strWELVATOServer", "127.0.0.1," & ClosedPort())
+            CallPrivate(main, "GetDBStatusFromService")
+            Assert.True(CType(GetField(main, "Timer1"), Timer).Enabled)
+            SetGlobals("strWELVATOServer", StandIn())
+            CallPrivate(main, "GetDBStatusFromService")
+            Assert.Equal(Color.Orange, Button(main, "CMDSV1").BackColor)
+        Finally
+            main.Close()
+        End Try
+    End Sub
 End Class

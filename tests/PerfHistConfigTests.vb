@@ -93,4 +93,23 @@ Public Class PerfHistConfigTests
         Assert.Equal(Environment.UserName, GetField(f, "TxtServiceAccount").Text)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub BeforeTheCollectorHasEverRunTheWindowShowsItStoppedAndStartServiceRunsIt()
+        SetGlobals("strWELVATOServer", StandIn())
+        Dim lock As String = Path.Combine(Path.GetTempPath(), "WELVATO_History_Collector.lock")
+        File.Delete(lock)
+        ThreadErrors.Clear()
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        WithDialogs("MessageBoxForm", AddressOf f.Show)
+        Assert.Empty(ThreadErrors)
+        Assert.Equal("Service is Stopped", GetField(f, "LblServiceStatus").Text)
+        Try
+            Assert.Empty(WithDialogs("MessageBoxForm", Sub() CType(GetField(f, "CmdStartService"), Button).PerformClick()))
+            Assert.Equal("Service is Running", GetField(f, "LblServiceStatus").Text)
+        Finally
+            StopService(lock)
+            f.Dispose()
+        End Try
+    End Sub
 End Class

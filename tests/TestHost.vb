@@ -111,18 +111,17 @@ Public Module TestHost
 
     ''' <summary>
     ''' Ends the service (if it still runs) and waits till its process is gone, so that nothing it
-    ''' writes as it stops reaches the next test; removes its lock file and the stand-in's record.
+    ''' writes as it stops reaches the next test; removes its lock file.
     ''' </summary>
     Public Sub StopService(ByVal lock As String)
-        Dim record As String = Path.ChangeExtension(lock, ".service")
-        Dim pid As String = If(File.Exists(lock), File.ReadAllText(lock), File.ReadAllLines(record)(0)).Trim()
+        If Not File.Exists(lock) Then Return
+        Dim pid As String = File.ReadAllText(lock).Trim()
         Process.Start("kill", pid).WaitForExit()
         For i As Integer = 1 To 100
             If Not Directory.Exists("/proc/" & pid) Then Exit For
             Thread.Sleep(100)
         Next
         File.Delete(lock)
-        File.Delete(record)
     End Sub
 
     ''' <summary>

@@ -568,7 +568,7 @@ Public Class WELVATO_Wizard_Setup
                 sw.WriteLine("Email From=")
                 sw.WriteLine("Email Resend Delay=240")
                 sw.WriteLine("Email Check Server=N")
-                sw.WriteLine("Email Check job Failed=N")
+                sw.WriteLine("Email Check Job Failed=N")
                 sw.WriteLine("Email Check Drive Space=N")
                 sw.WriteLine("Email Check Agent=N")
                 sw.WriteLine("Email Check Memory=N")

@@ -27,7 +27,7 @@ Partial Public Class WelvatoMain
             conn.Open()
         Catch ex As Exception
             SendErrorLog("There is an error connecting to the WELVATO database, ERROR: " & ex.Message)
-            Return
+            GoTo EndOfPass
         End Try
         For LoopCnt = 0 To SvrCnt - 1
             Try
@@ -110,9 +110,10 @@ Partial Public Class WelvatoMain
                 End If
             Catch ex As Exception
                 SendErrorLog("There is an error in the GetDBStatusFromService ERROR: " & ex.Message)
-                Return
+                GoTo EndOfPass
             End Try
         Next
+EndOfPass:
         If ShowErrorsOnly Then
             ToolBarErrorsOnly()
         End If

@@ -121,7 +121,7 @@ Namespace System.Management
                     Next
                 Case "win32_service"
                     For Each s As ServiceController In ServiceController.GetServices(".")
-                        list.Add(Make("Name", s.ServiceName, "State", s.Status.ToString(), "StartName", s.Record()(3)))
+                        list.Add(Make("Name", s.ServiceName, "State", s.Status.ToString(), "StartName", s.Account()))
                     Next
                 Case Else
                     Throw New ManagementException("Invalid class ")

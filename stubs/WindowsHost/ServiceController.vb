@@ -1,9 +1,9 @@
 ' Stand-in for System.ServiceProcess's ServiceController and ServiceControllerStatus (no service
-' control manager under Mono), for the suite's services run under mono-service with the lock file
-' /tmp/<service name, _ for spaces>.lock. A service is Running while the process whose id its lock
-' file holds lives, else Stopped. Seen running, it is recorded in /tmp/<name>.service (its folder,
-' mono-service's arguments, its account): a service is there once recorded, and Start runs that
-' record again under mono-service. Stop ends the process.
+' control manager under Mono), for the suite's two services, installed with the program: their exe is
+' where the README's build puts it, in the same build tree as the program. A service runs under
+' mono-service with the lock file /tmp/<service name, _ for spaces>.lock; it is Running while the
+' process whose id its lock file holds lives, else Stopped. Start runs it under mono-service as the
+' README does; Stop ends the process.
 Imports System.Diagnostics
 
 Namespace System.ServiceProcess
@@ -25,12 +25,6 @@ Namespace System.ServiceProcess
             End Get
         End Property
 
-        Private ReadOnly Property RecordFile As String
-            Get
-                Return Path.ChangeExtension(LockFile, ".service")
-            End Get
-        End Property
-
         ''' <summary>The id of the live mono-service process of the lock file, else "".</summary>
         Private Function Pid() As String
             Dim p As String = If(File.Exists(LockFile), File.ReadAllText(LockFile).Trim(), "")
@@ -38,21 +32,37 @@ Namespace System.ServiceProcess
             Return ""
         End Function
 
-        ''' <summary>The record: process id, folder, mono-service's arguments, account.</summary>
-        Friend Function Record() As String()
+        ''' <summary>The service's exe, else it is not found.</summary>
+        Private Function Exe() As String
             If Not IsThisMachine(MachineName) Then Throw New InvalidOperationException("Cannot open Service Control Manager on computer '" & MachineName & "'. This operation might require other privileges.")
-            Dim p As String = Pid()
-            If p <> "" AndAlso Not (File.Exists(RecordFile) AndAlso File.ReadAllLines(RecordFile)(0) = p) Then
-                Dim args As String() = File.ReadAllText("/proc/" & p & "/cmdline").Split(ChrW(0)).SkipWhile(Function(a) Not a.EndsWith("mono-service.exe")).Skip(1).Where(Function(a) a <> "").ToArray()
-                File.WriteAllLines(RecordFile, {p, Run("readlink", "/proc/" & p & "/cwd"), String.Join(" ", args), Run("stat", "-c %U /proc/" & p)})
-            End If
-            If Not File.Exists(RecordFile) Then Throw New InvalidOperationException("Service '" & ServiceName & "' was not found on computer '" & MachineName & "'.")
-            Return File.ReadAllLines(RecordFile)
+            Exe = Find(ServiceName)
+            If Exe Is Nothing Then Throw New InvalidOperationException("Service '" & ServiceName & "' was not found on computer '" & MachineName & "'.")
+        End Function
+
+        ''' <summary>The exe of one of the suite's services: its place in the build under the folder, above the program's own, that holds the suite's parts; Nothing when it isn't there.</summary>
+        Private Shared Function Find(ByVal name As String) As String
+            Dim dir As String = Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory)
+            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir, "002_CalroZo"))
+                dir = Path.GetDirectoryName(dir)
+            Loop
+            If dir Is Nothing OrElse Not Installed.ContainsKey(name) OrElse Not File.Exists(Path.Combine(dir, Installed(name))) Then Return Nothing
+            Return Path.Combine(dir, Installed(name))
+        End Function
+
+        Private Shared ReadOnly Installed As New Dictionary(Of String, String) From {
+            {"WELVATO Database Scanner", "002_CalroZo/src/bin/Debug/net48/CalroZo.exe"},
+            {"WELVATO History Collector", "003_WELVATOServicePerfHist/src/bin/Debug/net48/WELVATOServicePerfHist.exe"}}
+
+        ''' <summary>The account it runs as: its process's owner, else the account that would start it.</summary>
+        Friend Function Account() As String
+            If Status = ServiceControllerStatus.Running Then Return Run("stat", "-c %U /proc/" & Pid())
+            Return Environment.UserName
         End Function
 
         Public ReadOnly Property Status As ServiceControllerStatus
             Get
-                If Record()(0) = Pid() Then Return ServiceControllerStatus.Running
+                Exe()
+                If Pid() <> "" Then Return ServiceControllerStatus.Running
                 Return ServiceControllerStatus.Stopped
             End Get
         End Property
@@ -67,10 +77,10 @@ Namespace System.ServiceProcess
         End Sub
 
         Public Sub Start()
-            Dim r As String() = Record()
+            Dim path As String = Exe()
             ' mono-service starts nothing while its lock file is there.
             File.Delete(LockFile)
-            Run("mono-service", r(2), r(1))
+            Run("mono-service", "-l:" & LockFile & " -d:. " & IO.Path.GetFileName(path), IO.Path.GetDirectoryName(path))
         End Sub
 
         Public Sub WaitForStatus(ByVal desiredStatus As ServiceControllerStatus, ByVal timeout As TimeSpan)
@@ -81,10 +91,10 @@ Namespace System.ServiceProcess
             Loop
         End Sub
 
-        ''' <summary>The suite's services that are there on this machine.</summary>
+        ''' <summary>The suite's services installed on this machine.</summary>
         Public Shared Function GetServices(ByVal machineName As String) As ServiceController()
             If Not IsThisMachine(machineName) Then Throw New InvalidOperationException("Cannot open Service Control Manager on computer '" & machineName & "'. This operation might require other privileges.")
-            Return {"WELVATO Database Scanner", "WELVATO History Collector"}.Select(Function(n) New ServiceController With {.ServiceName = n, .MachineName = machineName}).Where(Function(s) File.Exists(s.RecordFile) OrElse s.Pid() <> "").ToArray()
+            Return {"WELVATO Database Scanner", "WELVATO History Collector"}.Select(Function(n) New ServiceController With {.ServiceName = n, .MachineName = machineName}).Where(Function(s) Find(s.ServiceName) IsNot Nothing).ToArray()
         End Function
 
         Friend Shared Function IsThisMachine(ByVal name As String) As Boolean
