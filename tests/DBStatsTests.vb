@@ -73,6 +73,23 @@ Public Class DBStatsTests
     End Sub
 
     <Fact>
+    Public Sub ShowPlanOfADeleteListsItsPlanAndDeletesNothing()
+        Dim server As String = StandIn()
+        SetGlobals("CurrentDBInstance", server, "CurrentDatabase", "WELVATO", "CurrentTimeOut", "5", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25),
+                   "SQLMessage", "delete from WELVATO_Configuration where Setting <> ''")
+        Dim count As New Data.SqlClient.SqlCommand("select count(*) from WELVATO_Configuration", New Data.SqlClient.SqlConnection("Data Source=" & server & ";User ID=sa;Password=x"))
+        count.Connection.Open()
+        Dim before As Integer = count.ExecuteScalar()
+        Using box As New WELVATOMsgBox
+            box.Show()
+            CallPrivate(box, "CmdShowPlan_Click", Nothing, EventArgs.Empty)
+            Dim plan As Data.DataTable = GetField(box, "GrdQryPlan").DataSource
+            Assert.Equal({"delete from WELVATO_Configuration where Setting <> ''", "  |--SCAN WELVATO_Configuration"}, plan.Rows.Cast(Of Data.DataRow).Select(Function(r) r("StmtText")))
+        End Using
+        Assert.Equal(before, count.ExecuteScalar())
+    End Sub
+
+    <Fact>
     Public Sub TheTraceWindowConnectsToItsServerAndStartsItsTrace()
         Dim server As String = StandIn()
         SetGlobals("CurrentDBInstance", server, "CurrentTimeOut", "5", "CurrentTraceType", "All", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25, server))

@@ -80,6 +80,29 @@ Public Class PerfHistConfigTests
     End Sub
 
     <Fact>
+    Public Sub TheServersTabSavesANewServerAndThenItsChange()
+        Dim f = Cnfg(StandIn())
+        CallPrivate(f, "Load_Servers")
+        CType(GetField(f, "BindingNavigatorAddNewItem"), ToolStripButton).PerformClick()
+        Dim row As DataRowView = CType(GetField(f, "BindingSource_Servers"), BindingSource).Current
+        row("WinServer") = "SAVEDSRV" : row("WinServerEnabled") = True
+        Dim save As ToolStripButton = GetField(f, "SaveToolStripButton_Servers")
+        Dim boxes = WithDialogs("MessageBoxForm", AddressOf save.PerformClick)
+        row("WinServerEnabled") = False
+        boxes.AddRange(WithDialogs("MessageBoxForm", AddressOf save.PerformClick))
+        Dim again = Cnfg(StandIn())
+        CallPrivate(again, "Load_Servers")
+        ' Deleted again through the navigator, as the other tests find no servers.
+        Dim listed As Boolean = CType(GetField(f, "CboACServers"), ComboBox).Items.Contains("SAVEDSRV")
+        CType(GetField(f, "BindingNavigatorDeleteItem"), ToolStripButton).PerformClick()
+        boxes.AddRange(WithDialogs("MessageBoxForm", AddressOf save.PerformClick))
+        Assert.Empty(boxes)
+        Assert.True(listed)
+        Assert.Equal({False}, CType(GetField(again, "DS"), DataSet).Tables("Servers").Select("WinServer = 'SAVEDSRV'").Select(Function(r) r("WinServerEnabled")))
+        Assert.Equal(0, CType(GetField(f, "CboACServers"), ComboBox).Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub SettingsWindowOpensOnTheStandInAndShowsTheCollectorRunning()
         SetGlobals("strWELVATOServer", StandIn())
         WriteIni(AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI", StandIn(), ClosedPort())

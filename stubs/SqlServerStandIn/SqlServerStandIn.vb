@@ -9,6 +9,12 @@
 ' IF [NOT] EXISTS (select ...) BEGIN ... END [ELSE BEGIN ... END] runs the block that the EXISTS picks.
 ' Anything SQLite can't run (other T-SQL, TOP, system views, msdb, DMVs, other procedures), and bulk
 ' load, gets a successful empty answer (DONE, no rows).
+' A column is typed by its declared type where SQLite gives one (varchar(n) as nvarchar(4000)), else
+' by its values. SqlClient's SET FMTONLY and SET NO_BROWSETABLE come out of the batch: FMTONLY ON
+' answers with the columns only; NO_BROWSETABLE ON adds TABNAME and COLINFO (each column's table and
+' whether it is in the primary key), so SqlCommandBuilder can make its commands. SET SHOWPLAN_ALL
+' ON/OFF holds for the connection: while on, statements are not run and the answer is their plan
+' (SQLite's EXPLAIN QUERY PLAN as StmtText, StmtId, NodeId, Parent).
 ' The database is the file given second on the command line, or WELVATO-<port>.db beside the exe; a
 ' database without tables first gets WELVATO.sql (the WELVATO tables and the rows the program's own
 ' table creation inserts).
@@ -23,6 +29,8 @@ Imports Mono.Data.Sqlite
 
 Module SqlServerStandIn
     Dim Db As SqliteConnection
+    ' Per connection (each has its own thread): SET SHOWPLAN_ALL, and browse mode for this batch.
+    <ThreadStatic> Dim ShowPlan, Browse As Boolean
 
     Sub Main(args As String())
         Dim dbFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO-" & args(0) & ".db")
@@ -87,6 +95,7 @@ Module SqlServerStandIn
             If Not ReadFull(s, head, 8) Then Return Nothing
             type = head(0)
             Dim data(head(2) * 256 + head(3) - 9) As Byte
+            If (head(1) And &H18) <> 0 Then ShowPlan = False ' the pool's reset of a connection
             If Not ReadFull(s, data, data.Length) Then Return Nothing
             body.Write(data, 0, data.Length)
         Loop Until (head(1) And 1) = 1
@@ -200,6 +209,11 @@ Module SqlServerStandIn
     ' it picks), one connection for all clients in turn. Each result set goes back as COLMETADATA,
     ' its ROWs and a DONE of type inner with its row count.
     Function Run(sql As String, params As Dictionary(Of String, Object), inner As Byte, last As Byte) As Byte()
+        Dim fmtOnly As Boolean = Regex.IsMatch(sql, "\bset\s+fmtonly\s+on\b", RegexOptions.IgnoreCase)
+        Browse = Regex.IsMatch(sql, "\bset\s+no_browsetable\s+on\b", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\bset\s+(fmtonly|no_browsetable)\s+o(n|ff)\b\s*;?", "", RegexOptions.IgnoreCase)
+        Dim plan As Match = Regex.Match(sql, "^\s*set\s+showplan_all\s+(on|off)\b\s*;?", RegexOptions.IgnoreCase)
+        If plan.Success Then ShowPlan = plan.Groups(1).Value.ToLower() = "on" : sql = sql.Substring(plan.Length)
         sql = Regex.Replace(sql, "^\s*use\s+\[?welvato\]?\s*;?", "", RegexOptions.IgnoreCase)
         Dim out As New MemoryStream()
         SyncLock Db
@@ -210,7 +224,8 @@ Module SqlServerStandIn
                 End Using
             End If
             If sql.Trim() = "" Then Return Done(last, &H10)
-            Using r As SqliteDataReader = Command(sql, params).ExecuteReader()
+            If ShowPlan Then sql = Explain(sql, params)
+            Using r As SqliteDataReader = Command(sql, params).ExecuteReader(If(fmtOnly, Data.CommandBehavior.SchemaOnly, Data.CommandBehavior.Default))
                 Do
                     If r.FieldCount > 0 Then WriteRows(out, r, inner)
                 Loop While r.NextResult()
@@ -218,6 +233,25 @@ Module SqlServerStandIn
             End Using
         End SyncLock
         Return out.ToArray()
+    End Function
+
+    ' SHOWPLAN_ALL's answer instead of running the statements: a row for each statement and, under
+    ' it, one for each row of SQLite's EXPLAIN QUERY PLAN (its id and parent, counted from 2 and 1).
+    Function Explain(sql As String, ByRef params As Dictionary(Of String, Object)) As String
+        Dim rows As New List(Of String), shown As New Dictionary(Of String, Object), n As Integer = 0
+        For Each stmt As String In sql.Split(";"c).Where(Function(t) t.Trim() <> "")
+            n += 1
+            shown("@s" & shown.Count) = stmt.Trim()
+            rows.Add("select @s" & shown.Count - 1 & " as StmtText, " & n & " as StmtId, 1 as NodeId, 0 as Parent")
+            Using r As SqliteDataReader = Command("explain query plan " & stmt, params).ExecuteReader()
+                Do While r.Read()
+                    shown("@s" & shown.Count) = "  |--" & r.GetString(3)
+                    rows.Add("select @s" & shown.Count - 1 & ", " & n & ", " & r.GetInt64(0) + 1 & ", " & r.GetInt64(1) + 1)
+                Loop
+            End Using
+        Next
+        params = shown
+        Return String.Join(" union all ", rows)
     End Function
 
     Function Command(sql As String, params As Dictionary(Of String, Object)) As SqliteCommand
@@ -229,7 +263,8 @@ Module SqlServerStandIn
 
     ' COLMETADATA, a ROW per row and DONE (more, count). Each column's type is its first non-NULL
     ' value's: Boolean as bit, Int32/Int16 as int, Int64 as bigint, Double/Decimal as float,
-    ' DateTime as datetime, the rest as nvarchar(max) text.
+    ' DateTime as datetime, the rest as nvarchar(max) text; or its declared type's. Columns are
+    ' marked updatable; in browse mode TABNAME and COLINFO follow COLMETADATA.
     Sub WriteRows(out As MemoryStream, r As SqliteDataReader, inner As Byte)
         Dim rows As New List(Of Object())
         Do While r.Read()
@@ -254,13 +289,16 @@ Module SqlServerStandIn
                     Exit For
                 End If
             Next
+            kinds(i) = Declared(r.GetDataTypeName(i), kinds(i))
             Dim info As Byte() = {&HE7, &HFF, &HFF, 9, 4, &HD0, 0, &H34}
             If kinds(i) = 1 Then info = {&H68, 1}
             If kinds(i) = 4 OrElse kinds(i) = 8 Then info = {&H26, kinds(i)}
             If kinds(i) = &H6D OrElse kinds(i) = &H6F Then info = {kinds(i), 8}
-            Dim col As Byte() = Join({0, 0, 0, 0, 1, 0}, info, BVarChar(r.GetName(i)))
+            If kinds(i) = &HEF Then info = {&HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}
+            Dim col As Byte() = Join({0, 0, 0, 0, 9, 0}, info, BVarChar(r.GetName(i)))
             out.Write(col, 0, col.Length)
         Next
+        If Browse Then WriteBrowse(out, r)
         For Each row As Object() In rows
             out.WriteByte(&HD1)
             For i As Integer = 0 To row.Length - 1
@@ -271,10 +309,44 @@ Module SqlServerStandIn
         out.Write(Done(inner, &H11, rows.Count), 0, 13)
     End Sub
 
-    ' A value in a ROW: NULL as length 0 (8 bytes of &HFF in PLP), PLP text as its length, one chunk
-    ' and the terminator; datetime as days since 1900 and 1/300 seconds.
+    ' The type of a column's declared type (SQLite keeps it as written), else the one its values gave.
+    ' A length gives &HEF, nvarchar(4000): SqlCommandBuilder takes no (max) column as a key.
+    Function Declared(name As String, kind As Byte) As Byte
+        If Regex.IsMatch(name, "char\s*\(\s*\d", RegexOptions.IgnoreCase) Then Return &HEF
+        Select Case Regex.Replace(name.ToLower(), "\W.*", "")
+            Case "bit" : Return 1
+            Case "int", "integer" : Return 4
+            Case "bigint" : Return 8
+            Case "float", "real", "numeric", "decimal" : Return &H6D
+            Case "datetime", "date" : Return &H6F
+            Case "varchar", "nvarchar", "text" : Return &HE7
+        End Select
+        Return kind
+    End Function
+
+    ' Browse mode (SqlClient's KeyInfo): TABNAME with each base table (one part), then COLINFO with
+    ' each column's number, table number (0: none) and status: key 8, expression 4, other name 32.
+    Sub WriteBrowse(out As MemoryStream, r As SqliteDataReader)
+        Dim tables As New List(Of String), names As New MemoryStream(), cols As New MemoryStream()
+        For Each c As Data.DataRow In r.GetSchemaTable().Rows
+            Dim table As String = c("BaseTableName").ToString(), name As String = c("BaseColumnName").ToString()
+            If table <> "" AndAlso Not tables.Contains(table) Then
+                tables.Add(table)
+                names.Write(Join({1}, BitConverter.GetBytes(CUShort(table.Length)), Encoding.Unicode.GetBytes(table)), 0, 3 + 2 * table.Length)
+            End If
+            Dim status As Byte = If(table = "", 4, 0) Or If(c("IsKey"), 8, 0) Or If(name <> "" AndAlso name <> c("ColumnName"), &H20, 0)
+            Dim info As Byte() = Join({CByte(c("ColumnOrdinal") + 1), CByte(tables.IndexOf(table) + 1), status}, If((status And &H20) <> 0, BVarChar(name), {}))
+            cols.Write(info, 0, info.Length)
+        Next
+        Dim tokens As Byte() = Join(Token(&HA4, names.ToArray()), Token(&HA5, cols.ToArray()))
+        out.Write(tokens, 0, tokens.Length)
+    End Sub
+
+    ' A value in a ROW: NULL as length 0 (8 bytes of &HFF in PLP, &HFFFF in nvarchar(4000)), PLP text
+    ' as its length, one chunk and the terminator, nvarchar(4000) as its length; datetime as days since 1900 and 1/300 seconds.
     Function Value(kind As Byte, v As Object) As Byte()
         If kind = &HE7 AndAlso IsDBNull(v) Then Return BitConverter.GetBytes(-1L)
+        If kind = &HEF AndAlso IsDBNull(v) Then Return {&HFF, &HFF}
         If IsDBNull(v) Then Return {0}
         Select Case kind
             Case 1
@@ -290,6 +362,7 @@ Module SqlServerStandIn
                 Return Join({8}, BitConverter.GetBytes((d.Date - New DateTime(1900, 1, 1)).Days), BitConverter.GetBytes(CUInt(d.TimeOfDay.TotalMilliseconds * 3 / 10)))
         End Select
         Dim b As Byte() = Encoding.Unicode.GetBytes(v.ToString())
+        If kind = &HEF Then Return Join(BitConverter.GetBytes(CUShort(b.Length)), b)
         If b.Length = 0 Then Return New Byte(11) {}
         Return Join(BitConverter.GetBytes(CLng(b.Length)), BitConverter.GetBytes(b.Length), b, New Byte(3) {})
     End Function
