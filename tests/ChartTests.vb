@@ -38,4 +38,37 @@ Public Class ChartTests
             Assert.Equal(0, s(7).PointData.Length)
         End Using
     End Sub
+    <Fact>
+    Public Sub ABaselineSavedThroughItsWindowIsReadBackByTheBaselineCharts()
+        SetGlobals("strWELVATOServer", StandIn())
+        Dim cn As New SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+        cn.Open()
+        Using w As New PRIVENO.WELVATOBaseline, f As New PRIVENO.WELVATO_Baseline_Charts
+            ' The run's results as a real server's answer makes them (the stand-in runs no baseline).
+            Dim t As New DataTable("QueryResults")
+            t.Columns.Add("testdate", GetType(Date)) : t.Columns.Add("testname") : t.Columns.Add("testtime", GetType(TimeSpan)) : t.Columns.Add("testamount", GetType(Decimal))
+            t.Rows.Add(Now, "Header records inserted default", New TimeSpan(0, 0, 0, 4, 250), DBNull.Value)
+            t.Rows.Add(Now, "CPU Utilization", DBNull.Value, 12D)
+            Dim ds As New DataSet : ds.Tables.Add(t)
+            SetField(w, "DS", ds)
+            SetField(w, "WELVATO_CN", cn)
+            GetField(w, "CboServerNew").Text = "SQLA"
+            GetField(w, "ComboType").Text = "Good"
+            CallPrivate(w, "BtnSave_Click", Nothing, EventArgs.Empty)
+            Assert.Equal("Baseline saved Successfully.", GetField(w, "LblStatus").Text)
+            SetField(f, "WELVATO_CN", cn)
+            For Each p As String In {"DTM_QryStartDate", "DTM_QryStartTime", "DTM_QryEndDate"}
+                CType(GetField(f, p), DateTimePicker).Value = Today
+            Next
+            CType(GetField(f, "DTM_QryEndTime"), DateTimePicker).Value = Today.AddDays(1).AddSeconds(-1)
+            GetField(f, "CboServers").Text = "ALL"
+            GetField(f, "CboTestType").Text = "Good"
+            CType(GetField(f, "ChkCPUUsed"), CheckBox).Checked = True
+            CallPrivate(f, "Button1_Click", Nothing, EventArgs.Empty)
+            Dim c As C1.Win.C1Chart.C1Chart = GetField(f, "ChartCurve")
+            Assert.Equal(New PointF(1, 4), c.ChartGroups(0).ChartData.SeriesList(0).PointData(1))
+            Assert.Equal(New PointF(1, 12), c.ChartGroups(0).ChartData.SeriesList(4).PointData(1))
+            Assert.Equal("SQLA" & vbCrLf & Today.ToString("MM/dd/yy"), GetField(c.ChartArea.AxisX.ValueLabels, "Items")(0).Text)
+        End Using
+    End Sub
 End Class

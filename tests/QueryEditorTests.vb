@@ -50,4 +50,16 @@ Public Class QueryEditorTests
             Assert.Same(GetField(editor, "RTextBox1"), GetField(editor, "TempRTextBox"))
         End Using
     End Sub
+    <Fact>
+    Public Sub AQuerySavedInTheSqlLibraryIsListedAgainWhenTheEditorReopens()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            GetField(editor, "CboCol1").Text = "DBList"
+            GetField(editor, "RTextBox1").Text = "select name from sys.databases"
+            CallPrivate(editor, "CmdSave_Click", Nothing, EventArgs.Empty)
+            Assert.Equal("Query: DBList Saved.", GetField(editor, "LblMessage").Text)
+        End Using
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            Assert.Contains("DBList", CType(GetField(editor, "CboCol1"), ComboBox).Items.Cast(Of String)())
+        End Using
+    End Sub
 End Class

@@ -61,4 +61,27 @@ Public Class ServiceTests
         Assert.Equal("SQLB", GetField(servers.GetValue(2), "ServerName"))
         GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False ' the new database enables the collector
     End Sub
+    <Fact>
+    Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
+        Dim cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+        cn.Open()
+        Dim id As Object = New Data.SqlClient.SqlCommand("insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
+            "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn).ExecuteScalar()
+        WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
+        Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
+        CallPrivate(svc, "OnStart", New Object() {New String() {}})
+        GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False
+        CallPrivate(svc, "T1_Timer_Elapsed", Nothing, Nothing)
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        SetField(f, "PerfCN", cn)
+        CallPrivate(f, "LoadDropDowns")
+        GetField(f, "CboServer").SelectedItem = "."
+        GetField(f, "CboCounter").SelectedValue = id
+        GetField(f, "DTMStart").Value = Today : GetField(f, "DTMStartTime").Value = Today
+        GetField(f, "DTMEnd").Value = Today : GetField(f, "DTMEndTime").Value = Today.AddDays(1).AddSeconds(-1)
+        CallPrivate(f, "CmdRefresh_Click", Nothing, EventArgs.Empty)
+        Call New Data.SqlClient.SqlCommand("delete from WELVATO_Perfmon_Servers where WinServer = '.'", cn).ExecuteNonQuery() ' the settings window's tests find no servers
+        Assert.Equal("Processor \ % Processor Time \ _Total", GetField(f, "CboCounter").Text)
+        Assert.Equal(1, CType(GetField(f, "C1Chart1"), C1.Win.C1Chart.C1Chart).ChartGroups(0).ChartData.SeriesList(0).X.Length)
+    End Sub
 End Class

@@ -7,6 +7,10 @@
 ' database: its result sets go back as columns and rows (text as nvarchar, int/bigint, bit, float,
 ' datetime, NULL) with the DONE row count. A leading USE [WELVATO] is dropped, and T-SQL's
 ' IF [NOT] EXISTS (select ...) BEGIN ... END [ELSE BEGIN ... END] runs the block that the EXISTS picks.
+' The T-SQL of the suite's statements on WELVATO tables runs too: getdate, isnull, datediff, convert,
+' a bit compared with 'TRUE', + on strings, [WELVATO].[dbo]. names, DELETE without FROM; a decimal
+' parameter, and a date sent as text in this machine's format, are bound as such (a batch that
+' DECLAREs variables is still outside).
 ' Anything SQLite can't run (other T-SQL, TOP, system views, msdb, DMVs, other procedures), and bulk
 ' load, gets a successful empty answer (DONE, no rows).
 ' The database is the file given second on the command line, or WELVATO-<port>.db beside the exe; a
@@ -153,7 +157,7 @@ Module SqlServerStandIn
     End Function
 
     ' An RPC parameter's TYPE_INFO and value: n/var/char (PLP when its maximum is &HFFFF), then
-    ' int, bit, float and datetime (a length byte before each value; 0 is NULL).
+    ' int, bit, float, datetime and decimal (a length byte before each value; 0 is NULL).
     Function Param(msg As Byte(), ByRef at As Integer) As Object
         Dim type As Byte = msg(at)
         Dim text As Encoding = If(type = &HE7 OrElse type = &HEF, Encoding.Unicode, Encoding.GetEncoding(28591))
@@ -190,6 +194,13 @@ Module SqlServerStandIn
                 If len = 4 Then Return BitConverter.ToInt32(msg, v)
                 If len = 2 Then Return BitConverter.ToInt16(msg, v)
                 If len = 1 Then Return msg(v)
+            Case &H6A, &H6C ' decimal, numeric: precision, scale; the value's sign byte and magnitude
+                Dim scale As Byte = msg(at + 3), b(15) As Byte
+                len = msg(at + 4)
+                at += 5 + len
+                If len = 0 Then Return DBNull.Value
+                Array.Copy(msg, at - len + 1, b, 0, len - 1)
+                Return New Decimal(BitConverter.ToInt32(b, 0), BitConverter.ToInt32(b, 4), BitConverter.ToInt32(b, 8), msg(at - len) = 0, scale)
         End Select
         Throw New NotSupportedException("RPC parameter type " & type)
     End Function
@@ -220,11 +231,50 @@ Module SqlServerStandIn
         Return out.ToArray()
     End Function
 
+    ' T-SQL of the suite's statements that SQLite can't parse, rewritten: a comparison with 'TRUE' or
+    ' 'FALSE' as 1 or 0, + beside a string as ||, isnull as ifnull, datediff's unit and convert's type
+    ' as text, [WELVATO].[dbo]. and dbo. dropped from names, DELETE without FROM given it. A text
+    ' parameter that reads as a date (this machine's format, ISO) is bound as the date in ISO form.
     Function Command(sql As String, params As Dictionary(Of String, Object)) As SqliteCommand
-        Command = New SqliteCommand(sql, Db)
+        sql = Regex.Replace(sql, "(?<==\s*)'(true|false)'", Function(m) If(m.Length = 6, "1", "0"), RegexOptions.IgnoreCase)
+        sql = Regex.Replace(Regex.Replace(sql, "(?<='\s*)\+|\+(?=\s*')", "||"), "\bisnull\s*\(", "ifnull(", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\b(datediff|convert)\s*\(\s*(\w+(\s*\(\w+\))?)\s*,", "$1('$2',", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "(\[?\bwelvato\]?\.)?\[?\bdbo\]?\.", "", RegexOptions.IgnoreCase)
+        Command = New SqliteCommand(Regex.Replace(sql, "\bdelete\s+(?!from\b)", "delete from ", RegexOptions.IgnoreCase), Db)
         For Each p As KeyValuePair(Of String, Object) In params
-            Command.Parameters.AddWithValue(p.Key, p.Value)
+            Dim d As DateTime, v As Object = p.Value
+            If TypeOf v Is String AndAlso Regex.IsMatch(v, "^\d+[-/.]\d+[-/.]\d+") AndAlso DateTime.TryParse(v, d) Then v = d.ToString("yyyy-MM-dd HH:mm:ss.fff")
+            Command.Parameters.AddWithValue(p.Key, v)
         Next
+    End Function
+
+    ' T-SQL's getdate, datediff (in milliseconds, the suite's unit) and convert (style 1 of a date as
+    ' mm/dd/yy; otherwise the value) as SQLite functions; dates are text in ISO form.
+    <SqliteFunction(Name:="getdate", Arguments:=0, FuncType:=FunctionType.Scalar)>
+    Class GetDate : Inherits SqliteFunction
+        Public Overrides Function Invoke(a As Object()) As Object
+            Return Now.ToString("yyyy-MM-dd HH:mm:ss.fff")
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="datediff", Arguments:=3, FuncType:=FunctionType.Scalar)>
+    Class DateDiff : Inherits SqliteFunction
+        Public Overrides Function Invoke(a As Object()) As Object
+            Return CLng((ToDate(a(2)) - ToDate(a(1))).TotalMilliseconds)
+        End Function
+    End Class
+
+    <SqliteFunction(Name:="convert", Arguments:=-1, FuncType:=FunctionType.Scalar)>
+    Class ConvertTo : Inherits SqliteFunction
+        Public Overrides Function Invoke(a As Object()) As Object
+            If a.Length > 2 AndAlso a(2).ToString() = "1" Then Return ToDate(a(1)).ToString("MM/dd/yy")
+            Return a(1)
+        End Function
+    End Class
+
+    ' A time alone is on day 0 (as SQL Server's time on 1900-01-01); '' is day 0 at midnight.
+    Function ToDate(v As Object) As DateTime
+        DateTime.TryParse(v.ToString(), Nothing, Globalization.DateTimeStyles.NoCurrentDateDefault, ToDate)
     End Function
 
     ' COLMETADATA, a ROW per row and DONE (more, count). Each column's type is its first non-NULL
