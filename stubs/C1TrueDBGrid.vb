@@ -365,11 +365,16 @@ Namespace C1.Win.C1TrueDBGrid
             RaiseEvent AfterDelete(Me, EventArgs.Empty)
         End Sub
 
-        ''' <summary>The Delete key on selected rows (Mono raises no UserDeletingRow).</summary>
+        ''' <summary>The Delete key on selected rows (Mono raises no UserDeletingRow); a check box's click goes to its row at once.</summary>
         Private Class InnerGrid
             Inherits DataGridView
             Friend Event DeletingRows(ByVal e As CancelEventArgs)
             Friend Event DeletedRows()
+
+            Protected Overrides Sub OnCellContentClick(ByVal e As DataGridViewCellEventArgs)
+                MyBase.OnCellContentClick(e)
+                If TypeOf CurrentCell Is DataGridViewCheckBoxCell Then EndEdit()
+            End Sub
 
             Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
                 If e.KeyCode <> Keys.Delete OrElse Not AllowUserToDeleteRows OrElse SelectedRows.Count = 0 Then Return MyBase.ProcessDataGridViewKey(e)

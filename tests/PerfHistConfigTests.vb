@@ -103,6 +103,22 @@ Public Class PerfHistConfigTests
     End Sub
 
     <Fact>
+    Public Sub TheServersTabReportsARowTheServerRefusesAndSavesItOnceFilled()
+        Dim f = Cnfg(StandIn())
+        CallPrivate(f, "Load_Servers")
+        CType(GetField(f, "BindingNavigatorAddNewItem"), ToolStripButton).PerformClick()
+        Dim save As ToolStripButton = GetField(f, "SaveToolStripButton_Servers")
+        Dim refused = WithDialogs("MessageBoxForm", AddressOf save.PerformClick)
+        Dim row As DataRowView = CType(GetField(f, "BindingSource_Servers"), BindingSource).Current
+        row("WinServer") = "REFUSEDSRV" : row("WinServerEnabled") = True
+        Dim saved = WithDialogs("MessageBoxForm", AddressOf save.PerformClick)
+        CType(GetField(f, "BindingNavigatorDeleteItem"), ToolStripButton).PerformClick() ' the other tests find no servers
+        WithDialogs("MessageBoxForm", AddressOf save.PerformClick)
+        Assert.Contains(refused, Function(b) MessageText(b).Contains("NOT NULL constraint failed"))
+        Assert.Empty(saved)
+    End Sub
+
+    <Fact>
     Public Sub SettingsWindowOpensOnTheStandInAndShowsTheCollectorRunning()
         SetGlobals("strWELVATOServer", StandIn())
         WriteIni(AppDomain.CurrentDomain.BaseDirectory & "WELVATO.INI", StandIn(), ClosedPort())

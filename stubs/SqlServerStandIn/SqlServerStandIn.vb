@@ -12,7 +12,8 @@
 ' parameter, and a date sent as text in this machine's format, are bound as such (a batch that
 ' DECLAREs variables is still outside).
 ' Anything SQLite can't run (other T-SQL, TOP, system views, msdb, DMVs, other procedures), and bulk
-' load, gets a successful empty answer (DONE, no rows).
+' load, gets a successful empty answer (DONE, no rows); a broken constraint (NOT NULL, key) gets
+' SQL Server's error (515, 2627) with SQLite's message.
 ' A column is typed by its declared type where SQLite gives one (varchar(n) as nvarchar(4000)), else
 ' by its values. SqlClient's SET FMTONLY and SET NO_BROWSETABLE come out of the batch: FMTONLY ON
 ' answers with the columns only; NO_BROWSETABLE ON adds TABNAME and COLINFO (each column's table and
@@ -160,6 +161,10 @@ Module SqlServerStandIn
                 params(names(i)) = values(i)
             Next
             Return Run(values(0), params, &HFF, last)
+        Catch ex As SqliteException When ex.ErrorCode = SQLiteErrorCode.Constraint ' SQL Server's error: NULL in a NOT NULL column, or a duplicate key
+            Dim text As Byte() = Encoding.Unicode.GetBytes(ex.Message)
+            Return Join(Token(&HAA, Join(BitConverter.GetBytes(If(ex.Message.Contains("NOT NULL"), 515, 2627)), {1, 16}, BitConverter.GetBytes(CUShort(ex.Message.Length)), text,
+                                         BVarChar("SqlServerStandIn"), {0}, BitConverter.GetBytes(1))), Done(last, 2))
         Catch ex As Exception ' not SQLite's, or a parameter type not read here
             Return Done(last, 0)
         End Try
