@@ -60,12 +60,8 @@ Public Class PerfHistConfigTests
     <Fact>
     Public Sub SavingCountersSendsTheRowBuiltFromTheAddNewDropDowns()
         Dim f = Cnfg(StandIn())
-        ' The stand-in returns no columns, so the table is made as a real server's answer would make it.
-        Dim t As DataTable = CType(GetField(f, "DS"), DataSet).Tables.Add("ServerCounters")
-        For Each c As String In {"Server_Counter_ID", "WinServer", "Category", "Counter", "Instance"}
-            t.Columns.Add(c)
-        Next
         CallPrivate(f, "Load_Server_Counters")
+        Dim t As DataTable = CType(GetField(f, "DS"), DataSet).Tables("ServerCounters")
         Dim server As ComboBox = GetField(f, "CboACServers")
         server.Items.Add(".")
         server.SelectedIndex = 0
