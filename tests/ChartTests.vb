@@ -38,6 +38,7 @@ Public Class ChartTests
             Assert.Equal(0, s(7).PointData.Length)
         End Using
     End Sub
+
     <Fact>
     Public Sub ABaselineSavedThroughItsWindowIsReadBackByTheBaselineCharts()
         SetGlobals("strWELVATOServer", StandIn())

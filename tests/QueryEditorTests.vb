@@ -50,6 +50,7 @@ Public Class QueryEditorTests
             Assert.Same(GetField(editor, "RTextBox1"), GetField(editor, "TempRTextBox"))
         End Using
     End Sub
+
     <Fact>
     Public Sub AQuerySavedInTheSqlLibraryIsListedAgainWhenTheEditorReopens()
         Using editor As WELVATO_MyQuery_Editor = OpenEditor()

@@ -61,6 +61,7 @@ Public Class ServiceTests
         Assert.Equal("SQLB", GetField(servers.GetValue(2), "ServerName"))
         GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False ' the new database enables the collector
     End Sub
+
     <Fact>
     Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
         Dim cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
