@@ -24,7 +24,7 @@ Public Class ChartTests
     <Fact>
     Public Sub BaselineRefreshNamesTheCheckedOfItsEightSeriesAndSizesThemToTheRows()
         Using f As New PRIVENO.WELVATO_Baseline_Charts
-            SetField(f, "WELVATO_CN", New SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=10"))
+            SetField(f, "WELVATO_CN", WelvatoConnection())
             CType(GetField(f, "DTM_QryStartDate"), DateTimePicker).Value = #1/1/2020#
             CType(GetField(f, "DTM_QryEndDate"), DateTimePicker).Value = #1/2/2020#
             CType(GetField(f, "ChkCPUUsed"), CheckBox).Checked = True
@@ -42,7 +42,7 @@ Public Class ChartTests
     <Fact>
     Public Sub ABaselineSavedThroughItsWindowIsReadBackByTheBaselineCharts()
         SetGlobals("strWELVATOServer", StandIn())
-        Dim cn As New SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+        Dim cn As SqlConnection = WelvatoConnection()
         cn.Open()
         Using w As New PRIVENO.WELVATOBaseline, f As New PRIVENO.WELVATO_Baseline_Charts
             ' The run's results as a real server's answer makes them (the stand-in runs no baseline).

@@ -77,7 +77,7 @@ Public Class DBStatsTests
         Dim server As String = StandIn()
         SetGlobals("CurrentDBInstance", server, "CurrentDatabase", "WELVATO", "CurrentTimeOut", "5", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25),
                    "SQLMessage", "delete from WELVATO_Configuration where Setting <> ''")
-        Dim count As New Data.SqlClient.SqlCommand("select count(*) from WELVATO_Configuration", New Data.SqlClient.SqlConnection("Data Source=" & server & ";User ID=sa;Password=x"))
+        Dim count As New Data.SqlClient.SqlCommand("select count(*) from WELVATO_Configuration", WelvatoConnection())
         count.Connection.Open()
         Dim before As Integer = count.ExecuteScalar()
         Using box As New WELVATOMsgBox

@@ -148,7 +148,7 @@ Public Class MainWindowTests
     Public Sub InServiceModeAPassWithTheWelvatoServerDownLeavesPollingOnAndTheNextReadsTheScannersMessages()
         Dim main As WelvatoMain = StartMain()
         Try
-            Using cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+            Using cn As Data.SqlClient.SqlConnection = WelvatoConnection()
                 cn.Open()
                 Dim cmd As New Data.SqlClient.SqlCommand("insert into WELVATO_Server_Messages (ServerInstance, message_ID, ServerName, rank, Message) values (@s, 1, @s, 7, 'down')", cn)
                 cmd.Parameters.AddWithValue("@s", Down)

@@ -7,7 +7,7 @@ Public Class PerfHistConfigTests
     ''' <summary>The settings window with PerfCN and DS as its Load makes them before the loaders.</summary>
     Private Function Cnfg(ByVal server As String) As PRIVENO.WELVATO_Perf_Hist_Cnfg
         Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
-        SetField(f, "PerfCN", New SqlConnection("Data Source=" & server & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=5"))
+        SetField(f, "PerfCN", WelvatoConnection(server))
         SetField(f, "DS", New DataSet)
         Return f
     End Function

@@ -64,7 +64,7 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
-        Dim cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;User ID=sa;Password=x")
+        Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
         cn.Open()
         Dim id As Object = New Data.SqlClient.SqlCommand("insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
             "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn).ExecuteScalar()

@@ -120,7 +120,7 @@ Public Class SvrSetupTests
         timer.Enabled = False
         CType(GetField(svc, "Timer3"), Timers.Timer).Enabled = False
         ' The other tests' main windows poll as an application.
-        Using cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";User ID=sa;Password=x")
+        Using cn As Data.SqlClient.SqlConnection = WelvatoConnection()
             cn.Open()
             Call New Data.SqlClient.SqlCommand("update CalroZo_Configuration set RunWELVATOAsService = 0", cn).ExecuteNonQuery()
         End Using

@@ -94,6 +94,11 @@ Public Module TestHost
         Return "127.0.0.1," & StandInPort
     End Function
 
+    ''' <summary>A connection (SQL login) to the WELVATO database of a server, the stand-in unless another is named.</summary>
+    Public Function WelvatoConnection(Optional ByVal server As String = Nothing) As Data.SqlClient.SqlConnection
+        Return New Data.SqlClient.SqlConnection("Data Source=" & If(server, StandIn()) & ";Initial Catalog=WELVATO;User ID=sa;Password=x;Connect Timeout=5")
+    End Function
+
     ''' <summary>
     ''' Runs a service of the test output under mono-service as the README does, its lock file named
     ''' as the service-controller stand-in looks for it; gives the lock file.

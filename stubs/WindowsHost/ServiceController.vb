@@ -94,7 +94,7 @@ Namespace System.ServiceProcess
         ''' <summary>The suite's services installed on this machine.</summary>
         Public Shared Function GetServices(ByVal machineName As String) As ServiceController()
             If Not IsThisMachine(machineName) Then Throw New InvalidOperationException("Cannot open Service Control Manager on computer '" & machineName & "'. This operation might require other privileges.")
-            Return {"WELVATO Database Scanner", "WELVATO History Collector"}.Select(Function(n) New ServiceController With {.ServiceName = n, .MachineName = machineName}).Where(Function(s) Find(s.ServiceName) IsNot Nothing).ToArray()
+            Return Installed.Keys.Select(Function(n) New ServiceController With {.ServiceName = n, .MachineName = machineName}).Where(Function(s) Find(s.ServiceName) IsNot Nothing).ToArray()
         End Function
 
         Friend Shared Function IsThisMachine(ByVal name As String) As Boolean
