@@ -11,8 +11,11 @@ Public Module TestHost
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Sub New()
-        ' Beside the tests, not shared with other checkouts' runs, whose entries would take the same file names.
-        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "eventlog"))
+        ' Beside the tests, not shared with other checkouts' runs, whose entries would take the same file names;
+        ' emptied at each run, as on a new checkout (reading Mono's file log slows as it grows).
+        Dim log As String = Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "eventlog")
+        If Directory.Exists(log) Then Directory.Delete(log, True)
+        Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & log)
         ' xunit runs in the test host's own domain (xunit.runner.json), so the program finds an entry
         ' assembly; its base folder, where it reads WELVATO.INI, is pointed at the test's output.
         Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Flags).GetValue(AppDomain.CurrentDomain)
