@@ -63,4 +63,53 @@ Public Class QueryEditorTests
             Assert.Contains("DBList", CType(GetField(editor, "CboCol1"), ComboBox).Items.Cast(Of String)())
         End Using
     End Sub
+
+    ''' <summary>The editor on the stand-in's WELVATO database, with the tab's text.</summary>
+    Private Function OpenEditorOnWelvato(ByVal text As String) As WELVATO_MyQuery_Editor
+        OpenEditorOnWelvato = OpenEditor()
+        GetField(OpenEditorOnWelvato, "CboServer").SelectedItem = StandIn()
+        GetField(OpenEditorOnWelvato, "CboDatabase").Text = "WELVATO"
+        GetField(OpenEditorOnWelvato, "RTextBox1").Text = text
+    End Function
+
+    Private Function TipTwoRows() As Integer
+        Using cn As Data.SqlClient.SqlConnection = WelvatoConnection()
+            cn.Open()
+            Return New Data.SqlClient.SqlCommand("select count(*) from WELVATO_Tips where WELVATO_Tips_ID = 2", cn).ExecuteScalar()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ParseOfADeleteReportsItAndLeavesTheTableRows()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditorOnWelvato("delete from WELVATO_Tips where WELVATO_Tips_ID = 2")
+            GetField(editor, "ToolCmdParse").PerformClick()
+            Assert.Equal("Query parsed: no errors.", GetField(editor, "LblMessage").Text)
+        End Using
+        Assert.Equal(1, TipTwoRows())
+    End Sub
+
+    <Fact>
+    Public Sub PlanFillsTheGridWithThePlanRowsAndRunsNothing()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditorOnWelvato("delete from WELVATO_Tips where WELVATO_Tips_ID = 2")
+            GetField(editor, "ToolPlanGuide").PerformClick()
+            Dim plan As DataTable = GetField(editor, "DGMyQuery1").DataSource
+            Assert.Equal("delete from WELVATO_Tips where WELVATO_Tips_ID = 2", plan.Rows(0)("StmtText"))
+            Assert.Equal("Query plan: " & plan.Rows.Count & " rows.", GetField(editor, "LblMessage").Text)
+        End Using
+        Assert.Equal(1, TipTwoRows())
+    End Sub
+
+    <Fact>
+    Public Sub ATableNodeRightClickedShowsTheTableMenuAndSelectAllRowsRunsItsSelect()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditorOnWelvato("")
+            Dim tree As TreeView = GetField(editor, "TreeView1")
+            Dim node As TreeNode = tree.Nodes.Add("Tables (user)").Nodes.Add("[dbo].WELVATO_Tips")
+            node.Tag = "table"
+            CallPrivate(tree, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(node, MouseButtons.Right, 1, 20, 20))
+            Assert.True(GetField(editor, "MnuTable").Visible)
+            GetField(editor, "SelectAllToolStripMenuItem1").PerformClick()
+            Assert.Equal("select * from [dbo].WELVATO_Tips", GetField(editor, "RTextBox1").Text)
+            Assert.NotEmpty(CType(GetField(editor, "DGMyQuery1").DataSource, DataTable).Rows)
+        End Using
+    End Sub
 End Class

@@ -9,15 +9,11 @@ Partial Public Class WELVATO_MyQuery_Editor
     ''' as the form's other queries do, and leaves the grid as it was.
     ''' </summary>
     Private Sub ExecuteQuery() Handles ToolCmdExec.Click, ExecuteToolStripMenuItem.Click
-        Dim QueryText As String = TempRTextBox.Text
         Dim Results As New DataTable
         Dim DGMyQuery As C1.Win.C1TrueDBGrid.C1TrueDBGrid = TabPage1.Controls("DGMyQuery" & CurrentTabIndex)
 
-        If TempRTextBox.Selection.Length > 0 Then
-            QueryText = Mid(QueryText, TempRTextBox.Selection.Start + 1, TempRTextBox.Selection.Length)
-        End If
         Try
-            Dim da As New SqlDataAdapter(QueryText, "DATA SOURCE=" & CboServer.Text & ";INITIAL CATALOG=" & CboDatabase.Text & ";Integrated Security=True;Connect Timeout=10")
+            Dim da As New SqlDataAdapter(QueryText(), "DATA SOURCE=" & CboServer.Text & ";INITIAL CATALOG=" & CboDatabase.Text & ";Integrated Security=True;Connect Timeout=10")
             da.Fill(Results)
         Catch ex As Exception
             MsgBox("Problem running the query on server: " & CboServer.Text _
@@ -208,6 +204,148 @@ Partial Public Class WELVATO_MyQuery_Editor
         MyQueryDatabase = CboDatabase.Text
         MyQueryScript = TempRTextBox.Text
         CodeCheck.ShowDialog()
+    End Sub
+
+    ''' <summary>The current tab's text, or only its selected part, as Execute, Parse and Plan take it.</summary>
+    Private Function QueryText() As String
+        QueryText = TempRTextBox.Text
+        If TempRTextBox.Selection.Length > 0 Then
+            QueryText = Mid(QueryText, TempRTextBox.Selection.Start + 1, TempRTextBox.Selection.Length)
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Sends SetOption, then the tab's text (QueryText), on one connection to the server and database
+    ''' chosen above, and gives the text's first result set; after SET PARSEONLY ON or SET SHOWPLAN_ALL
+    ''' ON the text is not run. An error is shown in a message box, as ExecuteQuery does, and gives
+    ''' Nothing.
+    ''' </summary>
+    Private Function RunWithOption(ByVal SetOption As String) As DataTable
+        RunWithOption = New DataTable
+        Try
+            Using CN As New SqlConnection("DATA SOURCE=" & CboServer.Text & ";INITIAL CATALOG=" & CboDatabase.Text & ";Integrated Security=True;Connect Timeout=10")
+                CN.Open()
+                Dim Cmd As New SqlCommand(SetOption, CN)
+                Cmd.ExecuteNonQuery()
+                Dim da As New SqlDataAdapter(QueryText(), CN)
+                da.Fill(RunWithOption)
+            End Using
+        Catch ex As Exception
+            MsgBox("Problem running the query on server: " & CboServer.Text _
+            & " Database: " & CboDatabase.Text & " " & vbCrLf & "Error: " & ex.Message, , "ERROR")
+            Return Nothing
+        End Try
+    End Function
+
+    Private Sub ParseQuery() Handles ToolCmdParse.Click, ParseToolStripMenuItem.Click
+        If RunWithOption("set parseonly on") IsNot Nothing Then LblMessage.Text = "Query parsed: no errors."
+    End Sub
+
+    ''' <summary>
+    ''' The text's plan (SET SHOWPLAN_ALL ON, as WELVATOMsgBox's Show Plan gets it) in the tab's grid.
+    ''' </summary>
+    Private Sub PlanQuery() Handles ToolPlanGuide.Click, QueryPlanToolStripMenuItem.Click
+        Dim Plan As DataTable = RunWithOption("set showplan_all on")
+
+        If Plan Is Nothing Then Exit Sub
+        CType(TabPage1.Controls("DGMyQuery" & CurrentTabIndex), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource = Plan
+        TabControl1.SelectedTab = TabPage1
+        LblMessage.Text = "Query plan: " & Plan.Rows.Count & " rows."
+    End Sub
+
+    ''' <summary>
+    ''' A right-click on a table, view or procedure node (as the tree builder tags them) shows that
+    ''' kind's menu; nodeselected keeps the node's name, "[schema].name", for the menu's items.
+    ''' </summary>
+    Private Sub TreeView_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick, TreeView2.NodeMouseClick, TreeView3.NodeMouseClick, TreeView4.NodeMouseClick, TreeView5.NodeMouseClick, TreeView6.NodeMouseClick, TreeView7.NodeMouseClick, TreeView8.NodeMouseClick, TreeView9.NodeMouseClick, TreeView10.NodeMouseClick, TreeView11.NodeMouseClick, TreeView12.NodeMouseClick, TreeView13.NodeMouseClick, TreeView14.NodeMouseClick, TreeView15.NodeMouseClick, TreeView16.NodeMouseClick, TreeView17.NodeMouseClick, TreeView18.NodeMouseClick, TreeView19.NodeMouseClick, TreeView20.NodeMouseClick
+        If e.Button <> Windows.Forms.MouseButtons.Right Then Exit Sub
+        nodeselected = e.Node.Text
+        Select Case e.Node.Tag
+            Case "table"
+                MnuTable.Show(sender, e.Location)
+            Case "view"
+                MnuView.Show(sender, e.Location)
+            Case "procedure"
+                MenuProcedure.Show(sender, e.Location)
+        End Select
+    End Sub
+
+    Private Sub SelectAllToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllToolStripMenuItem1.Click, SelectAllToolStripMenuItem2.Click
+        TempRTextBox.Text = "select * from " & nodeselected
+        ExecuteQuery()
+    End Sub
+
+    Private Sub SelectTop1000ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectTop1000ToolStripMenuItem.Click
+        TempRTextBox.Text = "select top 1000 * from " & nodeselected
+        ExecuteQuery()
+    End Sub
+
+    Private Sub SelectTop100ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectTop100ToolStripMenuItem.Click
+        TempRTextBox.Text = "select top 100 * from " & nodeselected
+        ExecuteQuery()
+    End Sub
+
+    ''' <summary>
+    ''' Fills a table from strSQL, with @objname the node the object menu was opened on, on the server
+    ''' and database chosen above. An error is shown in a message box and gives Nothing.
+    ''' </summary>
+    Private Function ObjectTable(ByVal strSQL As String) As DataTable
+        ObjectTable = New DataTable
+        Try
+            Dim da As New SqlDataAdapter(strSQL, "DATA SOURCE=" & CboServer.Text & ";INITIAL CATALOG=" & CboDatabase.Text & ";Integrated Security=True;Connect Timeout=10")
+            da.SelectCommand.Parameters.AddWithValue("@objname", nodeselected)
+            da.Fill(ObjectTable)
+        Catch ex As Exception
+            MsgBox("Problem reading " & nodeselected & " on server: " & CboServer.Text _
+            & " Database: " & CboDatabase.Text & " " & vbCrLf & "Error: " & ex.Message, , "ERROR")
+            Return Nothing
+        End Try
+    End Function
+
+    Private Sub ShowIndexesToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowIndexesToolStripMenuItem.Click
+        Dim Indexes As DataTable = ObjectTable("exec sp_helpindex @objname")
+
+        If Indexes Is Nothing Then Exit Sub
+        CType(TabPage1.Controls("DGMyQuery" & CurrentTabIndex), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource = Indexes
+        TabControl1.SelectedTab = TabPage1
+        LblMessage.Text = "Indexes of " & nodeselected & ": " & Indexes.Rows.Count & " rows."
+    End Sub
+
+    ''' <summary>
+    ''' Writes the table's rows, through the tab's grid, tab separated under a line of column names
+    ''' to the file picked in SaveFileDialog1.
+    ''' </summary>
+    Private Sub ExportToFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToFileToolStripMenuItem.Click
+        Dim Rows As DataTable = ObjectTable("select * from " & nodeselected)
+        Dim DGMyQuery As C1.Win.C1TrueDBGrid.C1TrueDBGrid = TabPage1.Controls("DGMyQuery" & CurrentTabIndex)
+
+        If Rows Is Nothing Then Exit Sub
+        If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Try
+                DGMyQuery.DataSource = Rows
+                DGMyQuery.ExportToDelimitedFile(SaveFileDialog1.FileName, C1.Win.C1TrueDBGrid.RowSelectorEnum.AllRows, vbTab, "", "", True)
+            Catch ex As Exception
+                MsgBox("Unable to export to file ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
+            End Try
+            LblMessage.Text = "File: " & SaveFileDialog1.FileName & " Saved."
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Puts the view's or procedure's definition (sp_helptext: a row for each line) into the editor
+    ''' of a new tab.
+    ''' </summary>
+    Private Sub ModifyToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ModifyToolStripMenuItem.Click, ModifyToolStripMenuItem1.Click
+        Dim Definition As DataTable = ObjectTable("exec sp_helptext @objname")
+        Dim strText As String = ""
+
+        If Definition Is Nothing Then Exit Sub
+        For Each Row As DataRow In Definition.Rows
+            strText = strText & Row(0)
+        Next
+        ToolStripBtnAddTab.PerformClick()
+        TempRTextBox.Text = strText
     End Sub
 
 End Class

@@ -19,7 +19,8 @@
 ' answers with the columns only; NO_BROWSETABLE ON adds TABNAME and COLINFO (each column's table and
 ' whether it is in the primary key), so SqlCommandBuilder can make its commands. SET SHOWPLAN_ALL
 ' ON/OFF holds for the connection: while on, statements are not run and the answer is their plan
-' (SQLite's EXPLAIN QUERY PLAN as StmtText, StmtId, NodeId, Parent).
+' (SQLite's EXPLAIN QUERY PLAN as StmtText, StmtId, NodeId, Parent). SET PARSEONLY ON/OFF holds the
+' same way: while on, statements are not run and the answer is DONE alone.
 ' The database is the file given second on the command line, or WELVATO-<port>.db beside the exe; a
 ' database without tables first gets WELVATO.sql (the WELVATO tables and the rows the program's own
 ' table creation inserts).
@@ -34,8 +35,8 @@ Imports Mono.Data.Sqlite
 
 Module SqlServerStandIn
     Dim Db As SqliteConnection
-    ' Per connection (each has its own thread): SET SHOWPLAN_ALL, and browse mode for this batch.
-    <ThreadStatic> Dim ShowPlan, Browse As Boolean
+    ' Per connection (each has its own thread): SET SHOWPLAN_ALL, SET PARSEONLY, and browse mode for this batch.
+    <ThreadStatic> Dim ShowPlan, ParseOnly, Browse As Boolean
 
     Sub Main(args As String())
         Dim dbFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO-" & args(0) & ".db")
@@ -100,7 +101,7 @@ Module SqlServerStandIn
             If Not ReadFull(s, head, 8) Then Return Nothing
             type = head(0)
             Dim data(head(2) * 256 + head(3) - 9) As Byte
-            If (head(1) And &H18) <> 0 Then ShowPlan = False ' the pool's reset of a connection
+            If (head(1) And &H18) <> 0 Then ShowPlan = False : ParseOnly = False ' the pool's reset of a connection
             If Not ReadFull(s, data, data.Length) Then Return Nothing
             body.Write(data, 0, data.Length)
         Loop Until (head(1) And 1) = 1
@@ -230,6 +231,9 @@ Module SqlServerStandIn
         sql = Regex.Replace(sql, "\bset\s+(fmtonly|no_browsetable)\s+o(n|ff)\b\s*;?", "", RegexOptions.IgnoreCase)
         Dim plan As Match = Regex.Match(sql, "^\s*set\s+showplan_all\s+(on|off)\b\s*;?", RegexOptions.IgnoreCase)
         If plan.Success Then ShowPlan = plan.Groups(1).Value.ToLower() = "on" : sql = sql.Substring(plan.Length)
+        Dim parse As Match = Regex.Match(sql, "^\s*set\s+parseonly\s+(on|off)\b\s*;?", RegexOptions.IgnoreCase)
+        If parse.Success Then ParseOnly = parse.Groups(1).Value.ToLower() = "on" : sql = sql.Substring(parse.Length)
+        If ParseOnly Then Return Done(last, &H10)
         sql = Regex.Replace(sql, "^\s*use\s+\[?welvato\]?\s*;?", "", RegexOptions.IgnoreCase)
         Dim out As New MemoryStream()
         SyncLock Db
