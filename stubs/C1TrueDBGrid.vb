@@ -270,6 +270,12 @@ Namespace C1.Win.C1TrueDBGrid
             m_cm.Position = m_cm.Count - 1
         End Sub
 
+        ''' <summary>Gives the column the width that shows its caption and all its cells (Mono's GetPreferredWidth gives 5).</summary>
+        Friend Sub SizeToContent(ByVal col As C1DataColumn)
+            g.AutoResizeColumn(Columns.IndexOf(col), DataGridViewAutoSizeColumnMode.AllCells)
+            col.Width = g.Columns(Columns.IndexOf(col)).Width
+        End Sub
+
         Friend Function CellValue(ByVal row As Integer, ByVal col As C1DataColumn) As Object
             If m_cm Is Nothing OrElse row < 0 OrElse row >= m_cm.Count Then Return Nothing
             Return col.Prop.GetValue(m_cm.List(row))
@@ -465,6 +471,11 @@ Namespace C1.Win.C1TrueDBGrid
                 m_grid.ApplyLayout()
             End Set
         End Property
+
+        ''' <summary>Sizes the column to its content.</summary>
+        Public Sub AutoSize()
+            m_grid.SizeToContent(m_col)
+        End Sub
 
         Public WriteOnly Property Locked As Boolean
             Set(ByVal value As Boolean)

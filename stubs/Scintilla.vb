@@ -9,6 +9,9 @@ Namespace ScintillaNET
         SelectAll
         ShowFind
         ZoomIn
+        ZoomOut
+        LineComment
+        LineUncomment
     End Enum
 
     Public Class Scintilla
@@ -35,6 +38,22 @@ Namespace ScintillaNET
                 Case BindableCommand.Paste : t.Paste()
                 Case BindableCommand.SelectAll : t.SelectAll()
                 Case BindableCommand.ZoomIn : t.Font = New Font(t.Font.FontFamily, t.Font.Size + 1)
+                Case BindableCommand.ZoomOut : t.Font = New Font(t.Font.FontFamily, Math.Max(1, t.Font.Size - 1))
+                Case BindableCommand.LineComment, BindableCommand.LineUncomment
+                    ' SQL's line comment "--" goes before, or comes off the start of, each line the
+                    ' selection touches (the caret's line when nothing is selected).
+                    Dim first = t.GetLineFromCharIndex(t.Selection.Start), last = t.GetLineFromCharIndex(t.Selection.Start + t.Selection.Length)
+                    Dim fromEnd = t.TextLength - t.Selection.Start - t.Selection.Length, selected = t.Selection.Length > 0
+                    For i = last To first Step -1
+                        Dim p = t.GetFirstCharIndexFromLine(i)
+                        If command = BindableCommand.LineComment Then
+                            t.Select(p, 0) : t.SelectedText = "--"
+                        ElseIf String.CompareOrdinal(t.Text, p, "--", 0, 2) = 0 Then
+                            t.Select(p, 2) : t.SelectedText = ""
+                        End If
+                    Next
+                    Dim start = If(selected, t.GetFirstCharIndexFromLine(first), t.TextLength - fromEnd)
+                    t.Select(start, t.TextLength - fromEnd - start)
                 Case BindableCommand.ShowFind
                     ' A plain find prompt: selects the next match after the current selection.
                     Dim what = InputBox("Find what:", "Find")
@@ -60,7 +79,8 @@ Namespace ScintillaNET
 
         Public Property Length As Integer
             Get
-                Return t.SelectionLength
+                ' Mono's SelectionLength counts each line break in the selection twice.
+                Return t.SelectedText.Length
             End Get
             Set(value As Integer)
                 t.SelectionLength = value

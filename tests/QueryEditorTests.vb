@@ -63,4 +63,17 @@ Public Class QueryEditorTests
             Assert.Contains("DBList", CType(GetField(editor, "CboCol1"), ComboBox).Items.Cast(Of String)())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CommentThenUncommentOfTwoSelectedLinesGivesTheTextBack()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditor()
+            Dim text As RichTextBox = GetField(editor, "RTextBox1")
+            text.Text = "select 1" & vbLf & "select 2" & vbLf & "select 3"
+            text.Select(0, 17)
+            GetField(editor, "ToolCommentOut").PerformClick()
+            Assert.Equal("--select 1" & vbLf & "--select 2" & vbLf & "select 3", text.Text)
+            GetField(editor, "ToolRemovecomment").PerformClick()
+            Assert.Equal("select 1" & vbLf & "select 2" & vbLf & "select 3", text.Text)
+        End Using
+    End Sub
 End Class

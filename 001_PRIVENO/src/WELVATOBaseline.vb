@@ -1489,4 +1489,8 @@ TheExit:
 
     End Sub
 
+    Private Sub ExitToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem1.Click
+        Me.Close()
+    End Sub
+
 End Class

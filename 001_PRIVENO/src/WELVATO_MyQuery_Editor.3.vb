@@ -574,5 +574,62 @@ Partial Public Class WELVATO_MyQuery_Editor
     Private Sub ZoomInToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomInToolStripMenuItem.Click, ToolStripZoomIN.Click
         TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.ZoomIn)
     End Sub
+    Private Sub ZoomOutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomOutToolStripMenuItem.Click, ToolStripZoomOut.Click
+        TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.ZoomOut)
+    End Sub
+    Private Sub ToolCommentOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolCommentOut.Click
+        TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.LineComment)
+    End Sub
+    Private Sub ToolRemovecomment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolRemovecomment.Click
+        TempRTextBox.Commands.Execute(ScintillaNET.BindableCommand.LineUncomment)
+    End Sub
+
+    ''' <summary>
+    ''' The tree buttons move the split between the current tab's tree and its editor: the tree's
+    ''' width, by 20 or all the way.
+    ''' </summary>
+    Private Sub cmdTreeLeftAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTreeLeftAll.Click
+        Trees(CurrentTabIndex - 1).Width = 0
+    End Sub
+    Private Sub CmdTreeLeft20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdTreeLeft20.Click
+        Trees(CurrentTabIndex - 1).Width = Trees(CurrentTabIndex - 1).Width - 20
+    End Sub
+    Private Sub CmdTreeRight20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdTreeRight20.Click
+        Trees(CurrentTabIndex - 1).Width = Trees(CurrentTabIndex - 1).Width + 20
+    End Sub
+    Private Sub CmdTreeRightall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdTreeRightall.Click
+        Trees(CurrentTabIndex - 1).Width = TabControl2.SelectedTab.ClientSize.Width
+    End Sub
+
+    Private Sub CmdAutoSizeColumn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdAutoSizeColumn.Click
+        Dim DGMyQuery As C1.Win.C1TrueDBGrid.C1TrueDBGrid = TabPage1.Controls("DGMyQuery" & CurrentTabIndex)
+        For x As Integer = 0 To DGMyQuery.Columns.Count - 1
+            DGMyQuery.Splits(0).DisplayColumns(x).AutoSize()
+        Next
+    End Sub
+    Private Sub CmdSetColWidth100_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSetColWidth100.Click
+        Dim DGMyQuery As C1.Win.C1TrueDBGrid.C1TrueDBGrid = TabPage1.Controls("DGMyQuery" & CurrentTabIndex)
+        For x As Integer = 0 To DGMyQuery.Columns.Count - 1
+            DGMyQuery.Splits(0).DisplayColumns(x).Width = 100
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The three help items open the help PDF, as the other windows' help items do.
+    ''' </summary>
+    Private Sub AdministratorsGuideToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AdministratorsGuideToolStripMenuItem.Click, MyQueryHelpToolStripMenuItem.Click, CommandHelpToolStripMenuItem.Click
+        Dim ProgramFiles As String
+        Try
+            ProgramFiles = System.Environment.CurrentDirectory
+            System.Diagnostics.Process.Start(ProgramFiles & "\WELVATOHelp.pdf")
+        Catch ex As Exception
+            Try
+                ProgramFiles = System.AppDomain.CurrentDomain.BaseDirectory
+                System.Diagnostics.Process.Start(ProgramFiles & "WELVATOHelp.pdf")
+            Catch exp As Exception
+                MsgBox("Unable to locate or open WELVATOHelp.pdf ERROR: " & exp.Message, MsgBoxStyle.OkOnly, "Non Critical ERROR")
+            End Try
+        End Try
+    End Sub
 
 End Class

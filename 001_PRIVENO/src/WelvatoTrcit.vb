@@ -1482,4 +1482,19 @@ Public Class WelvatoTrcit
         End If
     End Sub
 
+    Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
+        Dim ProgramFiles As String
+        Try
+            ProgramFiles = System.Environment.CurrentDirectory
+            System.Diagnostics.Process.Start(ProgramFiles & "\WELVATOHelp.pdf")
+        Catch ex As Exception
+            Try
+                ProgramFiles = System.AppDomain.CurrentDomain.BaseDirectory
+                System.Diagnostics.Process.Start(ProgramFiles & "WELVATOHelp.pdf")
+            Catch exp As Exception
+                MsgBox("Unable to locate or open WELVATOHelp.pdf ERROR: " & exp.Message, MsgBoxStyle.OkOnly, "Non Critical ERROR")
+            End Try
+        End Try
+    End Sub
+
 End Class
