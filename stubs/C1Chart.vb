@@ -1,5 +1,6 @@
 ' Stand-in for ComponentOne's C1.Win.C1Chart 2D chart (no registry serves it): keeps every value the
-' code sets (series data, axes, labels, header) and draws each series as a plain line.
+' code sets (series data, axes, labels, header, line fit and symbols) and draws each series with its line
+' fit (straight, spline or Bezier) and its symbols (a small square at each point unless set to None).
 ' PropBag is kept as a string and carries no layout, so a series exists once the code reaches its index,
 ' and a write past the end of a data array grows it (the layout would have sized it).
 Imports System.ComponentModel
@@ -20,6 +21,17 @@ Namespace C1.Win.C1Chart
 
     Public Enum LabelCompassEnum
         North
+    End Enum
+
+    Public Enum FitTypeEnum
+        Line
+        Spline
+        Beziers
+    End Enum
+
+    Public Enum SymbolShapeEnum
+        None
+        Box
     End Enum
 
     Public Class C1Chart
@@ -87,14 +99,16 @@ Namespace C1.Win.C1Chart
                 Next
             End Using
             g.SetClip(r)
+            ' Each run of set points is joined as the series' FitType says; an empty point ends a run.
             For n = 0 To all.Count - 1
                 Using p As New Pen(Colors(n Mod Colors.Length), 2)
-                    Dim last As PointF? = Nothing
-                    For i = 0 To all(n).Xs.Count - 1
-                        Dim q = Pt(all(n), i, r, x0, x1, y0, y1)
-                        If q.HasValue Then g.FillRectangle(p.Brush, q.Value.X - 2, q.Value.Y - 2, 4, 4)
-                        If q.HasValue AndAlso last.HasValue Then g.DrawLine(p, last.Value, q.Value)
-                        last = q
+                    Dim run As New List(Of PointF)
+                    For i = 0 To all(n).Xs.Count
+                        Dim q = If(i < all(n).Xs.Count, Pt(all(n), i, r, x0, x1, y0, y1), Nothing)
+                        If q.HasValue Then run.Add(q.Value)
+                        If q.HasValue AndAlso all(n).SymbolStyle.Shape = SymbolShapeEnum.Box Then g.FillRectangle(p.Brush, q.Value.X - 2, q.Value.Y - 2, 4, 4)
+                        If Not q.HasValue AndAlso run.Count > 1 Then DrawFit(g, p, all(n).FitType, run.ToArray())
+                        If Not q.HasValue Then run.Clear()
                     Next
                 End Using
             Next
@@ -108,6 +122,24 @@ Namespace C1.Win.C1Chart
                     If q.HasValue Then g.DrawString(l.Text, Font, f, q.Value.X, q.Value.Y - l.Offset)
                 Next
             End Using
+        End Sub
+
+        ' Line joins the points with straight lines, Spline with a curve through them, Beziers with a
+        ' curve that each point pulls toward itself: from mid-point to mid-point of the segments.
+        Private Sub DrawFit(g As Graphics, p As Pen, fit As FitTypeEnum, pts As PointF())
+            If fit = FitTypeEnum.Spline Then
+                g.DrawCurve(p, pts)
+            ElseIf fit = FitTypeEnum.Beziers Then
+                Dim a = pts(0)
+                For i = 1 To pts.Length - 2
+                    Dim b As New PointF((pts(i).X + pts(i + 1).X) / 2, (pts(i).Y + pts(i + 1).Y) / 2)
+                    g.DrawBezier(p, a, New PointF((a.X + 2 * pts(i).X) / 3, (a.Y + 2 * pts(i).Y) / 3), New PointF((b.X + 2 * pts(i).X) / 3, (b.Y + 2 * pts(i).Y) / 3), b)
+                    a = b
+                Next
+                g.DrawLine(p, a, pts(pts.Length - 1))
+            Else
+                g.DrawLines(p, pts)
+            End If
         End Sub
     End Class
 
@@ -149,6 +181,14 @@ Namespace C1.Win.C1Chart
                 Return Items(i)
             End Get
         End Property
+
+        Public Function AddNewSeries() As ChartDataSeries
+            Return Item(Items.Count)
+        End Function
+
+        Public Sub Clear()
+            Items.Clear() : c.Invalidate()
+        End Sub
     End Class
 
     ' X and Y values of the points; PointData, X and Y are three views of them.
@@ -159,10 +199,40 @@ Namespace C1.Win.C1Chart
         Public ReadOnly Property PointData As ChartDataArray
         Public ReadOnly Property X As ChartDataArray
         Public ReadOnly Property Y As ChartDataArray
+        Public ReadOnly Property SymbolStyle As ChartSymbolStyle
+        Private FitV As FitTypeEnum
         Friend Sub New(c As C1Chart)
             Chart = c
             PointData = New ChartDataArray(Me, 0) : X = New ChartDataArray(Me, 1) : Y = New ChartDataArray(Me, 2)
+            SymbolStyle = New ChartSymbolStyle(c)
         End Sub
+
+        Public Property FitType As FitTypeEnum
+            Get
+                Return FitV
+            End Get
+            Set(value As FitTypeEnum)
+                FitV = value : Chart.Invalidate()
+            End Set
+        End Property
+    End Class
+
+    ' A series' points are marked by a small square (Box) or not at all (None).
+    Public Class ChartSymbolStyle
+        Private ReadOnly c As C1Chart
+        Private ShapeV As SymbolShapeEnum = SymbolShapeEnum.Box
+        Friend Sub New(c As C1Chart)
+            Me.c = c
+        End Sub
+
+        Public Property Shape As SymbolShapeEnum
+            Get
+                Return ShapeV
+            End Get
+            Set(value As SymbolShapeEnum)
+                ShapeV = value : c.Invalidate()
+            End Set
+        End Property
     End Class
 
     Public Class ChartDataArray
@@ -223,9 +293,8 @@ Namespace C1.Win.C1Chart
 
     Public Class Axis
         Private ReadOnly c As C1Chart
-        Private MaxV As Double
+        Private MaxV As Double, AutoMaxV As Boolean = True
         Friend MinV As Double, MinSet As Boolean
-        Public Property AutoMax As Boolean = True
         Public Property AnnotationRotation As Integer
         Public ReadOnly Property ScrollBar As New AxisScrollBar
         Public ReadOnly Property ValueLabels As New ValueLabelsCollection
@@ -240,6 +309,15 @@ Namespace C1.Win.C1Chart
             End Get
             Set(value As Double)
                 MaxV = value : AutoMax = False : c.Invalidate()
+            End Set
+        End Property
+
+        Public Property AutoMax As Boolean
+            Get
+                Return AutoMaxV
+            End Get
+            Set(value As Boolean)
+                AutoMaxV = value : c.Invalidate()
             End Set
         End Property
 

@@ -147,4 +147,56 @@ Public Class PerfHistConfigTests
             f.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AScaleChoiceSetsTheYAxisOfItsOwnChart()
+        SetGlobals("strWELVATOServer", StandIn())
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        WithDialogs("MessageBoxForm", AddressOf f.Show)
+        Dim history As C1.Win.C1Chart.Axis = CType(GetField(f, "C1Chart1"), C1.Win.C1Chart.C1Chart).ChartArea.AxisY
+        CType(GetField(f, "Rdo10000"), RadioButton).Checked = True
+        Assert.False(history.AutoMax)
+        Assert.Equal(10000.0, history.Max)
+        Assert.True(CType(GetField(f, "C1ChartQry"), C1.Win.C1Chart.C1Chart).ChartArea.AxisY.AutoMax)
+        CType(GetField(f, "RdoMax"), RadioButton).Checked = True
+        Assert.True(history.AutoMax)
+        f.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub QueryHistoryListsAndChartsTheCollectedQueriesAndShowsThePickedOne()
+        SetGlobals("strWELVATOServer", StandIn())
+        Dim cn As SqlConnection = WelvatoConnection()
+        cn.Open()
+        ' Rows as the collector's T2 inserts them (WELVATO_PerfHist.2.vb): one query collected twice, another once.
+        Dim ins As New SqlCommand("insert into WELVATO_Perfmon_Query_Impact_History (impact,last_logical_read, last_logical_write,last_worker_time,last_elapsed_time,sql_text,insertDate,Database_Name,server_name,last_execute_date)  values (@impact,@last_logical_read,@last_logical_write,@last_worker_time,@last_elapsed_time,@sql_text,@insertDate,@Database_Name,@server_name,@last_execute_date)", cn)
+        Dim names() As String = {"@impact", "@last_logical_read", "@last_logical_write", "@last_worker_time", "@last_elapsed_time", "@sql_text", "@insertDate", "@Database_Name", "@server_name", "@last_execute_date"}
+        For Each v As Object() In {New Object() {300, 300, 0, 600, 700, "select a" & vbLf & "from t", Now.AddMinutes(-20), "master", "SQLQH", Now.AddMinutes(-21)},
+                                   New Object() {500, 900, 0, 600, 800, "select a" & vbLf & "from t", Now.AddMinutes(-10), "master", "SQLQH", Now.AddMinutes(-11)},
+                                   New Object() {700, 100, 1000, 1000, 1200, "update t set a = 1", Now.AddMinutes(-10), "DYNAMIC", "SQLQH", Now.AddMinutes(-12)}}
+            ins.Parameters.Clear()
+            For i As Integer = 0 To 9 : ins.Parameters.AddWithValue(names(i), v(i)) : Next
+            ins.ExecuteNonQuery()
+        Next
+        Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+        WithDialogs("MessageBoxForm", AddressOf f.Show)
+        CType(GetField(f, "Tab_Control"), TabControl).SelectedTab = GetField(f, "TabJobHist")
+        GetField(f, "CboQryServers").Text = "SQLQH"
+        For Each p As String In {"DTM_QryStartDate", "DTM_QryStartTime"} : CType(GetField(f, p), DateTimePicker).Value = Now.AddHours(-1) : Next
+        For Each p As String In {"DTM_QryEndDate", "DTM_QryEndTime"} : CType(GetField(f, p), DateTimePicker).Value = Now.AddHours(1) : Next
+        Assert.Empty(WithDialogs("MessageBoxForm", Sub() CType(GetField(f, "CmdQryRefresh"), Button).PerformClick()))
+        Dim s As Object = CType(GetField(f, "C1ChartQry"), C1.Win.C1Chart.C1Chart).ChartGroups(0).ChartData.SeriesList
+        Assert.Equal({300.0, 500.0}, {s(0).Y(0), s(0).Y(1)})
+        Assert.Equal({700.0}, {s(1).Y(0)})
+        Assert.Equal({"Query 1  master", "Query 2  DYNAMIC", ""}, CType(GetField(f, "QryHistRichTextBox"), RichTextBox).Lines)
+        Dim listed As RichTextBox = GetField(f, "QryHistRichTextBox2")
+        Assert.StartsWith("Query 2  ", listed.Lines(2))
+        Assert.EndsWith("Impact 700  Reads 100  Writes 1000  Worker 1000  Elapsed 1200  update t set a = 1", listed.Lines(2))
+        listed.SelectionStart = listed.GetFirstCharIndexFromLine(1)
+        CType(GetField(f, "ShowQueryToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+        Dim shown = Application.OpenForms.OfType(Of PRIVENO.WELVATOMsgBox2).Last()
+        Assert.Equal("select a" & vbLf & "from t", CType(GetField(shown, "RichTextBox1"), RichTextBox).Text)
+        shown.Dispose()
+        f.Dispose()
+    End Sub
 End Class

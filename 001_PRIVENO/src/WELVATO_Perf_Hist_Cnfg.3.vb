@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.ServiceProcess
+Imports C1.Win.C1Chart
 
 Partial Public Class WELVATO_Perf_Hist_Cnfg
     Inherits System.Windows.Forms.Form
@@ -248,6 +249,96 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         Catch ex As Exception
             MsgBox("Problem loading the performance history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Scale, on both charts: each figure fixes the chart's Y axis maximum, as the baseline charts'
+    ''' scale does, and Auto returns it to the highest value drawn. CheckedChanged comes for the
+    ''' button cleared too, so only the one checked acts; MaxAxisY holds its text without commas.
+    ''' </summary>
+    Private Sub RdoScale_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rdo100.CheckedChanged, Rdo500.CheckedChanged, Rdo1000.CheckedChanged, Rdo10000.CheckedChanged, Rdo100000.CheckedChanged, Rdo1000000.CheckedChanged, Rdo10000000.CheckedChanged, RdoMax.CheckedChanged, RdoQry100.CheckedChanged, RdoQry500.CheckedChanged, RdoQry1000.CheckedChanged, RdoQry10000.CheckedChanged, RdoQry100000.CheckedChanged, RdoQry1000000.CheckedChanged, RdoQry10000000.CheckedChanged, RdoQry100000000.CheckedChanged, RdoQryAuto.CheckedChanged
+        Dim Chart As C1Chart = If(GrpScale.Contains(sender), C1Chart1, C1ChartQry)
+        If Not CType(sender, RadioButton).Checked Then Exit Sub
+        MaxAxisY = CType(sender, RadioButton).Text.Replace(",", "")
+        If sender Is RdoMax Or sender Is RdoQryAuto Then
+            Chart.ChartArea.AxisY.AutoMax = True
+        Else
+            Chart.ChartArea.AxisY.Max = CDbl(MaxAxisY)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Line and Symbols set how the four history series are drawn: Normal joins the readings with
+    ''' straight lines, Smooth with a curve through them, Magnetic with a curve they pull toward
+    ''' them; Symbols marks each reading. They hold over Refresh, which sets only the data.
+    ''' </summary>
+    Private Sub RdoLine_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RdoLineNormal.CheckedChanged, RdoLineSmooth.CheckedChanged, RdoLineMagnetic.CheckedChanged, ChkSymbols.CheckedChanged
+        For i As Integer = 0 To 3
+            With C1Chart1.ChartGroups(0).ChartData.SeriesList(i)
+                .FitType = If(RdoLineSmooth.Checked, FitTypeEnum.Spline, If(RdoLineMagnetic.Checked, FitTypeEnum.Beziers, FitTypeEnum.Line))
+                .SymbolStyle.Shape = If(ChkSymbols.Checked, SymbolShapeEnum.Box, SymbolShapeEnum.None)
+            End With
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Reads the query history the collector wrote for the SQL Server picked, between the start and
+    ''' end date and time, and draws one series per query (its text and database): its impact at
+    ''' each collection, X the collection's date as an OLE date. QryHistRichTextBox names the series,
+    ''' QryHistRichTextBox2 gives each row's figures and query on one line. QueryText keeps each
+    ''' series' text and database, QueryText2 each line's whole text and series for Show Query.
+    ''' </summary>
+    Private Sub CmdQryRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdQryRefresh.Click
+        Dim QryCMD As New SqlCommand("select sql_text, Database_Name, InsertDate, impact, last_logical_read, last_logical_write, last_worker_time, last_elapsed_time from WELVATO_Perfmon_Query_Impact_History where Server_name = @Server_name and InsertDate between @StartDate and @EndDate order by sql_text, Database_Name, InsertDate", PerfCN)
+        Dim DT As New DataTable
+        Dim Series As ChartDataSeries = Nothing
+        Dim q As Integer = -1
+        Try
+            QryCMD.Parameters.AddWithValue("@Server_name", CboQryServers.Text)
+            QryCMD.Parameters.AddWithValue("@StartDate", DTM_QryStartDate.Value.Date + DTM_QryStartTime.Value.TimeOfDay)
+            QryCMD.Parameters.AddWithValue("@EndDate", DTM_QryEndDate.Value.Date + DTM_QryEndTime.Value.TimeOfDay)
+            DT.Load(QryCMD.ExecuteReader())
+            ReDim QueryText(1, DT.Rows.Count)
+            ReDim QueryText2(1, DT.Rows.Count)
+            C1ChartQry.ChartGroups(0).ChartData.SeriesList.Clear()
+            QryHistRichTextBox.Clear()
+            QryHistRichTextBox2.Clear()
+            For r As Integer = 0 To DT.Rows.Count - 1
+                With DT.Rows(r)
+                    If q < 0 OrElse .Item("sql_text") <> QueryText(0, q) OrElse .Item("Database_Name") <> QueryText(1, q) Then
+                        q = q + 1
+                        QueryText(0, q) = .Item("sql_text")
+                        QueryText(1, q) = .Item("Database_Name")
+                        Series = C1ChartQry.ChartGroups(0).ChartData.SeriesList.AddNewSeries()
+                        Series.Label = "Query " & q + 1
+                        QryHistRichTextBox.AppendText(Series.Label & "  " & QueryText(1, q) & vbLf)
+                    End If
+                    Series.X.Length = Series.X.Length + 1
+                    Series.Y.Length = Series.X.Length
+                    Series.X(Series.X.Length - 1) = CDate(.Item("InsertDate")).ToOADate()
+                    Series.Y(Series.Y.Length - 1) = CDbl(.Item("impact"))
+                    QueryText2(0, r) = .Item("sql_text")
+                    QueryText2(1, r) = Series.Label & "  " & QueryText(1, q)
+                    QryHistRichTextBox2.AppendText(Series.Label & "  " & .Item("InsertDate") & "  Impact " & .Item("impact") & "  Reads " & .Item("last_logical_read") & "  Writes " & .Item("last_logical_write") & "  Worker " & .Item("last_worker_time") & "  Elapsed " & .Item("last_elapsed_time") & "  " & .Item("sql_text").Replace(vbCr, " ").Replace(vbLf, " ") & vbLf)
+                End With
+            Next
+            blnC1ChartQry_Loaded = True
+        Catch ex As Exception
+            MsgBox("Problem loading the query history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the whole text of the query on the line of QryHistRichTextBox2 that holds the caret,
+    ''' in the window that shows a query's text elsewhere, once Refresh has listed the queries.
+    ''' </summary>
+    Private Sub ShowQueryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowQueryToolStripMenuItem.Click
+        Dim Line As Integer = QryHistRichTextBox2.GetLineFromCharIndex(QryHistRichTextBox2.SelectionStart)
+        If Not blnC1ChartQry_Loaded Then Exit Sub
+        SQLMessage = QueryText2(0, Line)
+        Dim WelvatoTSQL As New WELVATOMsgBox2
+        WelvatoTSQL.Text = QueryText2(1, Line)
+        WelvatoTSQL.Show()
     End Sub
 
 End Class
