@@ -147,4 +147,45 @@ Public Class PerfHistConfigTests
             f.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ClearPerformanceDataEmptiesTheHistoryAfterYesAndKeepsItAfterNo()
+        Dim f = Cnfg(StandIn())
+        Dim cn As SqlConnection = GetField(f, "PerfCN")
+        cn.Open()
+        Call New SqlCommand("insert into WELVATO_Perfmon_Data_History values (0, getdate(), 1)", cn).ExecuteNonQuery()
+        Dim count As New SqlCommand("select count(*) from WELVATO_Perfmon_Data_History", cn)
+        Dim before As Integer = count.ExecuteScalar()
+        WithDialogs("MessageBoxForm", Sub() CallPrivate(f, "CmdClearPerformanceData_Click", Nothing, EventArgs.Empty), Sub(box) box.DialogResult = DialogResult.No)
+        Dim afterNo As Integer = count.ExecuteScalar()
+        WithDialogs("MessageBoxForm", Sub() CallPrivate(f, "CmdClearPerformanceData_Click", Nothing, EventArgs.Empty), Sub(box) box.DialogResult = DialogResult.Yes)
+        Assert.Equal(before, afterNo)
+        Assert.Equal(0, count.ExecuteScalar())
+    End Sub
+
+    <Fact>
+    Public Sub RefreshGridShowsAServerAddedInTheDatabaseSinceTheWindowOpened()
+        Dim f = Cnfg(StandIn())
+        CallPrivate(f, "Load_Servers")
+        Dim cn As SqlConnection = WelvatoConnection()
+        cn.Open()
+        Call New SqlCommand("insert into WELVATO_Perfmon_Servers values ('REFRESHSRV', 1)", cn).ExecuteNonQuery()
+        CallPrivate(f, "CmdRefresh_Servers_Click", Nothing, EventArgs.Empty)
+        Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = GetField(f, "GrdServers")
+        Call New SqlCommand("delete from WELVATO_Perfmon_Servers where WinServer = 'REFRESHSRV'", cn).ExecuteNonQuery() ' the other tests find no servers
+        Assert.Contains("REFRESHSRV", Enumerable.Range(0, grid.RowCount).Select(Function(r) grid.Columns("WinServer").CellText(r)))
+    End Sub
+
+    <Fact>
+    Public Sub TestCounterShowsTheValueOfTheCounterPickedOnThisMachine()
+        Dim f = Cnfg(StandIn())
+        Dim server As ComboBox = GetField(f, "CboACServers")
+        server.Items.Add(".")
+        server.SelectedIndex = 0
+        CType(GetField(f, "CboACObjects"), ComboBox).SelectedItem = "Processor"
+        CType(GetField(f, "CboACCounters"), ComboBox).SelectedItem = "% Processor Time"
+        CType(GetField(f, "CboACInstances"), ComboBox).SelectedItem = "_Total"
+        Dim boxes = WithDialogs("MessageBoxForm", Sub() CallPrivate(f, "CmdTestCounter2_Click", Nothing, EventArgs.Empty))
+        Assert.Matches("^Processor \\ % Processor Time \\ _Total = \d", MessageText(boxes.Single()))
+    End Sub
 End Class

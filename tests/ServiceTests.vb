@@ -66,7 +66,7 @@ Public Class ServiceTests
     Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
         Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
         cn.Open()
-        Dim id As Object = New Data.SqlClient.SqlCommand("insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
+        Dim id As Object = New Data.SqlClient.SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = 1; insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
             "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn).ExecuteScalar()
         WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
         Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
@@ -84,5 +84,27 @@ Public Class ServiceTests
         Call New Data.SqlClient.SqlCommand("delete from WELVATO_Perfmon_Servers where WinServer = '.'", cn).ExecuteNonQuery() ' the settings window's tests find no servers
         Assert.Equal("Processor \ % Processor Time \ _Total", GetField(f, "CboCounter").Text)
         Assert.Equal(1, CType(GetField(f, "C1Chart1"), C1.Win.C1Chart.C1Chart).ChartGroups(0).ChartData.SeriesList(0).X.Length)
+    End Sub
+
+    <Fact>
+    Public Sub WithTimerInterval2TheCollectorStoresReadingsOnEverySecondTick()
+        Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
+        cn.Open()
+        Dim count As New Data.SqlClient.SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = 2; insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
+            "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn)
+        count.Parameters.AddWithValue("@id", count.ExecuteScalar())
+        count.CommandText = "select count(*) from WELVATO_Perfmon_Data_History where Server_Counter_ID = @id"
+        WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
+        Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
+        CallPrivate(svc, "OnStart", New Object() {New String() {}})
+        GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False
+        Dim counts As New List(Of Integer)
+        For tick As Integer = 1 To 4
+            Threading.Thread.Sleep(1000) ' a reading's date is kept to the second
+            CallPrivate(svc, "T1_Timer_Elapsed", Nothing, Nothing)
+            counts.Add(count.ExecuteScalar())
+        Next
+        Call New Data.SqlClient.SqlCommand("delete from WELVATO_Perfmon_Servers where WinServer = '.'", cn).ExecuteNonQuery() ' the settings window's tests find no servers
+        Assert.Equal({0, 1, 1, 2}, counts)
     End Sub
 End Class

@@ -85,6 +85,8 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         ServiceObject = New ManagementObject(ServiceKey)
         'txtServiceAccount
         TxtServiceAccount.Text = ServiceObject.Properties.Item("StartName").Value.ToString
+        ' Cleared again once the account is shown, so only an edit is sent by Save Changes.
+        ServiceAccountChanged = False
 
 
         PerfCMD.CommandText = "select query_data_collection_enabled from WELVATO_Perfmon_Configuration"

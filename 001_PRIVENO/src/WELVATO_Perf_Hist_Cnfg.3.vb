@@ -44,6 +44,8 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         BindingSource_Servers.DataSource = DS.Tables("Servers")
         BindingNavigator_Servers.BindingSource = BindingSource_Servers
         GrdServers.DataSource = BindingSource_Servers
+        TxtServer.DataBindings.Add("Text", BindingSource_Servers, "WinServer", True, DataSourceUpdateMode.OnPropertyChanged)
+        ChkWinServerEnabled.DataBindings.Add("Checked", BindingSource_Servers, "WinServerEnabled", True, DataSourceUpdateMode.OnPropertyChanged)
     End Sub
 
     Private Sub Load_SQLServers()
@@ -52,6 +54,9 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         BindingSource_SQLServers.DataSource = DS.Tables("SQLServers")
         BindingNavigator_SQLServers.BindingSource = BindingSource_SQLServers
         GrdSQLServer.DataSource = BindingSource_SQLServers
+        TxtSQLServer.DataBindings.Add("Text", BindingSource_SQLServers, "SQLServer", True, DataSourceUpdateMode.OnPropertyChanged)
+        TxtSQLServer_WinServer.DataBindings.Add("Text", BindingSource_SQLServers, "WinServer", True, DataSourceUpdateMode.OnPropertyChanged)
+        ChkSQLServerEnabled.DataBindings.Add("Checked", BindingSource_SQLServers, "SQLServerEnabled", True, DataSourceUpdateMode.OnPropertyChanged)
     End Sub
 
     Private Sub Load_Server_Counters()
@@ -67,6 +72,7 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
     ''' service reads on each tick.
     ''' </summary>
     Private Sub CmdSetupSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSetupSave.Click
+        Dim Result As Long
         Dim PerfCMD As New SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = @Timer_Interval, Service_enabled = @Service_enabled, Query_Data_Collection_enabled = @Query_Data_Collection_enabled, Query_Data_retention = @Query_Data_retention, Performance_History_retention = @Performance_History_retention", PerfCN)
         Try
             PerfCMD.Parameters.AddWithValue("@Timer_Interval", CInt(CboTimerInterval.Text))
@@ -75,8 +81,45 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
             PerfCMD.Parameters.AddWithValue("@Query_Data_retention", CInt(TxtQueryRetention.Text))
             PerfCMD.Parameters.AddWithValue("@Performance_History_retention", CInt(TextPerformanceHistoryRetention.Text))
             PerfCMD.ExecuteNonQuery()
+            ' Win32_Service.Change takes the logon account 7th and its password 8th; Nothing leaves the rest.
+            If ServiceAccountChanged = True And TxtServiceAccount.Text <> "" Then
+                ServiceAccountChanged = False
+                Result = New System.Management.ManagementObject("Win32_Service.Name='WELVATO History Collector'").InvokeMethod("Change", New Object() {Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, TxtServiceAccount.Text, TxtPassword.Text})
+                If Result <> 0 Then MsgBox("This account for WELVATO History Collector is either invalid or lacks the permissions to run the service. ERROR: " & CStr(Result), MsgBoxStyle.OkOnly, "ERROR")
+            End If
         Catch ex As Exception
             MsgBox("Problem saving the settings Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An edit of the account or its password is sent by Save Changes.
+    ''' </summary>
+    Private Sub TxtServiceAccount_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtServiceAccount.TextChanged, TxtPassword.TextChanged
+        ServiceAccountChanged = True
+    End Sub
+
+    ''' <summary>
+    ''' Deletes every collected counter reading after a Yes.
+    ''' </summary>
+    Private Sub CmdClearPerformanceData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdClearPerformanceData.Click
+        If MsgBox("Delete all of the collected performance history?", MsgBoxStyle.YesNo, "Clear Performance Data") <> MsgBoxResult.Yes Then Exit Sub
+        Try
+            Call New SqlCommand("delete from WELVATO_Perfmon_Data_History", PerfCN).ExecuteNonQuery()
+        Catch ex As Exception
+            MsgBox("Problem clearing the performance history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Deletes every collected query impact row after a Yes.
+    ''' </summary>
+    Private Sub CmdClearQryData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdClearQryData.Click
+        If MsgBox("Delete all of the collected query history?", MsgBoxStyle.YesNo, "Clear Query Data") <> MsgBoxResult.Yes Then Exit Sub
+        Try
+            Call New SqlCommand("delete from WELVATO_Perfmon_Query_Impact_History", PerfCN).ExecuteNonQuery()
+        Catch ex As Exception
+            MsgBox("Problem clearing the query history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
     End Sub
 
@@ -247,6 +290,89 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
             Next
         Catch ex As Exception
             MsgBox("Problem loading the performance history Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Each Refresh Grid reads its tab's table again; edits not saved are dropped.
+    ''' </summary>
+    Private Sub CmdRefresh_Servers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRefresh_Servers.Click
+        Try
+            DS.Tables("Servers").Clear()
+            DA_Servers.Fill(DS, "Servers")
+        Catch ex As Exception
+            MsgBox("Problem loading the servers Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    Private Sub CmdRefreshSQLServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRefreshSQLServer.Click
+        Try
+            DS.Tables("SQLServers").Clear()
+            DA_SQLServers.Fill(DS, "SQLServers")
+        Catch ex As Exception
+            MsgBox("Problem loading the SQL Servers Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    Private Sub CmdRefreshServCnt2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdRefreshServCnt2.Click
+        Try
+            DS.Tables("ServerCounters").Clear()
+            DA_Server_Counters.Fill(DS, "ServerCounters")
+        Catch ex As Exception
+            MsgBox("Problem loading the counters Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the description of the counter picked under Add New Records.
+    ''' </summary>
+    Private Sub CboACCounters_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboACCounters.SelectedIndexChanged
+        Try
+            TxtDesc.Text = New PerformanceCounter(CboACObjects.Text, CboACCounters.Text, CboACInstances.Text, CboACServers.Text).CounterHelp
+        Catch ex As Exception
+            MsgBox("Problem reading the description of " & CboACCounters.Text & " Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads the counter picked under Add New Records now and shows its value. A rate counter
+    ''' gives 0 on its first sample, so the value shown is a second sample a second later.
+    ''' </summary>
+    Private Sub CmdTestCounter2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdTestCounter2.Click
+        Dim PC As PerformanceCounter
+        Try
+            PC = New PerformanceCounter(CboACObjects.Text, CboACCounters.Text, CboACInstances.Text, CboACServers.Text)
+            PC.NextValue()
+            Threading.Thread.Sleep(1000)
+            MsgBox(CboACObjects.Text & " \ " & CboACCounters.Text & " \ " & CboACInstances.Text & " = " & PC.NextValue(), MsgBoxStyle.OkOnly, "Test Counter")
+        Catch ex As Exception
+            MsgBox("Problem reading the counter " & CboACCounters.Text & " Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Exports the grid of the open tab; the chart and setup tabs have none.
+    ''' </summary>
+    Private Sub ExportToFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToFileToolStripMenuItem.Click
+        Try
+            For Each Grd As C1.Win.C1TrueDBGrid.C1TrueDBGrid In Tab_Control.SelectedTab.Controls.OfType(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)()
+                Grd.ExportTo()
+            Next
+        Catch ex As Exception
+            MsgBox("Unable to export to file ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the guide from the program's folder (BaseDirectory ends with a separator): the
+    ''' Administrators Guide, else this window's own.
+    ''' </summary>
+    Private Sub HelpToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripButton.Click, AdministratorsGuideToolStripMenuItem.Click, HelpWithPerformanceHistoryToolStripMenuItem.Click
+        Dim HelpFile As String = If(sender Is AdministratorsGuideToolStripMenuItem, "WELVATOHelp.pdf", "WELVATO Performance History.pdf")
+        Try
+            System.Diagnostics.Process.Start(AppDomain.CurrentDomain.BaseDirectory & HelpFile)
+        Catch ex As Exception
+            MsgBox("Unable to locate or open " & HelpFile & " ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "Non Critical ERROR")
         End Try
     End Sub
 

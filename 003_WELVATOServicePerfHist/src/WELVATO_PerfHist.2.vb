@@ -225,6 +225,10 @@ Partial Public Class WELVATO_PerfHist
     '------------------------------------------------- T1_Timer.Elapsed-------------------------------------curr--------------------------------
     Private Sub T1_Timer_Elapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs)
         Try
+            ' PerfTimer is the number of one-minute ticks between counter reads.
+            PerfCounter += 1
+            If PerfCounter < PerfTimer Then Exit Sub
+            PerfCounter = 0
 
             ' Taken once per tick, so every reading from this run shares one Read_Date. The string
             ' is Now in the current culture's format.

@@ -80,15 +80,16 @@ Namespace System.Management
         End Sub
 
         ''' <summary>
-        ''' Win32_Service.Change (StartName 7th, StartPassword 8th): the service runs as the account
-        ''' that starts it under mono-service, so 0 when that is the account named (or none is), 22
-        ''' (invalid account) for an account this machine does not have, else 2 (access denied).
+        ''' Win32_Service.Change (StartName 7th, StartPassword 8th): 22 (invalid account) for an
+        ''' account this machine does not have, else 0, the account kept as the service's StartName
+        ''' (the password is not checked; the service still runs as the account that starts it).
         ''' </summary>
         Public Function InvokeMethod(ByVal methodName As String, ByVal args As Object()) As Object
             Dim account As String = args(6)
-            If account Is Nothing OrElse account.Substring(account.LastIndexOf("\"c) + 1) = Me("StartName") Then Return 0UI
+            If account Is Nothing Then Return 0UI
             If Not File.ReadAllLines("/etc/passwd").Any(Function(l) l.StartsWith(account.Substring(account.LastIndexOf("\"c) + 1) & ":")) Then Return 22UI
-            Return 2UI
+            File.WriteAllText(New ServiceController With {.ServiceName = Me("Name")}.AccountFile, account)
+            Return 0UI
         End Function
 
         ''' <summary>The instances of a class on this machine.</summary>

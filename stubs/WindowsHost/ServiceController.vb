@@ -3,7 +3,8 @@
 ' where the README's build puts it, in the same build tree as the program. A service runs under
 ' mono-service with the lock file /tmp/<service name, _ for spaces>.lock; it is Running while the
 ' process whose id its lock file holds lives, else Stopped. Start runs it under mono-service as the
-' README does; Stop ends the process.
+' README does; Stop ends the process. The logon account WMI's Win32_Service.Change gives it is kept
+' in a file beside its exe.
 Imports System.Diagnostics
 
 Namespace System.ServiceProcess
@@ -53,8 +54,16 @@ Namespace System.ServiceProcess
             {"WELVATO Database Scanner", "002_CalroZo/src/bin/Debug/net48/CalroZo.exe"},
             {"WELVATO History Collector", "003_WELVATOServicePerfHist/src/bin/Debug/net48/WELVATOServicePerfHist.exe"}}
 
-        ''' <summary>The account it runs as: its process's owner, else the account that would start it.</summary>
+        ''' <summary>Where the logon account given by Win32_Service.Change is kept: beside the service's exe.</summary>
+        Friend ReadOnly Property AccountFile As String
+            Get
+                Return Exe() & ".account"
+            End Get
+        End Property
+
+        ''' <summary>Its logon account: the one kept, else its process's owner, else the account that would start it.</summary>
         Friend Function Account() As String
+            If File.Exists(AccountFile) Then Return File.ReadAllText(AccountFile)
             If Status = ServiceControllerStatus.Running Then Return Run("stat", "-c %U /proc/" & Pid())
             Return Environment.UserName
         End Function
