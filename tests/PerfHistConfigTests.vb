@@ -140,9 +140,11 @@ Public Class PerfHistConfigTests
         Assert.Empty(ThreadErrors)
         Assert.Equal("Service is Stopped", GetField(f, "LblServiceStatus").Text)
         Try
+            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", ServiceLog) ' the service started inherits it
             Assert.Empty(WithDialogs("MessageBoxForm", Sub() CType(GetField(f, "CmdStartService"), Button).PerformClick()))
             Assert.Equal("Service is Running", GetField(f, "LblServiceStatus").Text)
         Finally
+            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", ServiceLog.Replace("-services", ""))
             StopService(lock)
             f.Dispose()
         End Try

@@ -16,6 +16,7 @@ Public Module TestHost
         Dim log As String = Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "eventlog")
         If Directory.Exists(log) Then Directory.Delete(log, True)
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & log)
+        ServiceLog = "local:" & log & "-services"
         ' xunit runs in the test host's own domain (xunit.runner.json), so the program finds an entry
         ' assembly; its base folder, where it reads WELVATO.INI, is pointed at the test's output.
         Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", Flags).GetValue(AppDomain.CurrentDomain)
@@ -26,6 +27,13 @@ Public Module TestHost
     End Sub
 
     Public ReadOnly ThreadErrors As New List(Of Exception)
+
+    ''' <summary>
+    ''' The event log of the services the tests run under mono-service, apart from the program's: a
+    ''' service that ends while its timer thread writes an entry leaves an empty entry, which Mono's
+    ''' reader then fails on.
+    ''' </summary>
+    Public ReadOnly ServiceLog As String
 
     ''' <summary>Readies the host above before each test, whatever the test touches first.</summary>
     Public Class HostSetup
@@ -109,7 +117,9 @@ Public Module TestHost
     Public Function MonoService(ByVal exe As String, ByVal serviceName As String) As String
         Dim lock As String = Path.Combine(Path.GetTempPath(), serviceName.Replace(" ", "_") & ".lock")
         File.Delete(lock)
-        Process.Start(New ProcessStartInfo("mono-service", "-l:" & lock & " -d:. " & exe) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}).WaitForExit()
+        Dim start As New ProcessStartInfo("mono-service", "-l:" & lock & " -d:. " & exe) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
+        start.EnvironmentVariables("MONO_EVENTLOG_TYPE") = ServiceLog
+        Process.Start(start).WaitForExit()
         For i As Integer = 1 To 100
             If File.Exists(lock) AndAlso File.ReadAllText(lock) <> "" Then Exit For
             Thread.Sleep(100)
