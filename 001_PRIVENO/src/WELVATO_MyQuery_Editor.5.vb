@@ -10,7 +10,6 @@ Partial Public Class WELVATO_MyQuery_Editor
     ''' </summary>
     Private Sub ExecuteQuery() Handles ToolCmdExec.Click, ExecuteToolStripMenuItem.Click
         Dim Results As New DataTable
-        Dim DGMyQuery As C1.Win.C1TrueDBGrid.C1TrueDBGrid = TabPage1.Controls("DGMyQuery" & CurrentTabIndex)
 
         Try
             Dim da As New SqlDataAdapter(QueryText(), "DATA SOURCE=" & CboServer.Text & ";INITIAL CATALOG=" & CboDatabase.Text & ";Integrated Security=True;Connect Timeout=10")
@@ -20,9 +19,14 @@ Partial Public Class WELVATO_MyQuery_Editor
             & " Database: " & CboDatabase.Text & " " & vbCrLf & "Error: " & ex.Message, , "ERROR")
             Exit Sub
         End Try
-        DGMyQuery.DataSource = Results
+        ShowResults(Results, "Query executed: ")
+    End Sub
+
+    ''' <summary>Shows Rows in the current tab's grid, on the Results tab, and Message with their count.</summary>
+    Private Sub ShowResults(ByVal Rows As DataTable, ByVal Message As String)
+        CType(TabPage1.Controls("DGMyQuery" & CurrentTabIndex), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource = Rows
         TabControl1.SelectedTab = TabPage1
-        LblMessage.Text = "Query executed: " & Results.Rows.Count & " rows."
+        LblMessage.Text = Message & Rows.Rows.Count & " rows."
     End Sub
 
     ''' <summary>
@@ -248,9 +252,7 @@ Partial Public Class WELVATO_MyQuery_Editor
         Dim Plan As DataTable = RunWithOption("set showplan_all on")
 
         If Plan Is Nothing Then Exit Sub
-        CType(TabPage1.Controls("DGMyQuery" & CurrentTabIndex), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource = Plan
-        TabControl1.SelectedTab = TabPage1
-        LblMessage.Text = "Query plan: " & Plan.Rows.Count & " rows."
+        ShowResults(Plan, "Query plan: ")
     End Sub
 
     ''' <summary>
@@ -306,9 +308,7 @@ Partial Public Class WELVATO_MyQuery_Editor
         Dim Indexes As DataTable = ObjectTable("exec sp_helpindex @objname")
 
         If Indexes Is Nothing Then Exit Sub
-        CType(TabPage1.Controls("DGMyQuery" & CurrentTabIndex), C1.Win.C1TrueDBGrid.C1TrueDBGrid).DataSource = Indexes
-        TabControl1.SelectedTab = TabPage1
-        LblMessage.Text = "Indexes of " & nodeselected & ": " & Indexes.Rows.Count & " rows."
+        ShowResults(Indexes, "Indexes of " & nodeselected & ": ")
     End Sub
 
     ''' <summary>
