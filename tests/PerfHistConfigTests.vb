@@ -139,12 +139,13 @@ Public Class PerfHistConfigTests
         WithDialogs("MessageBoxForm", AddressOf f.Show)
         Assert.Empty(ThreadErrors)
         Assert.Equal("Service is Stopped", GetField(f, "LblServiceStatus").Text)
+        Dim programLog As String = Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE")
         Try
             Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", ServiceLog) ' the service started inherits it
             Assert.Empty(WithDialogs("MessageBoxForm", Sub() CType(GetField(f, "CmdStartService"), Button).PerformClick()))
             Assert.Equal("Service is Running", GetField(f, "LblServiceStatus").Text)
         Finally
-            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", ServiceLog.Replace("-services", ""))
+            Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", programLog)
             StopService(lock)
             f.Dispose()
         End Try

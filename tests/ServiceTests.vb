@@ -62,17 +62,29 @@ Public Class ServiceTests
         GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False ' the new database enables the collector
     End Sub
 
-    <Fact>
-    Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
-        Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
-        cn.Open()
-        Dim id As Object = New Data.SqlClient.SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = 1; insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
-            "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn).ExecuteScalar()
+    ''' <summary>
+    ''' The collector started on the stand-in with its Timer Interval set to interval and this
+    ''' machine's Processor / % Processor Time / _Total enabled, its timers then stopped so that the
+    ''' test ticks it; id is the counter's.
+    ''' </summary>
+    Private Function CollectorOfThisMachinesProcessor(ByVal cn As Data.SqlClient.SqlConnection, ByVal interval As Integer, ByRef id As Object) As WELVATO_Service_PerfHist.WELVATO_PerfHist
+        Dim insert As New Data.SqlClient.SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = @interval; insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
+            "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn)
+        insert.Parameters.AddWithValue("@interval", interval)
+        id = insert.ExecuteScalar()
         WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
         Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
         CallPrivate(svc, "OnStart", New Object() {New String() {}})
         GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False
-        CallPrivate(svc, "T1_Timer_Elapsed", Nothing, Nothing)
+        Return svc
+    End Function
+
+    <Fact>
+    Public Sub OneCollectorPassStoresAReadingOfAnEnabledServerThatTheHistoryChartFindsForToday()
+        Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
+        cn.Open()
+        Dim id As Object = Nothing
+        CallPrivate(CollectorOfThisMachinesProcessor(cn, 1, id), "T1_Timer_Elapsed", Nothing, Nothing)
         Dim f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
         SetField(f, "PerfCN", cn)
         CallPrivate(f, "LoadDropDowns")
@@ -90,14 +102,10 @@ Public Class ServiceTests
     Public Sub WithTimerInterval2TheCollectorStoresReadingsOnEverySecondTick()
         Dim cn As Data.SqlClient.SqlConnection = WelvatoConnection()
         cn.Open()
-        Dim count As New Data.SqlClient.SqlCommand("update WELVATO_Perfmon_Configuration set Timer_Interval = 2; insert into WELVATO_Perfmon_Servers values ('.', 1); insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) " &
-            "values ('.', 'Processor', '% Processor Time', '_Total'); select max(Server_Counter_ID) from WELVATO_Perfmon_Server_Counters", cn)
-        count.Parameters.AddWithValue("@id", count.ExecuteScalar())
-        count.CommandText = "select count(*) from WELVATO_Perfmon_Data_History where Server_Counter_ID = @id"
-        WriteIni(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WELVATO.INI"), StandIn(), 25)
-        Dim svc As New WELVATO_Service_PerfHist.WELVATO_PerfHist
-        CallPrivate(svc, "OnStart", New Object() {New String() {}})
-        GetField(svc, "T1_Timer").Enabled = False : GetField(svc, "T2_Timer").Enabled = False
+        Dim id As Object = Nothing
+        Dim svc = CollectorOfThisMachinesProcessor(cn, 2, id)
+        Dim count As New Data.SqlClient.SqlCommand("select count(*) from WELVATO_Perfmon_Data_History where Server_Counter_ID = @id", cn)
+        count.Parameters.AddWithValue("@id", id)
         Dim counts As New List(Of Integer)
         For tick As Integer = 1 To 4
             Threading.Thread.Sleep(1000) ' a reading's date is kept to the second
