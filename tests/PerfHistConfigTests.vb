@@ -58,10 +58,11 @@ Public Class PerfHistConfigTests
     End Sub
 
     <Fact>
-    Public Sub SavingCountersSendsTheRowBuiltFromTheAddNewDropDowns()
+    Public Sub SavingCountersSendsTheRowBuiltFromTheAddNewDropDownsAndTheSavedRowCanBeDeleted()
         Dim f = Cnfg(StandIn())
         CallPrivate(f, "Load_Server_Counters")
         Dim t As DataTable = CType(GetField(f, "DS"), DataSet).Tables("ServerCounters")
+        Dim before As List(Of Object) = t.Rows.Cast(Of DataRow).Select(Function(r) r("Server_Counter_ID")).ToList()
         Dim server As ComboBox = GetField(f, "CboACServers")
         server.Items.Add(".")
         server.SelectedIndex = 0
@@ -73,6 +74,15 @@ Public Class PerfHistConfigTests
         Assert.Equal(DataRowState.Unchanged, t.Rows(0).RowState)
         Dim sent As SqlParameterCollection = CType(GetField(f, "insertcmd"), SqlCommand).Parameters
         Assert.Equal({".", "Processor", "% Processor Time", "_Total"}, sent.Cast(Of SqlParameter).Select(Function(p) CStr(p.Value)))
+        CType(GetField(f, "BindingSource_ServerCounter2"), BindingSource).Position = t.Rows.IndexOf(t.Rows.Cast(Of DataRow).First(Function(r) Not before.Contains(r("Server_Counter_ID"))))
+        Assert.Empty(WithDialogs("MessageBoxForm", Sub()
+                                                       CType(GetField(f, "BindingNavigatorDeleteItem2"), ToolStripButton).PerformClick()
+                                                       CType(GetField(f, "SaveServerCounters"), ToolStripButton).PerformClick()
+                                                   End Sub))
+        Using cn = WelvatoConnection()
+            cn.Open()
+            Assert.Equal(before.Count, CInt(New SqlCommand("select count(*) from WELVATO_Perfmon_Server_Counters", cn).ExecuteScalar()))
+        End Using
     End Sub
 
     <Fact>

@@ -80,12 +80,25 @@ Public Class QueryEditorTests
     End Function
 
     <Fact>
-    Public Sub ParseOfADeleteReportsItAndLeavesTheTableRows()
+    Public Sub ParseOfADeleteReportsItAndLeavesTheTableRowsAndParseOfBrokenSqlShowsTheSyntaxError()
         Using editor As WELVATO_MyQuery_Editor = OpenEditorOnWelvato("delete from WELVATO_Tips where WELVATO_Tips_ID = 2")
             GetField(editor, "ToolCmdParse").PerformClick()
             Assert.Equal("Query parsed: no errors.", GetField(editor, "LblMessage").Text)
+            GetField(editor, "LblMessage").Text = ""
+            GetField(editor, "RTextBox1").Text = "selec * frm WELVATO_Tips"
+            Dim boxes = WithDialogs("MessageBoxForm", AddressOf GetField(editor, "ToolCmdParse").PerformClick)
+            Assert.Contains("Incorrect syntax near", MessageText(Assert.Single(boxes)))
+            Assert.Equal("", GetField(editor, "LblMessage").Text)
         End Using
         Assert.Equal(1, TipTwoRows())
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteOfATopSelectShowsThatManyRows()
+        Using editor As WELVATO_MyQuery_Editor = OpenEditorOnWelvato("select top 2 * from WELVATO_Tips")
+            GetField(editor, "ToolCmdExec").PerformClick()
+            Assert.Equal(2, CType(GetField(editor, "DGMyQuery1").DataSource, DataTable).Rows.Count)
+        End Using
     End Sub
 
     <Fact>

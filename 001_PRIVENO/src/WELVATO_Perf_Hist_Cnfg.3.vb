@@ -218,8 +218,9 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
     End Sub
 
     ''' <summary>
-    ''' Inserts the rows added and deletes the rows removed, by Server_Counter_ID. The service picks
-    ''' the new counters up on its next tick.
+    ''' Inserts the rows added and deletes the rows removed, by Server_Counter_ID, then reads the
+    ''' counters again, so an added row holds the ID the database gave it. The service picks the
+    ''' new counters up on its next tick.
     ''' </summary>
     Private Sub SaveServerCounters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveServerCounters.Click
         insertcmd = New SqlCommand("insert into WELVATO_Perfmon_Server_Counters (WinServer, Category, Counter, Instance) values (@WinServer, @Category, @Counter, @Instance)", PerfCN)
@@ -234,6 +235,7 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         Try
             BindingSource_ServerCounter2.EndEdit()
             DA_Server_Counters.Update(DS, "ServerCounters")
+            CmdRefreshServCnt2_Click(sender, e)
         Catch ex As Exception
             MsgBox("Problem saving the counters Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try

@@ -8,10 +8,10 @@
 ' datetime, NULL) with the DONE row count. A leading USE [WELVATO] is dropped, and T-SQL's
 ' IF [NOT] EXISTS (select ...) BEGIN ... END [ELSE BEGIN ... END] runs the block that the EXISTS picks.
 ' The T-SQL of the suite's statements on WELVATO tables runs too: getdate, isnull, datediff, convert,
-' a bit compared with 'TRUE', + on strings, [WELVATO].[dbo]. names, DELETE without FROM; a decimal
-' parameter, and a date sent as text in this machine's format, are bound as such (a batch that
-' DECLAREs variables is still outside).
-' Anything SQLite can't run (other T-SQL, TOP, system views, msdb, DMVs, other procedures), and bulk
+' a bit compared with 'TRUE', + on strings, [WELVATO].[dbo]. names, DELETE without FROM, a SELECT's
+' TOP n (as LIMIT n); a decimal parameter, and a date sent as text in this machine's format, are
+' bound as such (a batch that DECLAREs variables is still outside).
+' Anything SQLite can't run (other T-SQL, system views, msdb, DMVs, other procedures), and bulk
 ' load, gets a successful empty answer (DONE, no rows); a broken constraint (NOT NULL, key) gets
 ' SQL Server's error (515, 2627) with SQLite's message.
 ' A column is typed by its declared type where SQLite gives one (varchar(n) as nvarchar(4000)), else
@@ -20,7 +20,8 @@
 ' whether it is in the primary key), so SqlCommandBuilder can make its commands. SET SHOWPLAN_ALL
 ' ON/OFF holds for the connection: while on, statements are not run and the answer is their plan
 ' (SQLite's EXPLAIN QUERY PLAN as StmtText, StmtId, NodeId, Parent). SET PARSEONLY ON/OFF holds the
-' same way: while on, statements are not run and the answer is DONE alone.
+' same way: while on, statements are not run; the batch is parsed as T-SQL (ScriptDom's TSql160Parser)
+' and the answer is its first syntax error as SQL Server's error 102 (message, line), else DONE alone.
 ' The database is the file given second on the command line, or WELVATO-<port>.db beside the exe; a
 ' database without tables first gets WELVATO.sql (the WELVATO tables and the rows the program's own
 ' table creation inserts).
@@ -31,6 +32,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Threading
+Imports Microsoft.SqlServer.TransactSql.ScriptDom
 Imports Mono.Data.Sqlite
 
 Module SqlServerStandIn
@@ -163,12 +165,16 @@ Module SqlServerStandIn
             Next
             Return Run(values(0), params, &HFF, last)
         Catch ex As SqliteException When ex.ErrorCode = SQLiteErrorCode.Constraint ' SQL Server's error: NULL in a NOT NULL column, or a duplicate key
-            Dim text As Byte() = Encoding.Unicode.GetBytes(ex.Message)
-            Return Join(Token(&HAA, Join(BitConverter.GetBytes(If(ex.Message.Contains("NOT NULL"), 515, 2627)), {1, 16}, BitConverter.GetBytes(CUShort(ex.Message.Length)), text,
-                                         BVarChar("SqlServerStandIn"), {0}, BitConverter.GetBytes(1))), Done(last, 2))
+            Return ErrorAnswer(If(ex.Message.Contains("NOT NULL"), 515, 2627), ex.Message, 1, last)
         Catch ex As Exception ' not SQLite's, or a parameter type not read here
             Return Done(last, 0)
         End Try
+    End Function
+
+    ' SQL Server's error (severity 16) of the given number, message and line, then a DONE with its error bit.
+    Function ErrorAnswer(number As Integer, message As String, line As Integer, last As Byte) As Byte()
+        Return Join(Token(&HAA, Join(BitConverter.GetBytes(number), {1, 16}, BitConverter.GetBytes(CUShort(message.Length)), Encoding.Unicode.GetBytes(message),
+                                     BVarChar("SqlServerStandIn"), {0}, BitConverter.GetBytes(line))), Done(last, 2))
     End Function
 
     ' An RPC parameter's TYPE_INFO and value: n/var/char (PLP when its maximum is &HFFFF), then
@@ -233,7 +239,11 @@ Module SqlServerStandIn
         If plan.Success Then ShowPlan = plan.Groups(1).Value.ToLower() = "on" : sql = sql.Substring(plan.Length)
         Dim parse As Match = Regex.Match(sql, "^\s*set\s+parseonly\s+(on|off)\b\s*;?", RegexOptions.IgnoreCase)
         If parse.Success Then ParseOnly = parse.Groups(1).Value.ToLower() = "on" : sql = sql.Substring(parse.Length)
-        If ParseOnly Then Return Done(last, &H10)
+        If ParseOnly Then
+            Dim errors As IList(Of ParseError) = Nothing
+            Call New TSql160Parser(True).Parse(New StringReader(sql), errors)
+            Return If(errors.Count = 0, Done(last, &H10), ErrorAnswer(102, errors(0).Message, errors(0).Line, last))
+        End If
         sql = Regex.Replace(sql, "^\s*use\s+\[?welvato\]?\s*;?", "", RegexOptions.IgnoreCase)
         Dim out As New MemoryStream()
         SyncLock Db
@@ -276,13 +286,15 @@ Module SqlServerStandIn
 
     ' T-SQL of the suite's statements that SQLite can't parse, rewritten: a comparison with 'TRUE' or
     ' 'FALSE' as 1 or 0, + beside a string as ||, isnull as ifnull, datediff's unit and convert's type
-    ' as text, [WELVATO].[dbo]. and dbo. dropped from names, DELETE without FROM given it. A text
-    ' parameter that reads as a date (this machine's format, ISO) is bound as the date in ISO form.
+    ' as text, [WELVATO].[dbo]. and dbo. dropped from names, DELETE without FROM given it, a SELECT's
+    ' TOP n or TOP (n) as LIMIT n at the statement's end. A text parameter that reads as a date
+    ' (this machine's format, ISO) is bound as the date in ISO form.
     Function Command(sql As String, params As Dictionary(Of String, Object)) As SqliteCommand
         sql = Regex.Replace(sql, "(?<==\s*)'(true|false)'", Function(m) If(m.Length = 6, "1", "0"), RegexOptions.IgnoreCase)
         sql = Regex.Replace(Regex.Replace(sql, "(?<='\s*)\+|\+(?=\s*')", "||"), "\bisnull\s*\(", "ifnull(", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\b(datediff|convert)\s*\(\s*(\w+(\s*\(\w+\))?)\s*,", "$1('$2',", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "(\[?\bwelvato\]?\.)?\[?\bdbo\]?\.", "", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\b(select\s+(distinct\s+)?)top\s*(\(\s*(\d+)\s*\)|(\d+))([^;]*?)\s*(;|$)", "$1$6 limit $4$5$7", RegexOptions.IgnoreCase)
         Command = New SqliteCommand(Regex.Replace(sql, "\bdelete\s+(?!from\b)", "delete from ", RegexOptions.IgnoreCase), Db)
         For Each p As KeyValuePair(Of String, Object) In params
             Dim d As DateTime, v As Object = p.Value
