@@ -12,6 +12,16 @@ Public Class PerfHistConfigTests
         Return f
     End Function
 
+    ''' <summary>Under Add New Records: this machine (".") and its Processor \ % Processor Time \ _Total.</summary>
+    Private Sub PickThisMachinesProcessorTotal(ByVal f As PRIVENO.WELVATO_Perf_Hist_Cnfg)
+        Dim server As ComboBox = GetField(f, "CboACServers")
+        server.Items.Add(".")
+        server.SelectedIndex = 0
+        CType(GetField(f, "CboACObjects"), ComboBox).SelectedItem = "Processor"
+        CType(GetField(f, "CboACCounters"), ComboBox).SelectedItem = "% Processor Time"
+        CType(GetField(f, "CboACInstances"), ComboBox).SelectedItem = "_Total"
+    End Sub
+
     <Fact>
     Public Sub EachLoaderFillsItsListOrGridFromWelvato()
         Dim f = Cnfg(StandIn())
@@ -63,12 +73,7 @@ Public Class PerfHistConfigTests
         CallPrivate(f, "Load_Server_Counters")
         Dim t As DataTable = CType(GetField(f, "DS"), DataSet).Tables("ServerCounters")
         Dim before As List(Of Object) = t.Rows.Cast(Of DataRow).Select(Function(r) r("Server_Counter_ID")).ToList()
-        Dim server As ComboBox = GetField(f, "CboACServers")
-        server.Items.Add(".")
-        server.SelectedIndex = 0
-        CType(GetField(f, "CboACObjects"), ComboBox).SelectedItem = "Processor"
-        CType(GetField(f, "CboACCounters"), ComboBox).SelectedItem = "% Processor Time"
-        CType(GetField(f, "CboACInstances"), ComboBox).SelectedItem = "_Total"
+        PickThisMachinesProcessorTotal(f)
         CType(GetField(f, "BindingNavigatorAddNewItem2"), ToolStripButton).PerformClick()
         CType(GetField(f, "SaveServerCounters"), ToolStripButton).PerformClick()
         Assert.Equal(DataRowState.Unchanged, t.Rows(0).RowState)
@@ -244,12 +249,7 @@ Public Class PerfHistConfigTests
     <Fact>
     Public Sub TestCounterShowsTheValueOfTheCounterPickedOnThisMachine()
         Dim f = Cnfg(StandIn())
-        Dim server As ComboBox = GetField(f, "CboACServers")
-        server.Items.Add(".")
-        server.SelectedIndex = 0
-        CType(GetField(f, "CboACObjects"), ComboBox).SelectedItem = "Processor"
-        CType(GetField(f, "CboACCounters"), ComboBox).SelectedItem = "% Processor Time"
-        CType(GetField(f, "CboACInstances"), ComboBox).SelectedItem = "_Total"
+        PickThisMachinesProcessorTotal(f)
         Dim boxes = WithDialogs("MessageBoxForm", Sub() CallPrivate(f, "CmdTestCounter2_Click", Nothing, EventArgs.Empty))
         Assert.Matches("^Processor \\ % Processor Time \\ _Total = \d", MessageText(boxes.Single()))
     End Sub
