@@ -25,6 +25,7 @@ Public Class DIABCPUMonitor3d
         InstanceCount = -1 'init
 
         LoadCPUs()
+        If ChartDiag.IsDisposed Then Exit Sub
 
         ' Top index of a 120-slot history: at a 1000 ms interval, 120 seconds, the same value Rdo2
         ' sets.
@@ -221,6 +222,9 @@ Public Class DIABCPUMonitor3d
         ' Disposing the timer stops ticks from reaching the disposed chart.
         ChartDiag.Dispose()
         Timer1.Dispose()
+        For Each pc As PerformanceCounter In PerfCnt
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
     End Sub
 
 End Class
