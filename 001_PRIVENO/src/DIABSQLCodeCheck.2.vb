@@ -214,8 +214,6 @@ Partial Public Class DIABSQLCodeCheck
                                             ctl.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctl.BackColor = OddRowBGSkin
-                                    ctl.ForeColor = OddRowFGSkin
                                     cts.BackColor = OddRowBGSkin
                                     cts.ForeColor = OddRowFGSkin
                                 End If
@@ -243,7 +241,7 @@ Partial Public Class DIABSQLCodeCheck
                     DG_Indexes.EvenRowStyle.ForeColor = EvenRowFGSkin
 
                     DG_Relations.OddRowStyle.BackColor = OddRowBGSkin
-                    DG_Relations.ForeColor = OddRowFGSkin
+                    DG_Relations.OddRowStyle.ForeColor = OddRowFGSkin
                     DG_Relations.EvenRowStyle.BackColor = EvenRowBGSkin
                     DG_Relations.EvenRowStyle.ForeColor = EvenRowFGSkin
 
