@@ -40,13 +40,13 @@ Partial Public Class DIABSQLCodeCheck
                 tmp2 = Cleantext.ToUpper.IndexOf("CREATE PROCEDURE", zpos + 1)
                 tmp3 = Cleantext.ToUpper.IndexOf("CREATE FUNCTION", zpos + 1)
 
-                ' tmp is replaced only when the ALTER FUNCTION hit exists and its index is below
-                ' tmp.
-                If tmp1 < tmp And tmp1 <> -1 Then
+                ' tmp is replaced only when the ALTER FUNCTION hit exists and tmp has no hit or a
+                ' higher index.
+                If tmp1 <> -1 And (tmp1 < tmp Or tmp = -1) Then
                     tmp = tmp1
                 End If
 
-                If tmp3 < tmp2 And tmp3 <> -1 Then
+                If tmp3 <> -1 And (tmp3 < tmp2 Or tmp2 = -1) Then
                     tmp2 = tmp3
                 End If
 
@@ -206,12 +206,14 @@ Partial Public Class DIABSQLCodeCheck
                 If intAtPos <> -1 And intAtPos < intEqualPos And intEqualPos <> -1 And intEqualPos < intQuotePos And intQuotePos <> -1 And intQuotePos < intLfPos And intLfPos <> -1 Then
 
                     intTextPP = intQuotePos + 1
+                    leftright = "LEFT"
+                    addplusFlag = False
 
                     ''''''' check the direction of the quotes
                     For counter = intQuotePos + 1 To intLnLen - 7
 
                         currentcharin = textin.Substring(counter, 1)
-                        intcharin = InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz12345678,-_@.", currentcharin)
+                        intcharin = InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz1234567890,-_@.", currentcharin)
 
                         If textin.Substring(counter, 1) = "'" And textin.Substring(counter - 1, 2) <> "''" And textin.Substring(counter, 2) <> "''" And leftright = "LEFT" Then
                             leftright = "RIGHT"
@@ -263,6 +265,7 @@ Partial Public Class DIABSQLCodeCheck
                     Do While counter < EndPP
                         intLineCount = intLineCount + 1
                         counter = textin.IndexOf(vbLf, counter) + 1
+                        If counter = 0 Then Exit Do
                     Loop
 
                     ''''' remove the code of these lines up to their line flag
@@ -271,9 +274,9 @@ Partial Public Class DIABSQLCodeCheck
                     ' tagged every line. The flag, its number and the line feed are kept. A
                     ' missing flag makes Remove throw into the handler below.
                     intRemoveEnd = textin.IndexOf("^", intRemoveStart)
-                    ' Runs intLineCount + 1 times, from the line where the assignment starts
+                    ' Runs intLineCount times, from the line where the assignment starts
                     ' through the line that holds EndPP.
-                    For counter = 0 To intLineCount
+                    For counter = 0 To intLineCount - 1
                         textin = textin.Remove(intRemoveStart, intRemoveEnd - intRemoveStart)
                         intRemoveStart = textin.IndexOf(vbLf, intRemoveStart) + 1
                         intRemoveEnd = textin.IndexOf("^", intRemoveStart)
@@ -361,15 +364,12 @@ Partial Public Class DIABSQLCodeCheck
                 ' unchanged.
                 Do While endPosition < length
                     Cleantext = Cleantext.Remove(endPosition, TestLngth - endPosition)
-                    endPosition = endPosition + 2
+                    endPosition = endPosition + 1
                     TestLngth = Cleantext.IndexOf(vbLf, endPosition)
-                    StartPosition = TestLngth
-                    If TestLngth > length Then
-                        Exit Do
+                    length = Cleantext.IndexOf("*/", Origx + 2)
+                    If TestLngth > length Or TestLngth = -1 Then
+                        TestLngth = length
                     End If
-
-
-                    length = Cleantext.IndexOf("*/", Origx)
 
                     If length > LastX Then
                         Exit Do
@@ -384,12 +384,12 @@ Partial Public Class DIABSQLCodeCheck
                 Loop
 
 
-                If length = -1 Then ' if we are the end of the set exit the loop
+                If Cleantext.IndexOf("*/", Origx + 2) = -1 Then ' if we are the end of the set exit the loop
                     Exit Do
                 End If
 
-                ' set the start position of next comment ID  first "\n"  after the last found /* 
-                StartPosition = Cleantext.IndexOf(vbLf, StartPosition)
+                ' set the start position of next comment ID just after the last found */
+                StartPosition = length + 2
 
             Loop
 
@@ -471,10 +471,11 @@ Partial Public Class DIABSQLCodeCheck
 
         Try
 
-            ' Stops 17 short of the end so Substring can read the longest pattern,
-            ' "SP_CHANGEDBOWNER " at 17 characters. For example, a 100-character text is scanned
-            ' at positions 1 to 83, and a text under 18 characters is not scanned at all.
-            For xCharPos As Integer = 1 To TextSize - 17
+            ' The text is padded with 17 spaces so Substring can read the longest pattern,
+            ' "SP_CHANGEDBOWNER " at 17 characters, at every position. For example, a
+            ' 100-character text is scanned at positions 0 to 99.
+            BoxText = BoxText & Space(17)
+            For xCharPos As Integer = 0 To TextSize - 1
 
                 ' Linenum counts line feeds from 0. The "^" flags add no line feeds, so the count
                 ' stays in step.
@@ -604,9 +605,9 @@ Partial Public Class DIABSQLCodeCheck
         TextSize = BoxText.Length
 
         Try
-            ' Uses the same 17-character margin, so keywords that start in the last 17 positions
-            ' are not reported.
-            For xCharPos As Integer = 1 To TextSize - 17
+            ' Uses the same 17-space padding, so every position is scanned.
+            BoxText = BoxText & Space(17)
+            For xCharPos As Integer = 0 To TextSize - 1
 
                 If BoxText.Substring(xCharPos, 1) = vbLf Then
                     Linenum = Linenum + 1
