@@ -18,16 +18,16 @@ Partial Public Class DIABSQLCodeCheck
         ' uppercase to ever match.
         Dim checkingtext As String = Cleantext.ToUpper
         WordLength = checkingtext.Length
+        checkingtext &= Space(18)
         Dim linenumber As Integer
         ' Any exception inside the loop ends the scan silently. Rows already added to dtTextBox
         ' and lines already highlighted stay as they are.
         Try
 
             Dim intRowCount As Integer
-            ' Index 0 is never examined and the last 15 characters are never a start position. For
-            ' example, with 100 characters i runs from 1 to 85, and Substring(85, 10) ends at
-            ' index 94. Text of 15 characters or fewer yields no findings.
-            For i As Integer = 1 To WordLength - 15 'same idx for comparing
+            ' Every index of the original text is a start position. The text is padded with spaces
+            ' past WordLength, so the longest lookahead below stays inside the string.
+            For i As Integer = 0 To WordLength - 1 'same idx for comparing
                 ' The newline test comes first, so a line feed at this position is counted before
                 ' any pattern can claim it. linenumber starts at 0 and counts the line feeds
                 ' passed so far, so reported lines are zero-based.
@@ -56,9 +56,9 @@ Partial Public Class DIABSQLCodeCheck
                             HiLightLineNumber(linenumber, "Yellow")
                         End If
                     End If
-                    ' This advances 11 whether or not a row was added: the 8 characters of "
-                    ' CURSOR " plus the 3 of a following "FOR".
-                    i += 10
+                    ' This advances 8 whether or not a row was added: the 8 characters of
+                    ' " CURSOR ".
+                    i += 7
                 ElseIf checkingtext.Substring(i, 7) = " UPPER(" Then
                     ' UPPER applied directly to a string literal is not reported.
                     If Not checkingtext.Substring(i + 7, 1) = "'" Then
@@ -438,24 +438,24 @@ Partial Public Class DIABSQLCodeCheck
             MarkedTextBox = Regex.Replace(MarkedTextBox, vbTab & "BEGIN ", vbTab & "RSV ", RegexOptions.IgnoreCase)
             MarkedTextBox = Regex.Replace(MarkedTextBox, vbTab & "BEGIN" & vbLf, vbTab & "RSV " & vbLf, RegexOptions.IgnoreCase)
             MarkedTextBox = Regex.Replace(MarkedTextBox, vbTab & "BEGIN" & vbTab, vbTab & "RSV " & vbTab, RegexOptions.IgnoreCase)
-            ' These words need only a trailing space, which is written back after RSV. Once a word
-            ' has become RSV, later patterns no longer see it.
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "ALTER ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "FETCH ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "WHILE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "CLOSE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "CREATE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "CURSOR ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "DELETE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "DECLARE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "INSERT ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "UPDATE ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "OPEN ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "DROP ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "SET ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "IF ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "UNION ", "RSV ", RegexOptions.IgnoreCase)
-            MarkedTextBox = Regex.Replace(MarkedTextBox, "EXEC ", "RSV ", RegexOptions.IgnoreCase)
+            ' These words need a word boundary before them and a trailing space, which is written
+            ' back after RSV. Once a word has become RSV, later patterns no longer see it.
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bALTER ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bFETCH ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bWHILE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bCLOSE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bCREATE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bCURSOR ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bDELETE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bDECLARE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bINSERT ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bUPDATE ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bOPEN ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bDROP ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bSET ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bIF ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bUNION ", "RSV ", RegexOptions.IgnoreCase)
+            MarkedTextBox = Regex.Replace(MarkedTextBox, "\bEXEC ", "RSV ", RegexOptions.IgnoreCase)
 
             MarkedTextBox = Regex.Replace(MarkedTextBox, "BEGIN^", "RSV^", RegexOptions.IgnoreCase)
             MarkedTextBox = Regex.Replace(MarkedTextBox, "ALTER^", "RSV^", RegexOptions.IgnoreCase)
