@@ -431,6 +431,7 @@ nextrecord:
         Dim Selection As String
 
         Try
+            If cn IsNot Nothing Then cn.Close()
             cn = New SqlConnection()
             ' Pooling is off, so each connect opens a fresh physical connection under the current
             ' Windows account. The connection stays open in cn.
@@ -460,6 +461,7 @@ nextrecord:
             Catch ex2 As Exception
                 MsgBox("There was an error populating the database list box Error: " & ex2.Message, 0, "ERROR")
                 Cursor.Current = Cursors.Default
+                Exit Sub
             End Try
 
         End Try
@@ -511,6 +513,11 @@ nextrecord:
                     'This area will use the location of the declare statement and the tempstartloc to find the table statement in the declare statement..
                     Dim tempstartloc As Integer = Cleantext.IndexOf(vbLf, Y)
                     holding3 = Cleantext.ToUpper.IndexOf("TABLE", Y + 7, tempstartloc - (Y + 7))
+                    'TABLE must stand as a word of its own, not as part of a variable name.
+                    Dim NameChars As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz1234567890@#_"
+                    Do While holding3 <> -1 AndAlso (InStr(NameChars, Cleantext.Substring(holding3 - 1, 1)) <> 0 OrElse InStr(NameChars, Cleantext.Substring(holding3 + 5, 1)) <> 0)
+                        holding3 = Cleantext.ToUpper.IndexOf("TABLE", holding3 + 1, tempstartloc - (holding3 + 1))
+                    Loop
                 End If
                 ' The earlier of CREATE TABLE and DECLARE ... TABLE is taken. Either one alone is
                 ' used when the other is missing.
