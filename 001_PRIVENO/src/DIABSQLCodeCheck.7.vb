@@ -237,7 +237,7 @@ Partial Public Class DIABSQLCodeCheck
                             CommentCount = 0
                             CommentPos = 0
                             StatementCount = StatementCount + 1
-                            If StatementCount > EndSearch Then
+                            If StatementCount > TableCount + 1 Then
                                 Exit Function 'We passed the end of statement Don't look further
                             End If
                             Exit For
@@ -353,9 +353,10 @@ Partial Public Class DIABSQLCodeCheck
             If Select2 > 0 And Select2 < FromText And
                (SelectText.ToUpper.Substring(Select2 + 6, 1) <> "E" And
                 SelectText.ToUpper.Substring(Select2 + 6, 1) <> "I") Then
-                FromText = SelectText.ToUpper.IndexOf("FROM ", FromText + 1)
-                If FromText = -1 Then FromText = SelectText.ToUpper.IndexOf("FROM" & vbLf, FromText + 1)
-                If FromText = -1 Then FromText = SelectText.ToUpper.IndexOf("FROM" & vbTab, FromText + 1)
+                Dim FirstFrom As Integer = FromText
+                FromText = SelectText.ToUpper.IndexOf("FROM ", FirstFrom + 1)
+                If FromText = -1 Then FromText = SelectText.ToUpper.IndexOf("FROM" & vbLf, FirstFrom + 1)
+                If FromText = -1 Then FromText = SelectText.ToUpper.IndexOf("FROM" & vbTab, FirstFrom + 1)
             End If
             ' With no FROM the statement gets no flag and no relations.
             If FromText = -1 Then Exit Sub
