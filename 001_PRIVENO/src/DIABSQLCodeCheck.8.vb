@@ -63,8 +63,8 @@ Partial Public Class DIABSQLCodeCheck
                             TableName = TableName + NextChar
                         ElseIf JoinPosition = 0 And ValidName = True Then
                             'Look for the alias..it may or may not have the beginning 'AS'
-                            [Alias] = WorkAreaText.ToUpper.IndexOf("AS", I, 15)
-                            NextJoinPosition = WorkAreaText.ToUpper.IndexOf("ON", I, 15)
+                            [Alias] = FindWordAS(WorkAreaText.ToUpper, I, Math.Min(15, WorkAreaText.Length - I))
+                            NextJoinPosition = WorkAreaText.ToUpper.IndexOf("ON", I, Math.Min(15, WorkAreaText.Length - I))
                             NextAlias = WorkAreaText.IndexOf("^", I, WorkAreaText.Length - I)
                             If [Alias] = -1 Then [Alias] = 0
                             If [Alias] <> 0 Then
@@ -126,6 +126,15 @@ Partial Public Class DIABSQLCodeCheck
         End Try
 
     End Sub
+    Private Function FindWordAS(ByVal Text As String, ByVal Start As Integer, ByVal Count As Integer) As Integer
+        Dim NameChars As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789[]-@_#."
+        Dim Pos As Integer = Text.IndexOf("AS", Start, Count)
+        While Pos <> -1
+            If (Pos = 0 OrElse NameChars.IndexOf(Text.Chars(Pos - 1)) = -1) AndAlso (Pos + 2 >= Text.Length OrElse NameChars.IndexOf(Text.Chars(Pos + 2)) = -1) Then Return Pos
+            Pos = Text.IndexOf("AS", Pos + 1, Start + Count - Pos - 1)
+        End While
+        Return -1
+    End Function
     Private Sub ScanForTableScans()
         Try
             Dim Start As Integer
@@ -390,6 +399,7 @@ Partial Public Class DIABSQLCodeCheck
                                 " order by sc.colid "
 
                     dr = cmd.ExecuteReader
+                    Try
                     Dim HasRows As Boolean
                     HasRows = False
                     While dr.Read
@@ -402,7 +412,9 @@ Partial Public Class DIABSQLCodeCheck
                         dtc.Rows.Add(New Object() {dr(0), dr(1), dr(2)})
                         ColRecCount = ColRecCount + 1
                     End While
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                 End If
             Catch ex As Exception
 
@@ -474,6 +486,7 @@ Partial Public Class DIABSQLCodeCheck
                                 " order by si.name, keyno "
 
                     dr = cmd.ExecuteReader
+                    Try
                     While dr.Read
                         Indexed_Columns_Array(IdxRecCount, 0) = dr(0)
                         Indexed_Columns_Array(IdxRecCount, 1) = dr(1)
@@ -481,7 +494,9 @@ Partial Public Class DIABSQLCodeCheck
                         dtx.Rows.Add(New Object() {dr(0), dr(1), dr(2)})
                         IdxRecCount = IdxRecCount + 1
                     End While
-                    dr.Close()
+                    Finally
+                        dr.Close()
+                    End Try
                 End If
             Catch ex As Exception
 
