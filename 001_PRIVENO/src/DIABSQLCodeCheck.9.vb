@@ -39,8 +39,8 @@ Partial Public Class DIABSQLCodeCheck
             SendText = ClearComments(SendText)
             ' GO is a batch separator of client tools, not T-SQL, so it is commented out to send
             ' the whole script as one batch. Only GO after a tab or line feed is matched.
-            SendText = Regex.Replace(SendText, vbTab & "GO", " /*GO*/ ", RegexOptions.IgnoreCase)
-            SendText = Regex.Replace(SendText, vbLf & "GO", vbLf & "/*GO*/ ", RegexOptions.IgnoreCase)
+            SendText = Regex.Replace(SendText, vbTab & "GO\b", " /*GO*/ ", RegexOptions.IgnoreCase)
+            SendText = Regex.Replace(SendText, vbLf & "GO\b", vbLf & "/*GO*/ ", RegexOptions.IgnoreCase)
             SendText = Regex.Replace(SendText, "SET ANSI_NULLS ON", " ", RegexOptions.IgnoreCase)
             SendText = Regex.Replace(SendText, "SET QUOTED_IDENTIFIER ON", " ", RegexOptions.IgnoreCase)
             SendText = Regex.Replace(SendText, "SET ANSI_NULLS OFF", " ", RegexOptions.IgnoreCase)
@@ -49,7 +49,7 @@ Partial Public Class DIABSQLCodeCheck
             SendText = Regex.Replace(SendText, "RETURN \(", "--RETURN((", RegexOptions.IgnoreCase)
             ' Every EXEC, EXECUTE included, becomes "--". This comments out the rest of its line,
             ' leaving called procedures out of the plan.
-            SendText = Regex.Replace(SendText, "EXEC", "--", RegexOptions.IgnoreCase)
+            SendText = Regex.Replace(SendText, "\bEXEC(UTE)?\b", "--", RegexOptions.IgnoreCase)
 
             StartPos = SendText.ToUpper.IndexOf("ALTER")
             If StartPos <> -1 Then
@@ -320,6 +320,7 @@ Partial Public Class DIABSQLCodeCheck
                 Cmd.ExecuteNonQuery()
             Catch ex As Exception
                 Reader = Nothing
+                Cmd.Dispose()
                 Return
             End Try
             ' The database name goes in brackets with any "]" doubled, so a name containing "]"
@@ -391,6 +392,7 @@ Partial Public Class DIABSQLCodeCheck
                 Loop
                 Reader.Close()
             Catch ex As Exception
+                If Reader IsNot Nothing Then Reader.Close()
                 Reader = Nothing
             End Try
             Cmd.Dispose()
@@ -493,7 +495,7 @@ Partial Public Class DIABSQLCodeCheck
                                            Textin.Substring(Pos, 5).ToUpper = "ALTER" Or
                                            Textin.Substring(Pos, 4).ToUpper = "EXEC" Or
                                            Textin.Substring(Pos, 6).ToUpper = "CREATE" Or
-                                           Textin.Substring(Pos, 6).ToUpper = "--999" Or
+                                           Textin.Substring(Pos, 5).ToUpper = "--999" Or
                                            Textin.Substring(Pos, 4).ToUpper = "SET " Then
                                         KeywordFound = True
                                     End If
