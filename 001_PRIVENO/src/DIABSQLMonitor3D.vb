@@ -40,6 +40,7 @@ Public Class DIABSQLMonitor3D
         ' The counters and grid rows must exist before the timer is enabled below, because each
         ' tick reads PerfCnt(0) to PerfCnt(InstanceCount).
         Call LoadCounters()
+        If ChartDiag.IsDisposed Then Exit Sub
         ' 119 matches the 2-minute window: 120 columns at one tick per second.
         IntTime = 119
         ChartDiag.Header.Text = "Hardware Diagnostics for " + ModLocal.CurrentDB
@@ -205,8 +206,6 @@ Public Class DIABSQLMonitor3D
                                             grbCtl.ForeColor = ModLocal.FGSkin
                                         End If
                                     Next  'grbCtl
-                                    grbCtl.BackColor = ModLocal.OddRowBGSkin
-                                    grbCtl.ForeColor = ModLocal.OddRowFGSkin
                                     subCtl.BackColor = ModLocal.OddRowBGSkin
                                     subCtl.ForeColor = ModLocal.OddRowFGSkin
                                 End If
@@ -357,6 +356,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the User Connections counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -374,6 +374,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Thread Count counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -389,6 +390,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Full Scans/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -404,6 +406,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Page Index Searches/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -419,6 +422,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Page Range Scans counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -434,6 +438,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Page Splits/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -449,6 +454,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Lock Timeouts/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -464,6 +470,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Avg Wait Time (ms) counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -479,6 +486,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Lock Requests/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -494,6 +502,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Batch requests/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -509,6 +518,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the Auto-Param Attempts/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -524,6 +534,7 @@ Public Class DIABSQLMonitor3D
             Timer1.Enabled = False
             MsgBox("There was a problem Initializing the SQL Compilations/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
+            Exit Sub
         End Try
         Try
             InstanceCount = InstanceCount + 1
@@ -576,5 +587,12 @@ Public Class DIABSQLMonitor3D
         ' disposed.
         ChartDiag.Dispose()
         Timer1.Dispose()
+        Dim k As Short
+        For k = 0 To 32
+            If PerfCnt(k) IsNot Nothing Then
+                PerfCnt(k).Dispose()
+                PerfCnt(k) = Nothing
+            End If
+        Next k
     End Sub
 End Class
