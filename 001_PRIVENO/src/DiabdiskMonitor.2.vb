@@ -190,8 +190,6 @@ Partial Public Class DiabdiskMonitor
                                             gc.ForeColor = FGSkin
                                         End If
                                     Next
-                                    gc.BackColor = OddRowBGSkin
-                                    gc.ForeColor = OddRowFGSkin
                                     ' The group box takes the odd-row colours after its children
                                     ' got the base skin, so it stands apart from its contents.
                                     stc.BackColor = OddRowBGSkin
