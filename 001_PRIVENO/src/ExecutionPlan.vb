@@ -45,6 +45,7 @@ Public Class ExecutionPlan
             CNDatabase.Close()
         Catch MyException As Exception
             ' The message shows only the error text; nothing is retried.
+            If CNDatabase IsNot Nothing Then CNDatabase.Close()
             MsgBox("ERROR: " & MyException.Message,, "ERROR")
             Exit Sub
         End Try
@@ -402,8 +403,6 @@ Public Class ExecutionPlan
                                             ctlsub3.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctlsub3.BackColor = OddRowBGSkin
-                                    ctlsub3.ForeColor = OddRowFGSkin
                                     ctlsub2.BackColor = OddRowBGSkin
                                     ctlsub2.ForeColor = OddRowFGSkin
                                 End If
