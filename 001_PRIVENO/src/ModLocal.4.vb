@@ -280,7 +280,7 @@ Partial Module ModLocal
 		"if len(@Resolution) > 3 and @Resolution <> '    ' " & _
 		"BEGIN " & _
 			"update WELVATO_FailedJobsHistory set ResolvedDate = getdate(), Resolvedby = SYSTEM_USER, " & _
-				"Resolution = @Resolution + ' [' + @LastUser + ']'        from inserted i, WELVATO_FailedJobsHistory a " & _
+				"Resolution = a.Resolution + ' [' + @LastUser + ']'        from inserted i, WELVATO_FailedJobsHistory a " & _
 					"where i.ID_WELVATO_FailedJobsHistory = a.ID_WELVATO_FailedJobsHistory " & _
 		"END" & vbTab & _
 	"Else " & _
@@ -299,7 +299,7 @@ Partial Module ModLocal
 	    " Else " & _
 		    "BEGIN " & _
             "If len(@Resolution) > 1 " & _
-            "BEGIN update WELVATO_FailedJobsHistory set Resolution = @Resolution + ' [' + @LastUser + ']'   from inserted i, WELVATO_FailedJobsHistory a where i.ID_WELVATO_FailedJobsHistory = a.ID_WELVATO_FailedJobsHistory " & _
+            "BEGIN update WELVATO_FailedJobsHistory set Resolution = a.Resolution + ' [' + @LastUser + ']'   from inserted i, WELVATO_FailedJobsHistory a where i.ID_WELVATO_FailedJobsHistory = a.ID_WELVATO_FailedJobsHistory " & _
             "END" & vbTab & _
 		    vbTab & _
 		    "END" & vbTab & _
@@ -390,8 +390,9 @@ Partial Module ModLocal
 "if @ErrorCode = 0 " & _
 "begin " & _
 "delete from WELVATO_FailedJobs " & _
-"goto ErrorProc " & _
+"goto SuccessProc " & _
 "End " & _
+"goto ErrorProc " & _
 "SuccessProc: " & _
 "return 0  /* success */ " & _
 "ErrorProc: " & _
