@@ -171,7 +171,7 @@ Partial Module ModLocal
             "       " & _
             "If (Select object_id('tempdb.dbo.#fixeddrives')) > 0 " & _
             "Exec ('Drop table #fixeddrives')       " & _
-            "Create table #fixeddrives( Drive char(1) null, FreeSpace  varchar(15) null) " & _
+            "Create table #fixeddrives( Drive char(1) null, FreeSpace  int null) " & _
             "Insert into #fixeddrives Exec master.dbo.xp_fixeddrives       " & _
             "Select @vcQueryOutPath = Drive + ':\TempQueryOut' +  " & _
             "ltrim(str(datepart(hh,getdate()))) +  ltrim(str(datepart(mi,getdate()))) + " & _
@@ -329,7 +329,7 @@ Partial Module ModLocal
             "Set @vcErrMssg = 'Error Deleting MessageObjID' " & _
             "set @vcReturn = 9 " & _
             "set @vcRetMsg = @vcErrMssg " & _
-            "Return @vcReturn " & _
+            "End " & _
             "If @iFileExists = 1 " & _
             "Begin " & _
             "Select @vcCmd = 'del ' + @vcQueryOutPath " & _
@@ -367,7 +367,7 @@ Partial Module ModLocal
             "GOTO Cleanup " & _
             "End " & _
             "NoErrors: " & _
-            "END; "
+            "Return @vcReturn "
 
         'Try to create procedure
         sp_Create = sp_Create & sql ' Create
@@ -553,7 +553,7 @@ Partial Module ModLocal
             "ErrorProc: " & _
             "if @ErrorMsg is not null and @ErrorMsg <> '' " & _
             "RAISERROR ( @ErrorMsg, 16, 1) " & _
-            "return @ErrorCode /* failure */ "
+            "return isnull(nullif(@ErrorCode, 0), @Result) /* failure */ "
 
         'Try to create procedure
         sp_Create = sp_Create & sql ' Create
