@@ -333,8 +333,7 @@ END; "
         ' Steps 1 to 5 call the collector with ServerType '2000' to '2014'. On success each goes
         ' to the next step; on failure the job quits reporting failure, so a failing type also
         ' skips the later types and the archive step. Step 6 quits with success.
-        Cmd.CommandText = "use msdb 
-GO 
+        Cmd.CommandText = "
         BEGIN TRANSACTION 
 DECLARE @JobID BINARY(16)   
 DECLARE @ReturnCode INT     
