@@ -80,7 +80,7 @@ Partial Module ModLocal
             " Fetch Next From MyCursor Into @iSpidMax " & _
             " While @@Fetch_Status = 0 " & _
             " Begin " & _
-            " Set @sSql = 'DBCC inputbuffer(' + Convert( varchar(3), @iSpidMax ) + ')' " & _
+            " Set @sSql = 'DBCC inputbuffer(' + Convert( varchar(11), @iSpidMax ) + ')' " & _
             " Insert Into #DbccOutputTemp Exec ( @sSql ) " & _
             " Insert Into #DbccOutput ( spid, EventInfo ) " & _
             " Select @iSpidMax As spid, EventInfo From #DbccOutputTemp " & _
@@ -382,13 +382,13 @@ Partial Module ModLocal
                     " FETCH NEXT FROM lock_cursor INTO @dbid, @objId, @indid " & _
                     " WHILE @@FETCH_STATUS = 0 " & _
                     " BEGIN " & _
-                    "    SELECT @string =  'USE ' + db_name(@dbid) + char(13) " & _
+                    "    SELECT @string =  'USE ' + quotename(db_name(@dbid)) + char(13) " & _
                     " + 'update #locktable set ObjName = name, ObjOwner = USER_NAME(uid)' " & _
                     " + ' from sysobjects where id = ' + convert(varchar(32),@objId) " & _
                     " + ' and objId = ' + convert(varchar(32),@objId) " & _
                     " + ' and dbid = ' + convert(varchar(32),@dbid) " & _
                     "    EXECUTE (@string) " & _
-                    "    SELECT @string =  'USE ' + db_name(@dbid) + char(13) " & _
+                    "    SELECT @string =  'USE ' + quotename(db_name(@dbid)) + char(13) " & _
                     " + 'update #locktable set IndName = i.name from sysindexes i ' " & _
                     " + ' where i.id = ' + convert(varchar(32),@objId) " & _
                     " + ' and i.indid = ' + convert(varchar(32),@indid) " & _
