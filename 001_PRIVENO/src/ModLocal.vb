@@ -333,6 +333,7 @@ Partial Module ModLocal
                                 'If next line is the connection string then return it
                                 Do
                                     HoldLine = objReader.ReadLine
+                                    If HoldLine Is Nothing Then Exit Do
                                     ' The key must start at column 0 with this exact casing.
                                     ' "Connection=" is 11 characters, so Mid from 12 returns the
                                     ' value, e.g. "Connection=Data Source=X;" gives "Data
@@ -622,7 +623,7 @@ Partial Module ModLocal
                 OutString = OutString & instring.Substring(xCount, 80)
                 xCount = xCount + 80
                 ' Only the next 80 characters are searched for a space to break the line on.
-                For EndPlace = xCount + 1 To xCount + 80
+                For EndPlace = xCount + 1 To Math.Min(xCount + 80, instring.Length - 1)
                     If instring.Substring(EndPlace, 1) = " " Then
                         Goback = EndPlace - xCount
                         OutString = OutString & instring.Substring(xCount, Goback) & " " & vbCrLf
@@ -630,6 +631,7 @@ Partial Module ModLocal
                         Exit For
                     End If
                 Next
+                If EndPlace > Math.Min(xCount + 80, instring.Length - 1) Then xCount = xCount - 1
             Next
             Block80 = OutString
         Catch exx As Exception
@@ -697,6 +699,10 @@ Partial Module ModLocal
             ' Any exception from these steps ends the run with SubReturn = 1 and no success
             ' message.
             SubReturn = 1
+            Cursor.Current = Cursors.Default
+            If CN_MASTER IsNot Nothing Then CN_MASTER.Close()
+            If CN_WELVATO IsNot Nothing Then CN_WELVATO.Close()
+            MsgBox("Error creating/updating WELVATO database. Error = " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
     End Sub
     ' Update ONLY WELVATO SQL Procedures
