@@ -39,6 +39,7 @@ Public Class PerfHist_Service_Test
     Dim strArray(1) As Config
     Dim AlternateConnection As String
     Dim myserver As String
+    Dim TickLock As New Object
 
     Private Structure Config
         Dim ServerName As String
@@ -204,6 +205,10 @@ Public Class PerfHist_Service_Test
     End Sub
     Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs)
 
+        If Not Monitor.TryEnter(TickLock) Then
+            Exit Sub
+        End If
+
         Try
             PerfCounter += 1
             HistCounter += 1
@@ -229,6 +234,8 @@ Public Class PerfHist_Service_Test
 
         Catch Ex As Exception
             EventLog1.WriteEntry("Problem executing Timer1_Elapsed Sub ERROR:" & Ex.Message)
+        Finally
+            Monitor.Exit(TickLock)
         End Try
 
     End Sub
@@ -282,7 +289,7 @@ Public Class PerfHist_Service_Test
 
     Private Sub GetCounterResults(ByVal Counter_ID As Integer, ByVal Servers As String, ByVal Objects As String, ByVal Counters As String, ByVal instances As String, ByVal readDate As String)
 
-        Dim PC As New PerformanceCounter
+        Dim PC As PerformanceCounter = Nothing
         Dim cmd2 As New SqlCommand
 
         Try
@@ -331,14 +338,19 @@ Public Class PerfHist_Service_Test
             ' retry check.
             PerfResult = 0
 
+        Finally
+            If PC IsNot Nothing Then
+                PC.Dispose()
+            End If
+            cmd2.Dispose()
         End Try
 
     End Sub
 
     Private Sub GetHistData()
 
-        Dim myreader1 As SqlDataReader
-        Dim myreader2 As SqlDataReader
+        Dim myreader1 As SqlDataReader = Nothing
+        Dim myreader2 As SqlDataReader = Nothing
         Dim strSQLServer As String
         Dim strsql As String
         ' This array holds rows from all servers in one pass: 501 rows by 12 columns. qhi is not
@@ -404,8 +416,6 @@ Public Class PerfHist_Service_Test
                     QueryCN.ConnectionString = AlternateConnection
                 End If
 
-                QueryCN.Open()
-
                 QueryCollectSQLCmd = New SqlCommand
 
                 QueryCollectSQLCmd.Connection = QueryCN
@@ -415,7 +425,7 @@ Public Class PerfHist_Service_Test
                 ' Statement offsets are byte offsets into nvarchar text, so they are halved, and 1
                 ' is added because SUBSTRING is 1-based. An end offset of -1 means the statement
                 ' runs to the end of the batch.
-                QueryCollectSQLCmd.CommandText = "select top 10 " & " (qs.last_logical_reads + qs.last_logical_writes + qs.last_worker_time + qs.last_elapsed_time)/ 4 AS Impact, " & " qs.Last_logical_reads, qs.last_logical_writes, qs.last_worker_time, qs.last_elapsed_time, (SELECT SUBSTRING(text, statement_start_offset/2 + 1, " & " (CASE WHEN statement_end_offset = -1  " & " THEN LEN(CONVERT(nvarchar(MAX),text)) * 2  " & " ELSE statement_end_offset  " & " END - statement_start_offset)/2) " & " ) AS query_text,  " & " getdate(), CASE WHEN st.dbid = 32767 THEN 'resourceDb' " & " WHEN st.dbid IS NULL THEN 'DYNAMIC' " & " ELSE db_name(st.dbid) " & " END as database_name, @server_name, " & " last_execution_time" & " FROM sys.dm_exec_query_stats qs" & " CROSS APPLY sys.dm_exec_sql_text(qs.sql_handle) st" & " where(last_execution_time > DateAdd(mi, -10, getdate()))" & " ORDER BY (last_logical_reads + last_logical_writes + last_worker_time + last_elapsed_time)/ 4 DESC;  "
+                QueryCollectSQLCmd.CommandText = "select top 10 " & " (qs.last_logical_reads + qs.last_logical_writes + qs.last_worker_time + qs.last_elapsed_time)/ 4 AS Impact, " & " qs.Last_logical_reads, qs.last_logical_writes, qs.last_worker_time, qs.last_elapsed_time, (SELECT SUBSTRING(text, statement_start_offset/2 + 1, " & " (CASE WHEN statement_end_offset = -1  " & " THEN LEN(CONVERT(nvarchar(MAX),text)) * 2  " & " ELSE statement_end_offset  " & " END - statement_start_offset)/2 + 1) " & " ) AS query_text,  " & " getdate(), CASE WHEN st.dbid = 32767 THEN 'resourceDb' " & " WHEN st.dbid IS NULL THEN 'DYNAMIC' " & " ELSE db_name(st.dbid) " & " END as database_name, @server_name, " & " last_execution_time" & " FROM sys.dm_exec_query_stats qs" & " CROSS APPLY sys.dm_exec_sql_text(qs.sql_handle) st" & " where(last_execution_time > DateAdd(mi, -10, getdate()))" & " ORDER BY (last_logical_reads + last_logical_writes + last_worker_time + last_elapsed_time)/ 4 DESC;  "
                 ' Tags each row with the configured server name, even when an alternate connection
                 ' is used.
                 QueryCollectSQLCmd.Parameters.AddWithValue("@server_name", myreader1(0).ToString)
@@ -423,6 +433,8 @@ Public Class PerfHist_Service_Test
                 ' A failing server is logged and skipped, and rows already read from it are kept.
                 ' Later servers are still collected.
                 Try
+
+                    QueryCN.Open()
 
                     myreader2 = QueryCollectSQLCmd.ExecuteReader
 
@@ -451,6 +463,11 @@ Public Class PerfHist_Service_Test
                 Catch ex As Exception
                     EventLog1.WriteEntry("Unable to collect data from server " & strSQLServer & "Error: " & ex.Message)
 
+                Finally
+                    If myreader2 IsNot Nothing Then
+                        myreader2.Close()
+                    End If
+                    QueryCN.Close()
                 End Try
 
 
@@ -504,6 +521,13 @@ Public Class PerfHist_Service_Test
         Catch ex As Exception
             EventLog1.WriteEntry("Error in the GetHistData Routine for the WELVATO Service ERROR: " & ex.Message)
 
+        Finally
+            If myreader1 IsNot Nothing Then
+                myreader1.Close()
+            End If
+            If ReaderCN2 IsNot Nothing Then
+                ReaderCN2.Close()
+            End If
         End Try
 
         Timer1.Enabled = True
