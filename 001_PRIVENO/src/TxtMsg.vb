@@ -139,8 +139,6 @@ Public Class TxtMsg
                                                             ctl2.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                ctl2.BackColor = OddRowBGSkin
-                                                ctl2.ForeColor = OddRowFGSkin
                                                 ' A group box on a tab page is coloured after its
                                                 ' children, so it ends with the odd-row colours.
                                                 ctl.BackColor = OddRowBGSkin
