@@ -68,6 +68,7 @@ Public Class WELVATOBaseline
         If strWELVATOServer = "" Then
             MsgBox("To use this feature you need a WELVATO Database installed. Go to the WELVATO configuration screen to install this.", MsgBoxStyle.OkOnly, "Warning")
             Me.Close()
+            Exit Sub
         End If
         Try
             WELVATO_CN = New SqlConnection
@@ -155,6 +156,12 @@ Public Class WELVATOBaseline
 
 
     End Sub
+    Private Sub WELVATOBaseline_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If WELVATO_CN IsNot Nothing Then
+            WELVATO_CN.Dispose()
+            WELVATO_CN = Nothing
+        End If
+    End Sub
 
     ''' <summary>
     ''' This fills strArray from the INI file. Each section header not starting with [Servers starts
@@ -174,9 +181,9 @@ Public Class WELVATOBaseline
             Do
                 sLine = SR.ReadLine()
                 If Microsoft.VisualBasic.Left(sLine, 1) = "[" And Not (Mid(sLine, 2, 7) = "Servers") Then
-                    intArrayCnt += 1
-                    strArray(intArrayCnt, 0) = Mid(sLine, 2, (Len(sLine) - 2))
-                ElseIf Microsoft.VisualBasic.Left(sLine, 9) = "ServerVer" Then
+                    If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt += 1
+                    If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(sLine, 2, (Len(sLine) - 2))
+                ElseIf Microsoft.VisualBasic.Left(sLine, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then
                     strArray(intArrayCnt, 1) = Mid(sLine, 11)
                 End If
                 ' The end-of-file test comes after the matching. Left and Mid accept Nothing
@@ -196,7 +203,7 @@ Public Class WELVATOBaseline
         ' refresh handlers compare against this exact text, space included.
         CboServer1.Items.Add(" ALL")
         CboServer2.Items.Add(" ALL")
-        For i = 0 To Me.strArray.Length - 2
+        For i = 0 To Me.strArray.GetUpperBound(0)
 
             If strArray(i, 0) = "" Then Exit For
             CboServerNew.Items.Add(strArray(i, 0))
@@ -252,23 +259,22 @@ Public Class WELVATOBaseline
         End Try
         'Check the size of the model database
         Try
-            ' size is counted in 8 KB pages, so size*8/1024 is megabytes after integer division.
-            ' 2560 pages give 20, and 2600 pages give 20.31, truncated to 20, which still passes
-            ' the check below.
-            CMD.CommandText = "use master select (size*8)/1024 as SizeMB from sys.master_files where db_name(database_id) = 'model' and name = 'modeldev'; "
+            ' size is counted in 8 KB pages, so size*8 is kilobytes. The multifile files are
+            ' created at 20000 KB, so model must not be larger than that.
+            CMD.CommandText = "use master select (size*8) as SizeKB from sys.master_files where db_name(database_id) = 'model' and name = 'modeldev'; "
             CMD.Connection = CN
             DBSize = CMD.ExecuteScalar
-            If DBSize > 20 Then
+            If DBSize > 20000 Then
                 MsgBox("The minimum size of the Model Database is greater than 20MB. Baseline cannot run until the size is adjusted to a size smaller than 20MB. ", MsgBoxStyle.OkOnly, "Warning")
                 Cursor.Current = Cursors.Default
-                Exit Sub
+                GoTo TheExit
             End If
 
         Catch ex As Exception
             MsgBox("Unable to get the size of the Model Database." & vbLf & _
                "ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Cursor.Current = Cursors.Default
-            Exit Sub
+            GoTo TheExit
         End Try
         Dim mystring As String
 
@@ -297,7 +303,7 @@ Public Class WELVATOBaseline
                    " You may have to manually delete the WELVATOBaseline Database from the server. " & _
                     "ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
 
-            Exit Sub
+            GoTo TheExit
         End Try
         LblStatus.Text = "WELVATOBaseline Database with default options built, commencing loading records."
         ' The batches run on the UI thread, so Refresh repaints the status label before the next
@@ -492,7 +498,7 @@ Public Class WELVATOBaseline
             ' On failure the database is dropped on the same connection. The first message appears
             ' only if that drop also fails, and the general message always follows.
             Try
-                CMD.CommandText = " alter database [diabbaseline] set offline with rollback immediate; " & _
+                CMD.CommandText = " use master alter database [diabbaseline] set offline with rollback immediate; " & _
              " 	alter database [diabbaseline] set online; " & _
              " 	drop database [diabbaseline] "
                 CMD.ExecuteNonQuery()
@@ -505,7 +511,7 @@ Public Class WELVATOBaseline
             MsgBox("There was an error in WELVATO Baseline running the default database jobs. " & vbCrLf & _
                       "ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
 
-            Exit Sub
+            GoTo TheExit
         End Try
         LblStatus.Text = "WELVATOBaseline Database with default options complete, Building new Optimized Database."
         Me.Refresh()
@@ -622,7 +628,7 @@ Public Class WELVATOBaseline
                    " You may have to manually delete the WELVATOBaseline Database from the server. " & _
                     "ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
 
-            Exit Sub
+            GoTo TheExit
         End Try
         LblStatus.Text = "WELVATOBaseline Database with Multifile database built, commencing loading records."
         Me.Refresh()
@@ -884,6 +890,7 @@ Public Class WELVATOBaseline
              " AND record LIKE '%<SystemHealth>%') AS x " & _
              " ) AS y ORDER BY record_id DESC) as CPURollUP " & _
              " select testdate, testname, testtime, testamount from ##welvato_time_results " & _
+             " use master " & _
              " alter database [diabbaseline] set offline with rollback immediate; " & _
              " 	alter database [diabbaseline] set online; " & _
              " 	drop database [diabbaseline] "
@@ -911,7 +918,7 @@ Public Class WELVATOBaseline
             ' This follows the same cleanup order as the default-run handler: drop first, then
             ' report.
             Try
-                CMD.CommandText = " alter database [diabbaseline] set offline with rollback immediate; " & _
+                CMD.CommandText = " use master alter database [diabbaseline] set offline with rollback immediate; " & _
              " 	alter database [diabbaseline] set online; " & _
              " 	drop database [diabbaseline] "
                 CMD.ExecuteNonQuery()
@@ -924,12 +931,13 @@ Public Class WELVATOBaseline
             MsgBox("There was an error in WELVATO Baseline running the Multi Drive database jobs " & vbCrLf & _
                    "ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
 
-            Exit Sub
+            GoTo TheExit
         End Try
         LblStatus.Text = "Baseline discovery complete, don't forget to save your results."
         Me.Refresh()
 
 TheExit:
+        If CN IsNot Nothing Then CN.Close()
 
     End Sub
     ''' <summary>
@@ -953,15 +961,12 @@ TheExit:
             CMD.Connection = WELVATO_CN
             ' CreatedDate is the WELVATO server's time at save, and the refresh date filters compare
             ' against it.
-            CMD.CommandText = "insert into WELVATO_Baseline_Header (ServerInstance, CreatedDate, TestType) values (@ServerInstance,getdate(),@TestType)"
+            ' The detail rows are tied to the Baseline_ID generated by this header insert.
+            CMD.CommandText = "insert into WELVATO_Baseline_Header (ServerInstance, CreatedDate, TestType) values (@ServerInstance,getdate(),@TestType); select cast(scope_identity() as int)"
             CMD.Parameters.AddWithValue("@ServerInstance", CboServerNew.Text)
             CMD.Parameters.AddWithValue("@TestType", ComboType.Text)
-            CMD.ExecuteNonQuery()
-            CMD.Parameters.Clear()
-            ' The detail rows are tied to the highest Baseline_ID in the table, read straight
-            ' after the header insert.
-            CMD.CommandText = "select max(Baseline_ID) from WELVATO_Baseline_Header "
             BaselineID = CMD.ExecuteScalar
+            CMD.Parameters.Clear()
             'Now lets save the detail records for this 
             For Counter = 0 To DV.Count - 1
                 ItemTest = DV.Item(Counter)("TestAmount").ToString

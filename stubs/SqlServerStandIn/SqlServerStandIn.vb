@@ -7,7 +7,7 @@
 ' database: its result sets go back as columns and rows (text as nvarchar, int/bigint, bit, float,
 ' datetime, NULL) with the DONE row count. A leading USE [WELVATO] is dropped, and T-SQL's
 ' IF [NOT] EXISTS (select ...) BEGIN ... END [ELSE BEGIN ... END] runs the block that the EXISTS picks.
-' The T-SQL of the suite's statements on WELVATO tables runs too: getdate, isnull, datediff, convert,
+' The T-SQL of the suite's statements on WELVATO tables runs too: getdate, isnull, scope_identity, datediff, convert,
 ' a bit compared with 'TRUE', + on strings, [WELVATO].[dbo]. names, DELETE without FROM, a SELECT's
 ' TOP n (as LIMIT n); a decimal parameter, and a date sent as text in this machine's format, are
 ' bound as such (a batch that DECLAREs variables is still outside).
@@ -285,13 +285,14 @@ Module SqlServerStandIn
     End Function
 
     ' T-SQL of the suite's statements that SQLite can't parse, rewritten: a comparison with 'TRUE' or
-    ' 'FALSE' as 1 or 0, + beside a string as ||, isnull as ifnull, datediff's unit and convert's type
+    ' 'FALSE' as 1 or 0, + beside a string as ||, isnull as ifnull, scope_identity as last_insert_rowid, datediff's unit and convert's type
     ' as text, [WELVATO].[dbo]. and dbo. dropped from names, DELETE without FROM given it, a SELECT's
     ' TOP n or TOP (n) as LIMIT n at the statement's end. A text parameter that reads as a date
     ' (this machine's format, ISO) is bound as the date in ISO form.
     Function Command(sql As String, params As Dictionary(Of String, Object)) As SqliteCommand
         sql = Regex.Replace(sql, "(?<==\s*)'(true|false)'", Function(m) If(m.Length = 6, "1", "0"), RegexOptions.IgnoreCase)
         sql = Regex.Replace(Regex.Replace(sql, "(?<='\s*)\+|\+(?=\s*')", "||"), "\bisnull\s*\(", "ifnull(", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\bscope_identity\s*\(", "last_insert_rowid(", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\b(datediff|convert)\s*\(\s*(\w+(\s*\(\w+\))?)\s*,", "$1('$2',", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "(\[?\bwelvato\]?\.)?\[?\bdbo\]?\.", "", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\b(select\s+(distinct\s+)?)top\s*(\(\s*(\d+)\s*\)|(\d+))([^;]*?)\s*(;|$)", "$1$6 limit $4$5$7", RegexOptions.IgnoreCase)
