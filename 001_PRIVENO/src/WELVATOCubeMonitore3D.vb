@@ -26,6 +26,7 @@ Public Class WELVATOCubeMonitore3D
         ' Must run before the timer starts at the end of this method, since every tick reads each
         ' slot up to InstanceCount.
         LoadCounters()
+        If ChartDiag.IsDisposed Then Exit Sub
         'sets the value of time the chart will keep
         IntTime = 119
 
@@ -182,8 +183,6 @@ Public Class WELVATOCubeMonitore3D
                                             subtabctl.ForeColor = FGSkin
                                         End If
                                     Next
-                                    subtabctl.BackColor = OddRowBGSkin
-                                    subtabctl.ForeColor = OddRowFGSkin
                                     ' After its children are coloured, the group box inside a tab
                                     ' page takes the odd-row colours.
                                     tabctl.BackColor = OddRowBGSkin
@@ -356,6 +355,7 @@ Public Class WELVATOCubeMonitore3D
             Else
                 MsgBox("WELVATO was unable to determine the SQL Server version or the version is not 2005,2008, 2012 or 2014", MsgBoxStyle.OkOnly, "Warning")
                 Me.Close()
+                Exit Sub
             End If
             PerfCnt(InstanceCount).CounterName = "Memory Usage KB"
             PerfCnt(InstanceCount).InstanceName = ""
@@ -567,5 +567,8 @@ Public Class WELVATOCubeMonitore3D
         ' closing.
         ChartDiag.Dispose()
         Timer1.Dispose()
+        For Each pc As PerformanceCounter In PerfCnt
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
     End Sub
 End Class
