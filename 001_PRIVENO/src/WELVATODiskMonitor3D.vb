@@ -36,6 +36,7 @@ Public Class WELVATODiskMonitor3D
         InstanceCount = -1   ' Set the thing to intialize
 
         LoadDiskCounters()
+        If Me.IsDisposed OrElse ChartDiag.IsDisposed Then Exit Sub
 
         ' Last column index for the default two-minute history of 120 one-second columns. This
         ' matches what Rdo2 sets.
@@ -214,8 +215,6 @@ Public Class WELVATODiskMonitor3D
 
 
                                     Next
-                                    Tgrandchild.BackColor = OddRowBGSkin
-                                    Tgrandchild.ForeColor = OddRowFGSkin
                                     ChildCntl.BackColor = OddRowBGSkin
                                     ChildCntl.ForeColor = OddRowFGSkin
                                 End If
@@ -402,6 +401,9 @@ Public Class WELVATODiskMonitor3D
         ' Disposing the timer stops its ticks, so none run against the disposed chart.
         Me.ChartDiag.Dispose()
         Me.Timer1.Dispose()
+        For Each pc As System.Diagnostics.PerformanceCounter In PerfCnt
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
     End Sub
 
     Private Sub Label2_Click(sender As System.Object, e As System.EventArgs) Handles Label2.Click
