@@ -231,8 +231,6 @@ Public Class WELVATOHostSystemInformation
                                             cTabPageGB.ForeColor = FGSkin
                                         End If
                                     Next
-                                    cTabPageGB.BackColor = OddRowBGSkin
-                                    cTabPageGB.ForeColor = OddRowFGSkin
 
                                     cTabPage.BackColor = OddRowBGSkin
                                     cTabPage.ForeColor = OddRowFGSkin
