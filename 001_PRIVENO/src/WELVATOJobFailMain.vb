@@ -180,8 +180,6 @@ Public Class WelvatoJobFailMain
                     End If
 
                   Next
-                  ngCtrl.BackColor = OddRowBGSkin
-                  ngCtrl.ForeColor = OddRowFGSkin
                   nDCtrl.BackColor = OddRowBGSkin
                   nDCtrl.ForeColor = OddRowFGSkin
                 End If
@@ -346,7 +344,6 @@ Public Class WelvatoJobFailMain
     CboDatabase.Items.Clear()
     CboDatabase.Items.Add("ALL")
     If CboServer.Text <> "ALL" Then
-      CboServer.Text = "[" & CboServer.Text & "]"
       sSQL = "exec WELVATO_Failed_Jobs_List_Databases " & "[" & CboServer.Text & "]"
       '' build dataset 
       adp = New OleDb.OleDbDataAdapter(sSQL, DlkCN)
@@ -514,7 +511,7 @@ Public Class WelvatoJobFailMain
                " FROM sysjobs as sj" & _
                 "       JOIN sysjobhistory as sjh ON sj.job_id = sjh.job_id  " & _
                 "  JOIN sysjobsteps as sjs ON sjs.job_id = sjh.job_id and sjs.step_id = sjh.step_id" & _
-                "       where Cast(Cast(run_date as varchar) + ' ' +  left(right('000000' + cast(run_time as varchar),6),2) + ':' +  substring(right('000000' + cast(run_time as varchar),6),3,2) + ':' +  Right(right('000000' + cast(run_time as varchar),6),2)as datetime) > '" & CStr(AuditDate) & "' " & _
+                "       where Cast(Cast(run_date as varchar) + ' ' +  left(right('000000' + cast(run_time as varchar),6),2) + ':' +  substring(right('000000' + cast(run_time as varchar),6),3,2) + ':' +  Right(right('000000' + cast(run_time as varchar),6),2)as datetime) > '" & AuditDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' " & _
           " and sjh.run_status = 0 " & _
                 "   order by run_date desc, run_time desc, sjh.step_id   "
 
@@ -554,6 +551,13 @@ Public Class WelvatoJobFailMain
       Next
       MyView.Dispose()
     Catch ex As Exception
+      NCX.Close()
+      If adpCommit IsNot Nothing Then adpCommit.Dispose()
+      If dsCommit IsNot Nothing Then dsCommit.Dispose()
+      adp.Dispose()
+      ds.Dispose()
+      cmdGetLast.Dispose()
+      cmdCommit.Dispose()
       Cursor.Current = Cursors.Default
       MsgBox("There was a problem extracting failed history records server: " & CurrentServer & "  error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
       Exit Sub
@@ -651,9 +655,9 @@ Public Class WelvatoJobFailMain
       DlkCN.Close()
       DlkCN = Nothing
     End If
-    cmdbuilderSettings.Dispose()
-    DA.Dispose()
-    DS.Dispose()
+    If cmdbuilderSettings IsNot Nothing Then cmdbuilderSettings.Dispose()
+    If DA IsNot Nothing Then DA.Dispose()
+    If DS IsNot Nothing Then DS.Dispose()
     GrdHistory.Dispose()
   End Sub
 
@@ -689,6 +693,7 @@ Public Class WelvatoJobFailMain
       mycmd.ExecuteNonQuery()
     Catch ex As Exception
       MsgBox("Error running WELVATO_Failed_Jobs_Merge_Duplicates Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+      mycmd.Dispose()
       Exit Sub
     End Try
     LoadGrid()
@@ -720,6 +725,7 @@ Public Class WelvatoJobFailMain
       mycmd.ExecuteNonQuery()
     Catch ex As Exception
       MsgBox("Error running WELVATO_Failed_Jobs_Merge_Mass_Duplicates Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+      mycmd.Dispose()
       Exit Sub
     End Try
     LoadGrid()
