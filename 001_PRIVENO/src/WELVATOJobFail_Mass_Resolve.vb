@@ -42,6 +42,7 @@ Public Class WELVATOJobFail_Mass_Resolve
             MsgBox("Error running WELVATO_Failed_Jobs_Mass_Resolve Error = " + ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
             ' Leaving here keeps Label1 showing the instructions, so the success text appears only
             ' after the procedure ran without an exception.
+            NewSQLcmd.Dispose()
             Exit Sub
         End Try
 
@@ -184,8 +185,6 @@ Public Class WELVATOJobFail_Mass_Resolve
                                                             clickedgb.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                clickedgb.BackColor = OddRowBGSkin
-                                                clickedgb.ForeColor = OddRowFGSkin
 
                                                 ' A group box inside a tab page takes the odd-row
                                                 ' colors after its children have taken the normal
