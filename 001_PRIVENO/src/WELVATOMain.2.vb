@@ -172,6 +172,7 @@ Partial Public Class WelvatoMain
 
         WELVATOComm = New SqlCommand
         WELVATOComm.Connection = WelvatoCon
+        Try
 
         ' The IF EXISTS wrapper returns 0 when the setting row is missing. ExecuteScalar then
         ' always gets one value, and the option defaults to False.
@@ -237,7 +238,9 @@ Partial Public Class WelvatoMain
         ListInAlphaOrder = WELVATOComm.ExecuteScalar
 
 
+        Finally
         WelvatoCon.Close()
+        End Try
 
 
         ' strResendDelay must be numeric and within the Int16 range of -32768 to 32767, or the
