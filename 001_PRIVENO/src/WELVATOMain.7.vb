@@ -45,7 +45,9 @@ Partial Public Class WelvatoMain
             PagingCounter.CategoryName = "Memory"
             PagingCounter.CounterName = "Pages/sec"
             ' A rate counter needs two samples, so the first NextValue on a new counter is
-            ' commonly 0.
+            ' commonly 0. The first sample is taken, then the figure is read one second later.
+            PagingCounter.NextValue()
+            System.Threading.Thread.Sleep(1000)
             ReturnedValue = CLng(PagingCounter.NextValue())
 
 
@@ -139,9 +141,8 @@ Partial Public Class WelvatoMain
         Catch ex As Exception
 
             SendErrorLog("Unable to Load Disk Transfers/sec Counter in WELVATOMain Server = " & CurrentDB & " ERROR:" & ex.Message)
-            ' A disk-transfers failure makes the whole function return 0, even when split IO was
-            ' read.
-            Return 0
+            ' A disk-transfers failure still returns the split IO figure already read.
+            Return CheckSplitIO
 
         End Try
 
@@ -385,6 +386,8 @@ Partial Public Class WelvatoMain
                     ' this server's connection string. AltUser and AltPwd are read only when this
                     ' is non-empty.
                     AlternateConnection = ""
+                    ' Provider default, used when this server has no configured timeout.
+                    intConnectTimeout = 15
 
                     strServerName = dvw(i)("serverName")
 
@@ -482,14 +485,14 @@ Partial Public Class WelvatoMain
                         "  left(right('000000' + cast(run_time as varchar),6),2) + ':' + " &
                         "  substring(right('000000' + cast(run_time as varchar),6),3,2) + ':' + " &
                         "  Right(right('000000' + cast(run_time as varchar),6),2)as datetime) > " &
-                        "'" & dtFailedSince & "'  and sjh.run_status = 0 " &
+                        "'" & dtFailedSince.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'  and sjh.run_status = 0 " &
                         " order by run_date desc, run_time desc, sjh.step_id  "
 
 
                     ' The history query pads run_time to six digits before splitting it. For
                     ' example, 93005 becomes 093005 and then 09:30:05, so early-morning runs still
-                    ' parse. dtFailedSince is embedded as text in the local date format, which the
-                    ' server must be able to parse.
+                    ' parse. dtFailedSince is embedded as ISO 8601 text, which the server reads the
+                    ' same way under any date format.
                     dtaRetreiveHistory = New OleDbDataAdapter(strGetClientFailedJobs, CNFailJobServer)
                     dsr1 = New DataSet
                     dtaRetreiveHistory.Fill(dsr1, "HistoryRecords")
@@ -548,8 +551,9 @@ Partial Public Class WelvatoMain
                     ' before the next server.
                     CNFailJobServer.Close()
                 Catch ex As Exception
-                    ' A failure on one server is not logged. The loop simply moves on to the next
+                    ' A failure on one server is logged and the loop moves on to the next
                     ' server.
+                    SendErrorLog("There was a problem extracting failed history records server: " & strServerName & " error: " & ex.Message)
                     CNFailJobServer.Close()
                 End Try
 
@@ -561,6 +565,7 @@ SkipCheck:
             ' Reached only when the server list itself cannot be read or the loop breaks outside
             ' the per-server Try. strServerName holds the last server attempted.
             SendErrorLog("There was a problem extracting failed history records server: " & strServerName & " error: " & ex.Message)
+            CNMaint.Close()
         End Try
 
     End Sub
@@ -612,6 +617,7 @@ SkipCheck:
             SendErrorLog("WELVATO was unable to retrieve Failed jobs from server " & _
                          CurrentDBInstance & " Error: " & execp.Message)
         End Try
+        If CNCheck IsNot Nothing Then CNCheck.Close()
         ' If the query throws, intCount stays 0 and the server reports no failed jobs.
         If intCount > 0 Then Return False
         Return True
@@ -636,7 +642,7 @@ SkipCheck:
         '           DBLevelPermissionCheck is Y for that server - instance
         '           ServerLevelPermissionCheck is Y for that server - instance.
         '***********************************************************************************************************************************
-        Dim rst As OleDb.OleDbDataReader
+        Dim rst As OleDb.OleDbDataReader = Nothing
         'Only checks databases that belong to
         'the server that is being run in the connection string.
 
@@ -705,7 +711,7 @@ SkipCheck:
 
             End While
 
-            ' These closes are skipped when an exception is caught. BuildPermissionReaderTables
+            ' The catch repeats these closes. BuildPermissionReaderTables
             ' sets SQLPermCN.ConnectionString, which requires SQLPermCN to be closed before the
             ' next run.
             rst.Close()
@@ -716,6 +722,10 @@ SkipCheck:
 
         Catch ex As Exception
             SendErrorLog("Sub CheckPermissionDatabases has encounterd a problem ERROR:" & ex.Message)
+            If rst IsNot Nothing Then rst.Close()
+            CNSelDB.Close()
+            SQLPermCN.Close()
+            SQLDestCN.Close()
         End Try
 
         '****************************************
