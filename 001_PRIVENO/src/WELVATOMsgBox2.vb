@@ -307,7 +307,7 @@ Public Class WELVATOMsgBox2
         Call FmtWords("DECLARE", Color.Green, 7)
         Call FmtWords("DATEPART", Color.Green, 8)
         Call FmtWords("@@ERROR", Color.Green, 7)
-        Call FmtWords("RAISEERROR", Color.Green, 10)
+        Call FmtWords("RAISERROR", Color.Green, 9)
         Call FmtWords("FETCH", Color.Green, 5)
         Call FmtWords("WHILE", Color.Green, 5)
 
@@ -392,6 +392,7 @@ Public Class WELVATOMsgBox2
                 CommentTermLoc = InStr(TermSearchLoc, RichTextBox1.Text, vbLf)
                 If CommentTermLoc = 0 Then
                     CommentTermLoc = RichTextBox1.Text.Length
+                    TxLocEnd = RichTextBox1.Text.Length
                 Else
                     SearchLoc = CommentTermLoc + 1
                     TxLocEnd = CommentTermLoc
@@ -427,6 +428,7 @@ Public Class WELVATOMsgBox2
                 CommentTermLoc = InStr(TermSearchLoc, RichTextBox1.Text, "*/")
                 If CommentTermLoc = 0 Then
                     CommentTermLoc = RichTextBox1.Text.Length
+                    TxLocEnd = RichTextBox1.Text.Length
                 Else
                     SearchLoc = CommentTermLoc + 1
                     TxLocEnd = CommentTermLoc
