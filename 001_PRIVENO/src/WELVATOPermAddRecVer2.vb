@@ -36,11 +36,10 @@ Public Class WELVATOPermAddRecVer2
 
         ' The order matters. ChkValidBoxes shows the boxes for the current table, and
         ' LoadListboxes for WELVATO_Servers reads strArray, so the settings file must be loaded
-        ' before the lists. These calls run even if the WELVATO connection failed to open. In that
-        ' case the later WELVATO queries run on a closed connection.
+        ' before the lists. The lists are loaded only when the WELVATO connection is open.
         Call ChkValidBoxes()
         Call Load_INI_into_Array()
-        Call LoadListboxes()
+        If CNANPerm.State = ConnectionState.Open Then Call LoadListboxes()
 
         'set form skin
         If Not strSkin = "Default" Then
@@ -161,8 +160,6 @@ Public Class WELVATOPermAddRecVer2
                                                             d.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                d.BackColor = OddRowBGSkin
-                                                d.ForeColor = OddRowFGSkin
                                                 b.BackColor = OddRowBGSkin
                                                 b.ForeColor = OddRowFGSkin
 
@@ -493,8 +490,8 @@ Public Class WELVATOPermAddRecVer2
         'open file as stream reader
         Using MyStreamReader As New StreamReader(g_strINIFilePath)
             ' intArrayCnt is the index of the last filled row, and -1 means no row yet. A
-            ' "ServerVer" line that appears before any server section would index row -1. Only 101
-            ' sections fit, at indexes 0 to 100.
+            ' "ServerVer" line that appears before any server section is ignored. Only 101
+            ' sections fit, at indexes 0 to 100, and later sections are ignored.
             intArrayCnt = -1
             ' loop through file and add items to array
             Do   'needed for streamreader loop
@@ -508,10 +505,10 @@ Public Class WELVATOPermAddRecVer2
                     ' becomes "SRV1". The version comes from Mid(line, 11), which skips
                     ' "ServerVer" plus one separator character; for example, "ServerVer=2016"
                     ' becomes "2016".
-                    intArrayCnt = intArrayCnt + 1
+                    If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt = intArrayCnt + 1
                     'load server and remove bracket contained in the text
-                    strArray(intArrayCnt, 0) = Mid(myFileLine, 2, Len(myFileLine) - 2)
-                ElseIf Microsoft.VisualBasic.Left(myFileLine, 9) = "ServerVer" Then
+                    If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(myFileLine, 2, Len(myFileLine) - 2)
+                ElseIf Microsoft.VisualBasic.Left(myFileLine, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then
                     ' load the server version
                     strArray(intArrayCnt, 1) = Mid(myFileLine, 11)
                 End If
@@ -532,7 +529,7 @@ Public Class WELVATOPermAddRecVer2
         If CurRecordName = "WELVATO_Servers" Then
             'loop through available servers in INI file
             Dim c As Integer = 0
-            For c = 0 To strArray.Length - 2
+            For c = 0 To strArray.GetUpperBound(0)
                 ' Unfilled rows are Nothing, and VB compares Nothing as equal to "". The list
                 ' therefore stops at the first row that Load_INI_into_Array did not fill.
                 If strArray(c, 0) = "" Then
@@ -942,16 +939,18 @@ Public Class WELVATOPermAddRecVer2
         ' if current table is WELVATO_Servers
         If CurRecordName = "WELVATO_Servers" Then
             ' need to determine version information using the remote database connection.  Open a connection to the remote server and check the version
+            If CNTarget IsNot Nothing Then CNTarget.Close()
             CNTarget = New OleDbConnection
             ' Connects to the master catalog of the chosen server with the current Windows
             ' credentials. A new connection object replaces CNTarget on every selection. If the
-            ' open fails, a message is shown and the query below still runs.
+            ' open fails, a message is shown and the handler returns.
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=master;Integrated Security=SSPI;Data Source= " & ComboBox1.Text
 
             Try
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
             Dim SourceCmd As OleDbCommand
             SourceCmd = New OleDbCommand
@@ -967,13 +966,14 @@ Public Class WELVATOPermAddRecVer2
             ' The version is placed in the box by setting Text, not by selecting a list item.
             ' ComboBox2_SelectedIndexChanged has no WELVATO_Servers branch, so this assignment
             ' triggers no further loading.
-            ComboBox2.Text = SourceCmd.ExecuteScalar()
+            ComboBox2.Text = Convert.ToString(SourceCmd.ExecuteScalar())
 
         End If
 
         ' if current table is WELVATO_Databases  then
         If CurRecordName = "WELVATO_Databases" Then
             ' need to read list of databases from target server. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=master;Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -982,6 +982,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1012,6 +1013,7 @@ Public Class WELVATOPermAddRecVer2
         ' if current table is WELVATO_ServerUserExclusions  then
         If CurRecordName = "WELVATO_ServerUserExclusions" Then
             ' need to read the login list from the remote server. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=master;Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -1020,6 +1022,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1050,6 +1053,7 @@ Public Class WELVATOPermAddRecVer2
         If CurRecordName = "WELVATO_Server_RecordExclusions" Then
 
 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=master;Integrated Security=SSPI;Data Source= " & ComboBox1.Text
 
@@ -1057,6 +1061,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1211,6 +1216,7 @@ Public Class WELVATOPermAddRecVer2
             Next
 
             ' need to read the login list from the remote server. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=master;Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -1219,6 +1225,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
 
@@ -1281,6 +1288,7 @@ Public Class WELVATOPermAddRecVer2
         If CurRecordName = "WELVATO_DatabaseUserExclusions" Then
 
             ' need to read list of users from the target database. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             ' The catalog and server both come from the box texts, which makes the chosen database
@@ -1292,6 +1300,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1320,6 +1329,7 @@ Public Class WELVATOPermAddRecVer2
         ' if current table is WELVATO_ObjectExclusions  then
         If CurRecordName = "WELVATO_ObjectExclusions" Then
             ' need to read list of users and objects from the target database. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & ComboBox2.Text & ";Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -1328,6 +1338,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1369,6 +1380,7 @@ Public Class WELVATOPermAddRecVer2
         ' if current table is WELVATO_Server_Ignore_Records  then
         If CurRecordName = "WELVATO_Server_Ignore_Records" Then
             ' need to read list of login users from the target database. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & ComboBox2.Text & ";Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -1377,6 +1389,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1405,6 +1418,7 @@ Public Class WELVATOPermAddRecVer2
         ' if current table is WELVATO_Database_Ignore_Records  then
         If CurRecordName = "WELVATO_Database_Ignore_Records" Then
             ' need to read list of users and objects from the target database. 
+            If CNTarget IsNot Nothing Then CNTarget.Close()
 
             CNTarget = New OleDbConnection
             CNTarget.ConnectionString = "Provider=SQLOLEDB.1;OLE DB Services = -2;Initial Catalog=" & ComboBox2.Text & ";Integrated Security=SSPI;Data Source= " & ComboBox1.Text
@@ -1413,6 +1427,7 @@ Public Class WELVATOPermAddRecVer2
                 CNTarget.Open()
             Catch ex As Exception
                 MsgBox("Unable to open a connection to the Target Server Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             Dim SourceCmd As OleDbCommand
@@ -1508,5 +1523,11 @@ Public Class WELVATOPermAddRecVer2
         Lbl8 = ""
         Col8 = ""
 
+    End Sub
+
+    Private Sub WELVATOPermAddRecVer2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        ' Releases the WELVATO connection opened in Load and the last target connection once the window has closed
+        If CNANPerm IsNot Nothing Then CNANPerm.Dispose()
+        If CNTarget IsNot Nothing Then CNTarget.Dispose()
     End Sub
 End Class
