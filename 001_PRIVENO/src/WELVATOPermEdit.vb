@@ -203,8 +203,6 @@ Public Class WELVATOPermEdit
 
                                         End If
                                     Next
-                                    ctlin3.BackColor = OddRowBGSkin
-                                    ctlin3.ForeColor = OddRowFGSkin
                                     ctlin2.BackColor = OddRowBGSkin
                                     ctlin2.ForeColor = OddRowFGSkin
 
@@ -560,6 +558,14 @@ Public Class WELVATOPermEdit
         Lbl8 = ""
         Col8 = ""
 
+    End Sub
+
+    Private Sub WELVATOPermEdit_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ' Releases the connection opened in Load once the window has closed
+        If CNANPerm IsNot Nothing Then
+            CNANPerm.Dispose()
+            CNANPerm = Nothing
+        End If
     End Sub
 
 End Class
