@@ -29,6 +29,7 @@ Partial Public Class WELVATOPermissions
             GrdPerm.AllowAddNew = False
             ' A new connection object is created on every click. The field then refers to the
             ' latest one, which FormClosing closes.
+            If CNExcep IsNot Nothing Then CNExcep.Dispose()
             CNExcep = New OleDbConnection
             GrdPerm.Caption = "Server Exceptions"
 
@@ -63,9 +64,9 @@ Partial Public Class WELVATOPermissions
                     Dim RolesCommand As String
                     ' From SQL Server 2005 on, sp_helpuser returns an extra default-schema column,
                     ' so the temp table needs seven columns there and six before. INSERT ... EXEC
-                    ' fails when the column counts differ. Any CurrentSQLVer not listed here takes
+                    ' fails when the column counts differ. Any other CurrentSQLVer below 2019 takes
                     ' the six-column layout.
-                    If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                    If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) >= 2019 Then
                         GetRoles = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),   LoginName nvarchar(250), defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
                         RolesCommand = sp_helpuser_2005
                     Else
@@ -90,7 +91,7 @@ Partial Public Class WELVATOPermissions
                                              " insert into #DBUserRoleAccess  " &
                                               " (Exclude,DBase,UserName,GroupName, LoginName) " &
                                                " select 0,'" & DbText & "',UserName, GroupName, LoginName from #tempuserroleaccess " &
-                                                        " Select DRA.Exclude,cast(DRA.DBase as varchar(30)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role""," &
+                                                        " Select DRA.Exclude,cast(DRA.DBase as varchar(50)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role""," &
                                                           "    cast(LoginName as varchar(100)) ""Login"", case SIR.IgnoreFlag when '1' then 'YES' else '' END as ""Ignore""    " &
                                                             " from #DBUserRoleAccess as DRA  " &
                                                             " left Join ##WELVATO_Servers as S on S.ServerName = '" & SrvText & "' " &
@@ -189,6 +190,7 @@ Partial Public Class WELVATOPermissions
                 DA.Fill(DS, "TableData")
             Catch ex As Exception
                 MsgBox("There was a problem selecting data for Server Exceptions Procedure = CmdUncheckAll  Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             ' The builder is kept in a field so that FormClosing can dispose it.
@@ -215,6 +217,7 @@ Partial Public Class WELVATOPermissions
             GrdPerm.AllowUpdate = True
             GrdPerm.AllowDelete = False
             GrdPerm.AllowAddNew = False
+            If CNExcep IsNot Nothing Then CNExcep.Dispose()
             CNExcep = New OleDbConnection
             GrdPerm.Caption = "Database Exceptions"
 
@@ -295,6 +298,7 @@ Partial Public Class WELVATOPermissions
                 DA.Fill(DS, "TableData")
             Catch ex As Exception
                 MsgBox("There was a problem selecting data for Database Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             cmdbuilderSettings = New OleDbCommandBuilder(DA)
