@@ -52,11 +52,11 @@ Partial Public Class WELVATOPermissions
             End If
             Try
                 CNExcep.Open()
-                ' This is an exact string match. Any value not listed, including an empty string
-                ' or a later release, falls through to the 2000 fragment. All three report
+                ' This is an exact string match, or any release after 2017. Any other value,
+                ' including an empty string, falls through to the 2000 fragment. All three report
                 ' handlers carry the same list.
                 If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" _
-                Or CurrentSQLVer = "2017" Then
+                Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     temp = sp_helpuser_2005_2
                 Else
                     temp = sp_helpuser_2000
@@ -99,6 +99,8 @@ Partial Public Class WELVATOPermissions
                     DA.Fill(DS, "TableData")
                 Catch ex As Exception
                     MsgBox("There was a problem selecting data for Server Exceptions Procedure = AllserverAccessToolStripMenuItme  Error = " & ex.Message.ToString, , "ERROR")
+                Finally
+                    CNExcep.Close()
                 End Try
                 ' The grid has no write path for this report. The flag and the grid settings above
                 ' both keep it display-only.
@@ -159,7 +161,7 @@ Partial Public Class WELVATOPermissions
             Try
                 CNExcep.Open()
                 If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" _
-                Or CurrentSQLVer = "2017" Then
+                Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     temp = sp_helpuser_2005_2
                 Else
                     temp = sp_helpuser_2000
@@ -198,6 +200,8 @@ Partial Public Class WELVATOPermissions
                     DA.Fill(DS, "TableData")
                 Catch ex As Exception
                     MsgBox("There was a problem selecting data for Server Exceptions Procedure = AllServerAcccessOrderByUserActionToolStripMenuItem  Error = " & ex.Message.ToString, , "ERROR")
+                Finally
+                    CNExcep.Close()
                 End Try
                 AllowUpdates = False
                 cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
@@ -256,7 +260,7 @@ Partial Public Class WELVATOPermissions
             Try
                 CNExcep.Open()
                 If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" _
-                Or CurrentSQLVer = "2017" Then
+                Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     temp = sp_helpuser_2005_2
                 Else
                     temp = sp_helpuser_2000
@@ -296,6 +300,8 @@ Partial Public Class WELVATOPermissions
                     DA.Fill(DS, "TableData")
                 Catch ex As Exception
                     MsgBox("There was a problem selecting data for Server Exceptions Procedure = AllServerUpdateAccessOrderByDatabaseActionToolStripMenuItem  Error = " & ex.Message.ToString, , "ERROR")
+                Finally
+                    CNExcep.Close()
                 End Try
                 AllowUpdates = False
                 cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
