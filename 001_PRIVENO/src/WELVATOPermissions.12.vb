@@ -19,6 +19,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = False
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New System.Data.OleDb.OleDbConnection
         CurRecordName = "CmdAllServerAccess"
         GrdPerm.Caption = "All Server Access"
@@ -50,10 +51,10 @@ Partial Public Class WELVATOPermissions
             End If
             Try
                 CNExcep.Open()
-                ' Only these exact version strings get the 2005-style user script. Any other
-                ' value, including an empty or unlisted newer version, falls back to the 2000
+                ' Only these exact version strings and releases after 2017 get the 2005-style
+                ' user script. Any other value, including an empty one, falls back to the 2000
                 ' script.
-                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     SPHelpUserSQL = sp_helpuser_2005_2
                 Else
                     SPHelpUserSQL = sp_helpuser_2000
@@ -151,6 +152,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = False
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New System.Data.OleDb.OleDbConnection
         CurRecordName = "CmdAllServerAccess"
         GrdPerm.Caption = "All Server Access"
@@ -180,7 +182,7 @@ Partial Public Class WELVATOPermissions
             Try
 
                 CNExcep.Open()
-                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     ' INSERT ... EXEC needs the temp table to match the procedure's result set
                     ' column for column. From 2005 on, sp_helpuser also returns DefSchemaName, so
                     ' this table has one more column than the 2000 one.
@@ -204,7 +206,7 @@ Partial Public Class WELVATOPermissions
                     "  select '" & Replace(CboServers.Text, "'", "''") & "',MemberName,ServerRole,MemberName from #TempSrvRoleAccess" & _
                     "  insert into #DBUserRoleAccess   (DBase,UserName,GroupName, LoginName) " & _
                     " select '" & Replace(CboDatabases.Text, "'", "''") & "',UserName, GroupName, LoginName from #tempuserroleaccess" & _
-                    "  Select cast(DBase as varchar(30)) ""DBase"",cast(DRA.UserName as varchar(100)) ""UserName"",cast(GroupName as varchar(100)) ""Role"",  " & _
+                    "  Select cast(DBase as varchar(50)) ""DBase"",cast(DRA.UserName as varchar(100)) ""UserName"",cast(GroupName as varchar(100)) ""Role"",  " & _
                     "  cast(LoginName as varchar(100)) ""LoginName""  " & _
                     "  from #DBUserRoleAccess as DRA   left Join ##WELVATO_Servers as S on S.ServerName = '" & _
                     Replace(CboServers.Text, "'", "''") & "'" & _
@@ -279,6 +281,7 @@ Partial Public Class WELVATOPermissions
         Catch excep As Exception
             MsgBox("There was a problem selecting data for Server Exceptions Procedure = AllServerRoleAccessToolStripMenuItem " & _
                    " Error = " & excep.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
 
@@ -308,6 +311,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = False
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New System.Data.OleDb.OleDbConnection
         CurRecordName = "CmdAllDBAccess"
         GrdPerm.Caption = "All Database Access"
@@ -337,6 +341,7 @@ Partial Public Class WELVATOPermissions
 
             Catch excep As Exception
                 MsgBox("Unable to open a connection for Exceptions Error = " & excep.Message.ToString, , "ERROR")
+                Exit Sub
             End Try
         Else
             MsgBox("You must have a server and database selected", , "Error")
@@ -366,6 +371,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch excep As Exception
             MsgBox("There was a problem selecting data for Database Exceptions Error = " & excep.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
 
