@@ -195,8 +195,6 @@ Partial Public Class WELVATOPermissions
                                             grpCtrl.ForeColor = FGSkin
                                         End If
                                     Next
-                                    grpCtrl.BackColor = OddRowBGSkin
-                                    grpCtrl.ForeColor = OddRowFGSkin
                                     ' The group box and, below, the tab page take the odd-row
                                     ' colours, so they stand apart from the controls on them,
                                     ' which use the base skin colours.
