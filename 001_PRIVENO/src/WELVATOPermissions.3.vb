@@ -348,6 +348,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch exp As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_Servers Error = " & exp.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
         ' An empty server table prompts the offer to open the setup guide. The grid is still bound
@@ -437,6 +438,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch exp As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_Databases Error = " & exp.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
         cmdbuilderSettings = New OleDbCommandBuilder(DA)
@@ -494,6 +496,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch exp As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_ServerRoleExclusions Error = " & exp.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
         cmdbuilderSettings = New OleDbCommandBuilder(DA)
