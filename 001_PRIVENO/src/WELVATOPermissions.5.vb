@@ -43,7 +43,7 @@ Partial Public Class WELVATOPermissions
                     Try
                         CMD.CommandTimeout = 180
                         CMD.ExecuteNonQuery()
-                        LblMsg.Text = "Success record " & GrdPerm.Columns(1).Value & ", " & GrdPerm.Columns(2).Value & ", " & GrdPerm.Columns(4).Value & " has been Added."
+                        LblMsg.Text = "Success record " & DV.Item(i).Item("DataBase").ToString & ", " & DV.Item(i).Item("User").ToString & ", " & DV.Item(i).Item("Object").ToString & " has been Added."
                     Catch ex As Exception
                         LblMsg.Text = ""
                         MsgBox("Insert has failed. Error = " & ex.Message, , "ERROR")
@@ -83,7 +83,7 @@ Partial Public Class WELVATOPermissions
                 cmdBldTable.ExecuteNonQuery()
                 ' Rows are read over SQLPermCN and written over SQLDestCN, so the source and
                 ' destination may be on different servers.
-                Dim MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_ObjectExclusions.ExecuteReader
+                Using MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_ObjectExclusions.ExecuteReader
                 ' No column mappings are set, so SqlBulkCopy matches columns by position. The
                 ' SELECT column order must match the CREATE TABLE order.
                 Using bc As New SqlClient.SqlBulkCopy(SQLDestCN)
@@ -91,6 +91,7 @@ Partial Public Class WELVATOPermissions
                     bc.WriteToServer(MyWebReader)
                 End Using
                 MyWebReader.Close()
+                End Using
                 LblMsg.Text = "Success Database Exceptions have been loaded. "
             Catch ex As Exception
                 LblMsg.Text = ""
@@ -108,12 +109,13 @@ Partial Public Class WELVATOPermissions
                 cmdBldTable = New System.Data.SqlClient.SqlCommand("Drop Table ##WELVATO_Server_RecordExclusions; Create Table ##WELVATO_Server_RecordExclusions (ServerName varchar(50), UserName varchar(100), Role varchar(100));", SQLDestCN)
                 cmdBldTable.CommandTimeout = 180
                 cmdBldTable.ExecuteNonQuery()
-                Dim MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_Server_RecordExclusions.ExecuteReader
+                Using MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_Server_RecordExclusions.ExecuteReader
                 Using bc As New SqlClient.SqlBulkCopy(SQLDestCN)
                     bc.DestinationTableName = "##WELVATO_Server_RecordExclusions"
                     bc.WriteToServer(MyWebReader)
                 End Using
                 MyWebReader.Close()
+                End Using
                 LblMsg.Text = "Success Server Exceptions have been loaded"
             Catch ex As Exception
                 LblMsg.Text = ""
@@ -148,6 +150,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowAddNew = False
         Dim DBUserRoleAccess As String
         Dim SQLExceptions As String
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDb.OleDbConnection
         CurRecordName = "CmdServerExceptions"
         GrdPerm.Caption = "Server Exceptions"
@@ -181,7 +184,7 @@ Partial Public Class WELVATOPermissions
                 ' #tempuserroleaccess must have exactly as many columns as the procedure returns,
                 ' or the INSERT ... EXEC fails. On these versions the insert statement comes from
                 ' sp_helpuser_2005.
-                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                     DBUserRoleAccess = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),  " & _
                     " LoginName nvarchar(250), defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
                     SQLExceptions = sp_helpuser_2005
@@ -205,7 +208,7 @@ Partial Public Class WELVATOPermissions
                 " insert into #DBUserRoleAccess " & _
                "  (Exclude,DBase,UserName,GroupName, LoginName) " & _
                 " select 0,'" & DBName & "',UserName, GroupName, LoginName from #tempuserroleaccess " & _
-            " Select DRA.Exclude,cast(DRA.DBase as varchar(30)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role"", " & _
+            " Select DRA.Exclude,cast(DRA.DBase as varchar(50)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role"", " & _
             "   cast(LoginName as varchar(100)) ""Login"", case SIR.IgnoreFlag when '1' then 'YES' else '' END as ""Ignore"" " & _
             "    from #DBUserRoleAccess as DRA " & _
             "  left Join ##WELVATO_Servers as S on S.ServerName = '" & SrvName & "' " & _
@@ -232,6 +235,7 @@ Partial Public Class WELVATOPermissions
             " drop table #TempSrvRoleAccess  "
             Catch ex As Exception
                 MsgBox("Unable to open a connection for Exceptions Error = " & ex.Message.ToString, , "ERROR")
+                Exit Sub
             End Try
 
         ElseIf CboServers.Text <> "" And CboDatabases.Text = "" Then
@@ -276,6 +280,7 @@ Partial Public Class WELVATOPermissions
             " drop table #TempSrvRoleAccess  "
             Catch ex As Exception
                 MsgBox("Unable to open a connection for Exceptions Error = " & ex.Message.ToString, , "ERROR")
+                Exit Sub
             End Try
         Else
             MsgBox("You must have a server and database selected", , "Error")
@@ -291,6 +296,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for Server Exceptions Subroutine = CmdServerExceptions_Click Error = " & ex.Message.ToString, , "ERROR")
+            Exit Sub
         End Try
 
         AllowUpdates = False
