@@ -19,6 +19,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = False
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDbConnection
         ' CurRecordName records which report fills the grid. CmdAddNewRecord_Click refuses to open
         ' the dialog while it is empty.
@@ -58,9 +59,8 @@ Partial Public Class WELVATOPermissions
                 ' The temp table must match sp_helpuser's result set column for column, because
                 ' INSERT ... EXEC fails on a count mismatch. From 2005 the procedure adds a
                 ' default schema column, so those versions get the seven-column table. Any version
-                ' not listed here, including later ones, takes the six-column 2000 layout.
-                If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or
-                    CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                ' before 2005 takes the six-column 2000 layout.
+                If Val(CurrentSQLVer) >= 2005 Then
                     TempUserTable = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250), " & _
                     "  LoginName nvarchar(250), defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
                     ' The 2005 insert text comes from sp_helpuser_2005 and has to fill
@@ -81,7 +81,7 @@ Partial Public Class WELVATOPermissions
                     " select '" & CboServers.Text.Replace("'", "''") & "',MemberName,ServerRole,MemberName from #TempSrvRoleAccess " & _
                     " insert into #DBUserRoleAccess   (DBase,UserName,GroupName, LoginName) " & _
                     " select '" & CboDatabases.Text.Replace("'", "''") & "',UserName, GroupName, LoginName from #tempuserroleaccess " & _
-                    " Select cast(DBase as varchar(30)) ""DBase"",cast(DRA.UserName as varchar(100)) ""UserName"",cast(GroupName as varchar(100)) ""Role"", " & _
+                    " Select cast(DBase as varchar(50)) ""DBase"",cast(DRA.UserName as varchar(100)) ""UserName"",cast(GroupName as varchar(100)) ""Role"", " & _
                     "   cast(LoginName as varchar(100)) ""LoginName"" " & _
                     "   from #DBUserRoleAccess as DRA  " & _
                     " left Join ##WELVATO_Servers as S on S.ServerName = '" & CboServers.Text.Replace("'", "''") & "' " & _
@@ -148,6 +148,7 @@ Partial Public Class WELVATOPermissions
         Catch ex As Exception
             MsgBox("There was a problem selecting data for Server Exceptions Procedure = CmdAllServerAccess_Click Error = " & _
                     ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
         MyCurrencyManager = CType(Me.BindingContext(DS.Tables("TableData")), CurrencyManager)
@@ -171,6 +172,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = True
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDbConnection
         CurRecordName = "CmdDatabaseExceptions"
         GrdPerm.Caption = "Database Exceptions"
@@ -246,6 +248,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for Database Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         AllowUpdates = False ' Just incase a user wants only the above information and no where clause. This stops updates
         cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
@@ -278,6 +281,7 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = False
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDbConnection
         CurRecordName = "CmdAllDBAccess"
         GrdPerm.Caption = "All Database Access"
@@ -333,6 +337,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for Database Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
         MyCurrencyManager = CType(Me.BindingContext(DS.Tables("TableData")), CurrencyManager)
@@ -410,6 +415,7 @@ Partial Public Class WELVATOPermissions
         End If
         ' The grid reloads even when no table was chosen and the dialog never opened.
         ReloadGrid()
+        Newrec.Dispose()
     End Sub
 
 
