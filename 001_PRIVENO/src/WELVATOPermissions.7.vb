@@ -68,6 +68,7 @@ Partial Class WELVATOPermissions
         End If
         ' ReloadGrid runs on both paths, including when no table was selected.
         ReloadGrid()
+        Mapping.Dispose()
     End Sub
 
     Private Sub CmdeditRecord_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdeditRecord.Click
@@ -308,13 +309,13 @@ Partial Class WELVATOPermissions
                     cmdBldTable = New SqlCommand("Drop Table ##WELVATO_DatabaseRoleExclusions; Create Table ##WELVATO_DatabaseRoleExclusions (ServerName varchar(50), DatabaseName varchar(50), DatabaseRole varchar(50));", SQLDestCN)
                     cmdBldTable.CommandTimeout = 180
                     cmdBldTable.ExecuteNonQuery()
-                    Dim myReader As SqlDataReader = cmdRead_WELVATO_DatabaseRoleExclusions.ExecuteReader()
+                    Using myReader As SqlDataReader = cmdRead_WELVATO_DatabaseRoleExclusions.ExecuteReader()
 
                     Using bulkInsert As New SqlBulkCopy(SQLDestCN)
                         bulkInsert.DestinationTableName = "##WELVATO_DatabaseRoleExclusions"
                         bulkInsert.WriteToServer(myReader)
                     End Using
-                    myReader.Close()
+                    End Using
                     LblMsg.Text = "Success Database role " & GrdPerm.Columns("Role").Value & " has been Excluded"
                 Catch ex As Exception
                     LblMsg.Text = ""
@@ -340,13 +341,13 @@ Partial Class WELVATOPermissions
                     " Create Table ##WELVATO_ServerRoleExclusions (ServerName varchar(50), Roles varchar(100));", SQLDestCN)
                     cmdBldTable.CommandTimeout = 180
                     cmdBldTable.ExecuteNonQuery()
-                    Dim myReader As SqlDataReader = cmdRead_WELVATO_ServerRoleExclusions.ExecuteReader()
+                    Using myReader As SqlDataReader = cmdRead_WELVATO_ServerRoleExclusions.ExecuteReader()
 
                     Using bulkInsert As New SqlBulkCopy(SQLDestCN)
                         bulkInsert.DestinationTableName = "##WELVATO_ServerRoleExclusions"
                         bulkInsert.WriteToServer(myReader)
                     End Using
-                    myReader.Close()
+                    End Using
                     LblMsg.Text = "Success Server Role " & GrdPerm.Columns("Role").Value & " has been Excluded"
                 Catch ex As Exception
                     LblMsg.Text = ""
