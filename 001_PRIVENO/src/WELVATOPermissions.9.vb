@@ -22,6 +22,7 @@ Partial Public Class WELVATOPermissions
             GrdPerm.AllowAddNew = False
             ' A new connection is made on every click. OLE DB Services = -2 in the strings below
             ' keeps session pooling off.
+            If CNExcep IsNot Nothing Then CNExcep.Dispose()
             CNExcep = New OleDb.OleDbConnection
             GrdPerm.Caption = "Server Exceptions"
 
@@ -51,9 +52,9 @@ Partial Public Class WELVATOPermissions
 
                     ' From 2005 on, sp_helpuser returns an extra default-schema column, so the
                     ' temp table needs seven columns instead of six or INSERT ... EXEC fails. Any
-                    ' other CurrentSQLVer value gets the older six-column layout and plain
+                    ' earlier CurrentSQLVer value gets the older six-column layout and plain
                     ' sp_helpuser.
-                    If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Then
+                    If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
                         sp_helpuser_Create = " create Table #tempuserroleaccess(UserName nvarchar(100), " _
                                         & "GroupName nvarchar(250), " _
                                         & "  LoginName nvarchar(250), defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
@@ -82,7 +83,7 @@ Partial Public Class WELVATOPermissions
                     & " insert into #DBUserRoleAccess  " _
                     & " (Exclude,DBase,UserName,GroupName, LoginName) " _
                     & " select 1,'" & QuotedDatabase & "',UserName, GroupName, LoginName from #tempuserroleaccess " _
-                    & " Select DRA.Exclude,cast(DRA.DBase as varchar(30)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role"", " _
+                    & " Select DRA.Exclude,cast(DRA.DBase as varchar(50)) ""Database"",cast(DRA.UserName as varchar(100)) ""User"",cast(DRA.GroupName as varchar(100)) ""Role"", " _
                     & "   cast(LoginName as varchar(100)) ""Login"", case SIR.IgnoreFlag when '1' then 'YES' else '' END as ""Ignore"" " _
                     & "    from #DBUserRoleAccess as DRA  " _
                     & " left Join ##WELVATO_Servers as S on S.ServerName = '" & QuotedServer & "' " _
@@ -114,6 +115,7 @@ Partial Public Class WELVATOPermissions
 
                 Catch ex As Exception
                     MsgBox("Unable to open a connection for Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                    Exit Sub
                 End Try
             ElseIf CboServers.Text <> "" And CboDatabases.Text = "" Then
                 AlternateConnection = GetAlternateConnection(CboServers.Text)
@@ -182,6 +184,7 @@ Partial Public Class WELVATOPermissions
 
             Catch ex As Exception
                 MsgBox("There was a problem selecting data for Server Exceptions Procedure = CmdCheckAll_Click  Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
@@ -207,6 +210,7 @@ Partial Public Class WELVATOPermissions
             GrdPerm.AllowUpdate = True
             GrdPerm.AllowDelete = False
             GrdPerm.AllowAddNew = False
+            If CNExcep IsNot Nothing Then CNExcep.Dispose()
             CNExcep = New OleDb.OleDbConnection
             GrdPerm.Caption = "Database Exceptions"
 
@@ -285,6 +289,7 @@ Partial Public Class WELVATOPermissions
                 DA.Fill(DS, "TableData")
             Catch ex As Exception
                 MsgBox("There was a problem selecting data for Database Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                Exit Sub
             End Try
 
             cmdbuilderSettings = New OleDb.OleDbCommandBuilder(DA)
