@@ -435,8 +435,10 @@ Partial Public Class WELVATOQkDiagnostics2
                                         End If
                                     Next
                                     'tabspage don't work? don't know why
-                                    ctl3.BackColor = OddRowBGSkin
-                                    ctl3.ForeColor = OddRowFGSkin
+                                    If ctl3 IsNot Nothing Then
+                                        ctl3.BackColor = OddRowBGSkin
+                                        ctl3.ForeColor = OddRowFGSkin
+                                    End If
                                     ctl2.BackColor = OddRowBGSkin
                                     ctl2.ForeColor = OddRowFGSkin
                                 End If
