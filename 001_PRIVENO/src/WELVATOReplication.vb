@@ -143,8 +143,6 @@ Public Class WELVATOReplication
                                                             C_Sub.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                C_Sub.BackColor = OddRowBGSkin
-                                                C_Sub.ForeColor = OddRowFGSkin
                                                 c.BackColor = OddRowBGSkin
                                                 c.ForeColor = OddRowFGSkin
                                         End Select
@@ -280,7 +278,6 @@ Public Class WELVATOReplication
             CN2.ConnectionString = "Data Source=" & CboServers.Text & ";Initial Catalog=" & CboDatabases.Text & ";Integrated Security=True;Connect Timeout=60"
         End If
 
-        CN2.Open()
 
         'Setup strsql to accumulate record counts including row count from Sysindexes
         strsql = " use [" & CboDatabases.Text.Replace("]", "]]") & _
@@ -294,6 +291,7 @@ Public Class WELVATOReplication
 
             'Setup strsql to accumulate record counts including row count from Sysindexes
 
+            CN2.Open()
             DA5 = New SqlDataAdapter(strsql, CN2)
             DA5.SelectCommand.CommandTimeout = 120 ' for slow connections
             ' Goes into the same DataSet as LocalCounts so the relation below can pair rows. This
@@ -307,6 +305,8 @@ Public Class WELVATOReplication
         Catch ex As Exception
             MsgBox("Sorry, there is a problem accumulating record counts for this publication Error = " & ex.Message.ToString, vbOKOnly, "Error")
             Exit Sub
+        Finally
+            CN2.Close()
         End Try
         ' Pairs publisher and subscriber rows by table name. False skips constraints, so duplicate
         ' or unmatched names do not throw. A publisher table with no table of that name at the
@@ -368,6 +368,11 @@ Public Class WELVATOReplication
             Next
         Catch ex As Exception
             MsgBox("Sorry, there was a problem retrieving the replication counts. ERROR:" & ex.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Try
+                insertcommand.CommandText = "drop table #repl_records"
+                insertcommand.ExecuteNonQuery()
+            Catch
+            End Try
             Exit Sub
         End Try
 
@@ -592,7 +597,13 @@ Public Class WELVATOReplication
         Dim insertcommand As New SqlCommand
         insertcommand.Connection = CN
         insertcommand.CommandText = strsql
-        insertcommand.ExecuteNonQuery()
+        Try
+            insertcommand.ExecuteNonQuery()
+        Catch ex As Exception
+            Cursor.Current = Cursors.Default
+            MsgBox("Unable to create repl_records table ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
+            Return True
+        End Try
 
         Dim ArticlesNotFound As Boolean = True
         ' The trailing "|" ends the last entry. Mid past the end of the string returns "", so
@@ -692,10 +703,16 @@ Public Class WELVATOReplication
                                             insertcommand.ExecuteNonQuery()
                                         Catch ex As Exception
                                             Cursor.Current = Cursors.Default
+                                            CN_Subscription.Close()
                                             MsgBox("Article validation for replication failed. Error = " & vbNewLine & ex.Message.ToString, vbOKOnly, "ERROR")
                                             ' Any failure ends the whole scan at once. Entries
                                             ' after it are not counted and the grid keeps its
                                             ' previous data.
+                                            Try
+                                                insertcommand.CommandText = "drop table #repl_records"
+                                                insertcommand.ExecuteNonQuery()
+                                            Catch
+                                            End Try
                                             Return ArticlesNotFound
                                         End Try
                                         Exit Do
@@ -706,6 +723,7 @@ Public Class WELVATOReplication
                     End If
                 Loop Until CurChar = "|"
             End If
+            If CurChar = "|" Then EndPos = i + 1
             ' After an entry is handled, i stands on its "|", so this step moves to the first
             ' character of the next entry.
             i = i + 1
@@ -722,6 +740,11 @@ Public Class WELVATOReplication
         Catch ex As Exception
             Cursor.Current = Cursors.Default
             MsgBox("Sorry, there is a problem accumulating record counts for monitored articles Error:" & ex.Message.ToString, vbOKOnly, "Error")
+            Try
+                insertcommand.CommandText = "drop table #repl_records"
+                insertcommand.ExecuteNonQuery()
+            Catch
+            End Try
             Return ArticlesNotFound
         End Try
         'Drop the temp table
@@ -840,6 +863,8 @@ Public Class WELVATOReplication
     ''' LocalRowsOut and DestRowsOut.
     ''' </summary>
     Private Sub CountRows(ByVal tblname As String)
+        LocalRowsOut = ""
+        DestRowsOut = ""
         Cursor.Current = Cursors.WaitCursor
         If CboDatabases.Text.Length = 0 Or CboPublications.Text.Length = 0 Or CboServers.Text.Length = 0 Then
             MsgBox("Please select a valid destination server, database, and publication", MsgBoxStyle.OkOnly, "Warning")
@@ -884,9 +909,11 @@ Public Class WELVATOReplication
         Catch ex As Exception
             MsgBox("Unable to complete row count for single table. Query:" & strsql & vbNewLine & " ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "Error")
             Exit Sub
+        Finally
+            CN_Subscription.Close()
         End Try
-        ' The Out fields are set only here. On any earlier exit they keep the values of the
-        ' previous call, and callers read them without checking.
+        ' The Out fields are cleared on entry and set only here. On any earlier exit they stay
+        ' empty, and callers read them without checking.
         LocalRowsOut = LocalRows
         DestRowsOut = DestRows
 
@@ -955,9 +982,8 @@ Public Class WELVATOReplication
         Else
             CN2.ConnectionString = "Data Source=" & CboServers.Text & ";Initial Catalog=" & CboDatabases.Text & ";Integrated Security=True;Connect Timeout=60"
         End If
-        ' Opened outside the Try, so a failed connection raises to the caller.
-        CN2.Open()
         Try
+            CN2.Open()
             CountCmd = New SqlCommand
             CountCmd.Connection = CN2
             CountCmd.CommandText = strsql
@@ -967,6 +993,8 @@ Public Class WELVATOReplication
         Catch ex As Exception
             MsgBox("Unable to complete row count for single table. Query:" & strsql & vbNewLine & " ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "Error")
             Exit Sub
+        Finally
+            CN2.Close()
         End Try
         MsgBox("Actual row counts for table: " & tblname & " are." & vbNewLine & "Local Table: " & LocalCount.ToString & vbNewLine & "Dest. Table: " & DestCount.ToString, MsgBoxStyle.OkOnly, "Count Results")
 
