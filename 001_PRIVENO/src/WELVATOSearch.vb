@@ -75,8 +75,6 @@ Public Class WELVATOSearch
                                         If ctype4 Is GetType(GroupBox) Then c2.BackColor = BGSkin : c2.ForeColor = FGSkin
 
                                     Next
-                                    c2.BackColor = OddRowBGSkin
-                                    c2.ForeColor = OddRowFGSkin
                                     c1.BackColor = OddRowBGSkin
                                     c1.ForeColor = OddRowFGSkin
                                 End If
@@ -387,7 +385,7 @@ Public Class WELVATOSearch
             ' The databases you are searching. Not one. Do ALL
 
             ' Quote the search string for use inside the doubly quoted sql string literal
-            SearchText = TxtSearch.Text.Replace("'", "''''")
+            SearchText = TxtSearch.Text.Replace("'", "''''").Replace("?", "''+char(63)+''")
 
             ' Get a list of the object types to search.
             ObjectTypes = ""
