@@ -187,8 +187,6 @@ Public Class WELVATOServerCompare
                                                         Exit Select
                                                 End Select
                                             Next
-                                            _ctlgrp.BackColor = OddRowBGSkin
-                                            _ctlgrp.ForeColor = OddRowFGSkin
                                             ' The group box and its tab page get the odd-row
                                             ' colours rather than the main skin colours.
                                             _ctlTab.BackColor = OddRowBGSkin
@@ -227,7 +225,7 @@ Public Class WELVATOServerCompare
     Private Sub LoadListbox()
         ' Names are packed from index 0, so the first empty name ends the list. Every server
         ' starts ticked.
-        For i = 0 To strArray.Length - 2
+        For i = 0 To strArray.GetUpperBound(0)
             If strArray(i, 0) = "" Then
                 Exit For
             Else
@@ -248,9 +246,9 @@ Public Class WELVATOServerCompare
                 ' Headers starting with "[Servers" are not treated as server entries. Mid strips
                 ' the brackets, so "[SQL01]" (length 7) becomes Mid(2, 5) = "SQL01".
                 If Strings.Left(ini, 1) = "[" And Mid(ini, 2, 7) <> "Servers" Then
-                    intArrayCnt = intArrayCnt + 1
-                    strArray(intArrayCnt, 0) = Mid(ini, 2, Len(ini) - 2)
-                ElseIf Strings.Left(ini, 9) = "ServerVer" Then
+                    If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt = intArrayCnt + 1
+                    If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(ini, 2, Len(ini) - 2)
+                ElseIf Strings.Left(ini, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then
                     ' The version is taken from character 11 on, after the 9-character key and one
                     ' separator, so "ServerVer=2008" gives "2008".
                     strArray(intArrayCnt, 1) = Mid(ini, 11)
@@ -271,7 +269,7 @@ Public Class WELVATOServerCompare
         TxtError.Text = ""
         ' A fresh DataSet is created so rows from the previous report or run are not mixed in.
         DS = New DataSet()
-        For i = 0 To strArray.Length - 2
+        For i = 0 To strArray.GetUpperBound(0)
             AllSvr = strArray(i, 0)
             AllSvrVersion = strArray(i, 1)
             CheckedItem = False
@@ -439,7 +437,7 @@ Public Class WELVATOServerCompare
                             " right(right('000000' + cast(xp.last_run_time as varchar),6),2)as varchar(50)) " + _
                             " end as [Last Run Date]," + _
                             " current_step as [step], " + _
-                            " case running" + _
+                            " case state" + _
                             " when 1 then 'Executing'" + _
                             " when 2 then 'Thread Wait'" + _
                             " when 3 then 'Between Retries'" + _
@@ -447,7 +445,7 @@ Public Class WELVATOServerCompare
                             " else 'Unknown Status'" + _
                             " end as [Run Status] " + _
                             " from #xp_jobs as xp, sysjobs_view as sjv" + _
-                            " where(xp.job_id = sjv.job_id) and running in (1,2,3,7)" + _
+                            " where(xp.job_id = sjv.job_id) and state in (1,2,3,7)" + _
                             " drop table #xp_jobs "
                         Else
                             strsql = "NOGO"
@@ -676,6 +674,7 @@ Public Class WELVATOServerCompare
                         'End Database Info comparison
                     Else
                         MsgBox("Please select an item from the Reports list box", vbOKOnly, "Message")
+                        SQLConn.Close()
                         ' This leaves before the grid is rebound, so the grid keeps showing the
                         ' previous report's table.
                         Exit Sub
@@ -710,6 +709,7 @@ Public Class WELVATOServerCompare
                         SQLConn.Close()
                     Else
                         TxtError.Text = TxtError.Text + "Server: " + AllSvr + "  Version: " + AllSvrVersion + vbCrLf + " Sorry this script cannot run under SQL 2000 " + vbCrLf + vbCrLf
+                        SQLConn.Close()
                     End If
 
 
