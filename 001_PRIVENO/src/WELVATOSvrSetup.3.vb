@@ -197,6 +197,7 @@ Partial Public Class WelvatoSvrSetup
             ' fail.
             sscn.Close()
         Catch ex As Exception
+            If sscn IsNot Nothing Then sscn.Close()
             MsgBox("Unable to collect service setting on startup Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
 
@@ -380,8 +381,6 @@ Partial Public Class WelvatoSvrSetup
                                             ctl4.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctl4.BackColor = BGSkin
-                                    ctl4.ForeColor = FGSkin
 
                                     ctl3.BackColor = BGSkin
                                     ctl3.ForeColor = FGSkin
