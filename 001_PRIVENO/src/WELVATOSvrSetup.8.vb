@@ -528,6 +528,7 @@ Partial Public Class WelvatoSvrSetup
                                 ' Every failure of both attempts ends here, including a login or
                                 ' user that already exists.
                                 MsgBox("This Login may already exists see error details:" + exc.Message, , "Warning")
+                                sscn.Close()
                             End Try
                         End Try
                     End If
@@ -568,6 +569,7 @@ Partial Public Class WelvatoSvrSetup
             CmdSaveScanHist.BackColor = BGSkin
             CmdSaveScanHist.ForeColor = FGSkin
         Catch ex As Exception
+            If sscn IsNot Nothing Then sscn.Close()
             MsgBox("Unable to save WELVATO Performance Configuration Data Error: " + ex.Message, , "ERROR")
         End Try
     End Sub
@@ -627,9 +629,10 @@ Partial Public Class WelvatoSvrSetup
     End Sub
 
     Private Sub SetupWizardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetupWizardToolStripMenuItem.Click
-        ' Unlike Button1_Click, this neither sets WizardCalled nor disposes the form.
+        ' Unlike Button1_Click, this does not set WizardCalled.
         Dim Wizard As New WELVATO_Wizard_Setup
         Wizard.ShowDialog()
+        Wizard.Dispose()
     End Sub
 
     Private Sub TabManageServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabManageServers.Click
