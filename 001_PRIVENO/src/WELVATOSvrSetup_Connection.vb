@@ -133,6 +133,7 @@ Public Class WELVATOSvrSetup_Connection
                                 End If
 
                                 If c3type Is GetType(GroupBox) Then
+                                    c4 = Nothing
                                     For Each c4 In c3.Controls
                                         Dim c4type = c4.GetType
                                         If c4type Is GetType(TextBox) Then
@@ -177,8 +178,10 @@ Public Class WELVATOSvrSetup_Connection
                                     ' After the loop, c4 still refers to the last child
                                     ' enumerated. Only that child is recoloured with the odd-row
                                     ' colours, on top of the skin colours.
-                                    c4.BackColor = OddRowBGSkin
-                                    c4.ForeColor = OddRowFGSkin
+                                    If c4 IsNot Nothing Then
+                                        c4.BackColor = OddRowBGSkin
+                                        c4.ForeColor = OddRowFGSkin
+                                    End If
                                     c3.BackColor = OddRowBGSkin
                                     c3.ForeColor = OddRowFGSkin
                                 End If
