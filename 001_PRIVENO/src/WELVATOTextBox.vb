@@ -215,8 +215,6 @@ Public Class WELVATOTextBox
                                         End If
                                     Next
                                     '************* HIGH **************
-                                    ctlW.BackColor = OddRowBGSkin
-                                    ctlW.ForeColor = OddRowFGSkin
                                     ' The group box takes the odd-row colours, so it stands out
                                     ' from the tab page background.
                                     ctlz.BackColor = OddRowBGSkin
