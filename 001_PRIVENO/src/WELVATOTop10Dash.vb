@@ -96,6 +96,7 @@ Public Class WELVATOTop10Dash
             LoadPagingCounter()
             LoadDiskCounters()
             LoadCPUs()
+            If Me.IsDisposed Then Exit Sub
 
 
             ' With one step per tick, a 1000 ms interval means a gauge changes by at most one unit
@@ -227,8 +228,6 @@ Public Class WELVATOTop10Dash
                                                     'set the backcolor of the "groupbox" to different 
                                                     'shade than that of the "tab" color
                                                     ' set to opposite color on vs tab
-                                                    gpbox1.BackColor = OddRowBGSkin
-                                                    gpbox1.ForeColor = OddRowFGSkin
                                                     tabctrl.BackColor = OddRowBGSkin
                                                     tabctrl.ForeColor = OddRowFGSkin
                                             End Select
@@ -671,7 +670,7 @@ Public Class WELVATOTop10Dash
                    " ON mig.index_handle = mid.index_handle   " & _
                    " INNER JOIN sys.dm_db_missing_index_group_stats as mis  " & _
                    " on mis.group_handle = mig.index_group_handle) A " & _
-                   " "
+                   " order by A.impact desc "
             DA = New SqlDataAdapter(strsql, CN)
             DS = New DataSet
             ' A failed fill is reported here and leaves DS without the named table. The view on
@@ -738,7 +737,7 @@ Public Class WELVATOTop10Dash
                      " INNER JOIN Waits AS W2 " & _
                      " ON W2.ID <= W1.ID " & _
                      " GROUP BY W1.ID, W1.wait_type, W1.wait_time_s, W1.pct " & _
-                     " HAVING SUM(W2.pct) - W1.pct < 99; "
+                     " HAVING SUM(W2.pct) - W1.pct < 99 ORDER BY W1.ID; "
             DA = New SqlDataAdapter(strsql, CN)
             DS = New DataSet
             Try
@@ -834,8 +833,8 @@ Public Class WELVATOTop10Dash
 
             ' Statement offsets are byte positions in Unicode text, two bytes per character, so
             ' they are halved. An end offset of -1 means the statement runs to the end of the
-            ' batch, taken as LEN × 2 bytes. Example: offsets 100 and 300 give a start of 50 and a
-            ' length of 100 characters. Avg I/O divides integers and truncates. A null dbid gives
+            ' batch, taken as LEN × 2 bytes. Example: offsets 100 and 300 give a start of 51 and a
+            ' length of 101 characters. Avg I/O divides integers and truncates. A null dbid gives
             ' a null name, shown as 'adhoc'.
             strsql = " SELECT TOP 10 row_number() over (order by [Total I/O] desc) as [ID], " & _
                          " [Database],  " & _
@@ -854,12 +853,12 @@ Public Class WELVATOTop10Dash
                          " (qs.total_logical_reads + qs.total_logical_writes) / qs.execution_count as [Avg I/O], " & _
                          " qs.execution_count as [Execution Count],  " & _
                          " qs.last_execution_time, " & _
-                         " SUBSTRING(qt.[text],qs.statement_start_offset/2,  " & _
+                         " SUBSTRING(qt.[text],qs.statement_start_offset/2 + 1,  " & _
                          " (CASE  " & _
                          " WHEN qs.statement_end_offset = -1  " & _
                          " THEN LEN(CONVERT(nvarchar(max), qt.[text])) * 2  " & _
                          " Else qs.statement_end_offset " & _
-                         " END - qs.statement_start_offset)/2) AS [Query Text]    " & _
+                         " END - qs.statement_start_offset)/2 + 1) AS [Query Text]    " & _
                          " FROM sys.dm_exec_query_stats AS qs " & _
                          " CROSS APPLY sys.dm_exec_sql_text(qs.sql_handle) AS qt) A " & _
                          " order by [Total I/O] desc "
@@ -907,12 +906,12 @@ Public Class WELVATOTop10Dash
             strsql = " SELECT TOP 10 row_number() over (order by qs.total_elapsed_time desc) as [ID], " & _
                          " isnull(db_name(dbid),'adhoc') as [Database],  " & _
                          " qs.total_elapsed_time/1000000 as [Tot. Time in Seconds],  " & _
-                         " SUBSTRING(qt.[text],qs.statement_start_offset/2,  " & _
+                         " SUBSTRING(qt.[text],qs.statement_start_offset/2 + 1,  " & _
                          " (CASE  " & _
                          " WHEN qs.statement_end_offset = -1  " & _
                          " THEN LEN(CONVERT(nvarchar(max), qt.[text])) * 2  " & _
                          " Else qs.statement_end_offset " & _
-                         " END - qs.statement_start_offset)/2) AS [Query Text],    " & _
+                         " END - qs.statement_start_offset)/2 + 1) AS [Query Text],    " & _
                          " qs.execution_count as [Execution Count],  " & _
                          " qs.last_execution_time as [Last Executed] " & _
                          " FROM sys.dm_exec_query_stats AS qs " & _
@@ -965,12 +964,12 @@ Public Class WELVATOTop10Dash
             strsql = " SELECT TOP 10 row_number() over (order by qs.total_worker_time desc) as [ID], " & _
                          " isnull(db_name(dbid),'adhoc') as [Database],  " & _
                          " qs.total_worker_time/1000000 as [Tot. CPU Time in Seconds],  " & _
-                         " SUBSTRING(qt.[text],qs.statement_start_offset/2,  " & _
+                         " SUBSTRING(qt.[text],qs.statement_start_offset/2 + 1,  " & _
                          " (CASE  " & _
                          " WHEN qs.statement_end_offset = -1  " & _
                          " THEN LEN(CONVERT(nvarchar(max), qt.[text])) * 2  " & _
                          " Else qs.statement_end_offset " & _
-                         " END - qs.statement_start_offset)/2) AS [Query Text],    " & _
+                         " END - qs.statement_start_offset)/2 + 1) AS [Query Text],    " & _
                          " qs.execution_count as [Execution Count],  " & _
                          " qs.last_execution_time as [Last Execution] " & _
                          " FROM sys.dm_exec_query_stats AS qs " & _
@@ -1026,7 +1025,8 @@ Public Class WELVATOTop10Dash
                          "  [single_pages_kb] + [multi_pages_kb] AS cache_kb, " & _
                          "  LEFT([type], 20) as [type], " & _
                          "  [entries_count] " & _
-                         " FROM sys.dm_os_memory_cache_counters) A "
+                         " FROM sys.dm_os_memory_cache_counters) A " & _
+                         " ORDER BY A.cache_kb desc "
             Else
                 strsql = " SELECT  TOP 10 row_number() over (order by A.cache_kb desc) as [ID], " & _
                          " A.name as [Name], A.cache_kb as [Cache kb], A.type as [Type], A.entries_count as [Entries] " & _
@@ -1035,7 +1035,8 @@ Public Class WELVATOTop10Dash
                          "  [pages_kb] AS cache_kb, " & _
                          "  LEFT([type], 20) as [type], " & _
                          "  [entries_count] " & _
-                         " FROM sys.dm_os_memory_cache_counters) A "
+                         " FROM sys.dm_os_memory_cache_counters) A " & _
+                         " ORDER BY A.cache_kb desc "
             End If
             DA = New SqlDataAdapter(strsql, CN)
             DS = New DataSet
@@ -1224,6 +1225,9 @@ Public Class WELVATOTop10Dash
         ChartQryTotTime.Dispose()
         CN.Close()
         CN.Dispose()
+        For Each pc As PerformanceCounter In PerfCnt
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
         Me.Dispose()
     End Sub
 
