@@ -168,8 +168,6 @@ Public Class WELVATO_Baseline_Charts
                                                             xctl.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                xctl.BackColor = BGSkin
-                                                xctl.ForeColor = FGSkin
                                                 tctl.BackColor = BGSkin
                                                 tctl.ForeColor = FGSkin
                                         End Select
@@ -229,6 +227,7 @@ Public Class WELVATO_Baseline_Charts
         If strWELVATOServer = "" Then
             MsgBox("To use this feature you need a WELVATO Database installed. Go to the WELVATO configuration screen to install this.", , "Warning")
             Me.Close()
+            Exit Sub
         End If
 
         Try
@@ -262,6 +261,12 @@ Public Class WELVATO_Baseline_Charts
         ChartCurve.ChartGroups(0).ChartData.SeriesList(6).PointData.Clear()
         ChartCurve.ChartGroups(0).ChartData.SeriesList(7).PointData.Clear()
     End Sub
+    Private Sub WELVATO_Baseline_Charts_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If WELVATO_CN IsNot Nothing Then
+            WELVATO_CN.Dispose()
+            WELVATO_CN = Nothing
+        End If
+    End Sub
     Private Sub ChartCurve_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChartCurve.Load
 
     End Sub
@@ -278,12 +283,11 @@ Public Class WELVATO_Baseline_Charts
         LoadCharts()
 
         ' The date part comes from the date pickers and the time of day from the separate time
-        ' pickers. hh is a 12-hour clock and tt the AM/PM marker, so one minute past midnight
-        ' reads 12:01:00 AM.
+        ' pickers. HH is a 24-hour clock, so one minute past midnight reads 00:01:00.
         S = Format(DTM_QryStartDate.Value, "yyyy-MM-dd")
         D = Format(DTM_QryEndDate.Value, "yyyy-MM-dd")
-        S = S + " " + Format(DTM_QryStartTime.Value, "hh:mm:ss tt")
-        D = D + " " + Format(DTM_QryEndTime.Value, "hh:mm:ss tt")
+        S = S + " " + Format(DTM_QryStartTime.Value, "HH:mm:ss")
+        D = D + " " + Format(DTM_QryEndTime.Value, "HH:mm:ss")
 
         ' CDate parses both strings back to compare them. An equal start and end passes and
         ' queries a single instant.
@@ -309,20 +313,20 @@ Public Class WELVATO_Baseline_Charts
 
             If CboServers.Text = "ALL" Then
                 ' Each subquery must match at most one detail row per Baseline_ID and TestName, or
-                ' SQL Server fails the whole query. Only CPUUtilization and UserConnections are
-                ' wrapped in isnull and come back 0 when the row is absent; the other columns come
-                ' back as DBNull. TotalTime is divided by 1000 to chart in seconds, as the series
-                ' label says. Reads and writes divide the daily sum by 24 and then by 60, so a
-                ' daily sum of 1,440,000 gives 1000. Convert style 1 gives createdDate as
+                ' SQL Server fails the whole query. Every detail column is wrapped in isnull and
+                ' comes back 0 when the row is absent. TotalTime is divided by 1000 to chart in
+                ' seconds, as the series label says. Reads and writes divide the daily sum by 24,
+                ' then by 60 and by 60 again, so a daily sum of 86,400,000 gives 1000. Convert
+                ' style 1 gives createdDate as
                 ' mm/dd/yy.
                 strHistorySql = "Select convert(varchar(20),createdDate,1) as createdDate, ServerInstance as [Server instance], Baseline_ID, (TotalTime / 1000) as [TotalTime], " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per read in ms' and BD.baseline_ID = BH.Baseline_ID) as [AvgWaitReading],  " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per write in ms' and BD.baseline_ID = BH.Baseline_ID) as [AvgWaitWriting], " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'Percent cpu time as signal waits' and BD.baseline_ID = BH.Baseline_ID) as [SignalWaits], " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per read in ms' and BD.baseline_ID = BH.Baseline_ID),0) as [AvgWaitReading],  " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per write in ms' and BD.baseline_ID = BH.Baseline_ID),0) as [AvgWaitWriting], " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'Percent cpu time as signal waits' and BD.baseline_ID = BH.Baseline_ID),0) as [SignalWaits], " & _
                 " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'CPU Utilization' and BD.baseline_ID = BH.Baseline_ID),0) as [CPUUtilization], " & _
                 " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'User Connections' and BD.baseline_ID = BH.Baseline_ID),0) as [UserConnections], " & _
-                " (select ((BD.TestAmount/24)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum reads per day' and BD.baseline_ID = BH.Baseline_ID) as [ReadsPerSecond], " & _
-                " (select ((BD.TestAmount/24)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum writes per day' and BD.baseline_ID = BH.Baseline_ID) as [WritesPerSecond] " & _
+                " isnull((select (((BD.TestAmount/24)/60)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum reads per day' and BD.baseline_ID = BH.Baseline_ID),0) as [ReadsPerSecond], " & _
+                " isnull((select (((BD.TestAmount/24)/60)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum writes per day' and BD.baseline_ID = BH.Baseline_ID),0) as [WritesPerSecond] " & _
                 " FROM [WELVATO].[dbo].[WELVATO_Baseline_Header] as BH " & _
                 " WHERE createdDate BETWEEN @StartDate AND @EndDate " & _
                 " AND TestType = @TestType" & _
@@ -332,13 +336,13 @@ Public Class WELVATO_Baseline_Charts
                 ' Same columns as the ALL query plus the ServerInstance filter. The chart reads
                 ' columns by name, so the two column lists must stay in step.
                 strHistorySql = "Select convert(varchar(20),createdDate,1) as createdDate, ServerInstance as [Server instance], Baseline_ID, (TotalTime / 1000) as [TotalTime], " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per read in ms' and BD.baseline_ID = BH.Baseline_ID) as [AvgWaitReading],  " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per write in ms' and BD.baseline_ID = BH.Baseline_ID) as [AvgWaitWriting], " & _
-                " (select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'Percent cpu time as signal waits' and BD.baseline_ID = BH.Baseline_ID) as [SignalWaits], " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per read in ms' and BD.baseline_ID = BH.Baseline_ID),0) as [AvgWaitReading],  " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'avg. wait per write in ms' and BD.baseline_ID = BH.Baseline_ID),0) as [AvgWaitWriting], " & _
+                " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'Percent cpu time as signal waits' and BD.baseline_ID = BH.Baseline_ID),0) as [SignalWaits], " & _
                 " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'CPU Utilization' and BD.baseline_ID = BH.Baseline_ID),0) as [CPUUtilization], " & _
                 " isnull((select BD.TestAmount from WELVATO_Baseline_Detail as BD where BD.TestName = 'User Connections' and BD.baseline_ID = BH.Baseline_ID),0) as [UserConnections]," & _
-                " (select ((BD.TestAmount/24)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum reads per day' and BD.baseline_ID = BH.Baseline_ID) as [ReadsPerSecond]," & _
-                " (select ((BD.TestAmount/24)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum writes per day' and BD.baseline_ID = BH.Baseline_ID) as [WritesPerSecond] " & _
+                " isnull((select (((BD.TestAmount/24)/60)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum reads per day' and BD.baseline_ID = BH.Baseline_ID),0) as [ReadsPerSecond]," & _
+                " isnull((select (((BD.TestAmount/24)/60)/60) from WELVATO_Baseline_Detail as BD where BD.TestName = 'sum writes per day' and BD.baseline_ID = BH.Baseline_ID),0) as [WritesPerSecond] " & _
                 " FROM [WELVATO].[dbo].[WELVATO_Baseline_Header] as BH " & _
                 " WHERE createdDate BETWEEN @StartDate AND @EndDate " & _
                 " AND TestType = @TestType" & _
@@ -657,12 +661,12 @@ Public Class WELVATO_Baseline_Charts
                 ' Mid(strTemp, 2, 7) = "Servers" excludes any header that begins with [Servers.
                 ' The name drops the first and last characters, so "[SQL01]" becomes "SQL01".
                 If CStr(Strings.Left(strTemp, 1)) = "[" And Not CStr(Mid(strTemp, 2, 7)) = "Servers" Then
-                    intArrayCnt += 1
-                    strArray(intArrayCnt, 0) = Mid(strTemp, 2, Len(strTemp) - 2)
-                ElseIf Strings.Left(strTemp, 9) = "ServerVer" Then
+                    If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt += 1
+                    If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(strTemp, 2, Len(strTemp) - 2)
+                ElseIf Strings.Left(strTemp, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then
                     ' Skips the nine letters of ServerVer and one separator character, so
-                    ' "ServerVer=11" stores "11". A ServerVer line must come after a section
-                    ' header, because before one the row index is still -1.
+                    ' "ServerVer=11" stores "11". A ServerVer line before any section header, or
+                    ' after a section past the 101st, is ignored.
                     strArray(intArrayCnt, 1) = Mid(strTemp, 11)
                 End If
             Loop Until strTemp Is Nothing
@@ -681,7 +685,7 @@ Public Class WELVATO_Baseline_Charts
 
         ' Unfilled rows hold Nothing, which VB treats as equal to "", so the loop stops after the
         ' last section read.
-        For intCnt As Integer = 0 To strArray.Length - 2
+        For intCnt As Integer = 0 To strArray.GetUpperBound(0)
             If strArray(intCnt, 0) = "" Then
                 Exit For
             Else
