@@ -166,8 +166,6 @@ Public Class WELVATO_Job_Filters
                                         End If
 
                                     Next
-                                    c3.BackColor = OddRowBGSkin
-                                    c3.ForeColor = OddRowFGSkin
                                     c2.BackColor = OddRowBGSkin
                                     c2.ForeColor = OddRowFGSkin
                                 End If
@@ -333,8 +331,11 @@ Public Class WELVATO_Job_Filters
             cm.Parameters.AddWithValue("@instance_name", GrdJobFilters.Columns(0).Value & "")
             cm.Parameters.AddWithValue("@job_name", GrdJobFilters.Columns(1).Value & "")
 
-            cm.ExecuteNonQuery()
-            LblMessage.Text = "Record Deleted Successfully."
+            If cm.ExecuteNonQuery() > 0 Then
+                LblMessage.Text = "Record Deleted Successfully."
+            Else
+                LblMessage.Text = "No Record Deleted."
+            End If
         Catch ex As Exception
             MsgBox("Problems deleting Record Error: " & ex.Message, , "ERROR")
 
