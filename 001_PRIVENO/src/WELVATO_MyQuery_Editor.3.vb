@@ -36,7 +36,7 @@ Partial Public Class WELVATO_MyQuery_Editor
                 "select sc.name, t.name, sc.max_length, sc.object_id, sc.column_id " & _
                 "from sys.all_objects o, sys.all_columns sc, sys.types t " & _
                 "where sc.object_id = o.object_id " & _
-                "and sc.system_type_id = t.system_type_id " & _
+                "and sc.user_type_id = t.user_type_id " & _
                 "and o.type in ('U') " & _
                 "order by sc.object_id,sc.column_id", conn)
 
@@ -45,7 +45,7 @@ Partial Public Class WELVATO_MyQuery_Editor
                "select sc.name, t.name, sc.max_length, sc.object_id, sc.column_id " & _
                "from sys.all_objects o, sys.all_columns sc, sys.types t " & _
                "where sc.object_id = o.object_id " & _
-               "and sc.system_type_id = t.system_type_id " & _
+               "and sc.user_type_id = t.user_type_id " & _
                "and o.type in ('S') " & _
                "order by sc.object_id,sc.column_id", conn)
 
@@ -53,15 +53,15 @@ Partial Public Class WELVATO_MyQuery_Editor
              "select sc.name, t.name, sc.max_length, sc.object_id, sc.column_id " & _
              "from sys.all_objects o, sys.all_columns sc, sys.types t " & _
              "where sc.object_id = o.object_id " & _
-             "and sc.system_type_id = t.system_type_id " & _
+             "and sc.user_type_id = t.user_type_id " & _
              "and o.type in ('V') " & _
              "order by sc.object_id,sc.column_id", conn)
 
             Dim dapp As New SqlDataAdapter("select schema_name(schema_id), name, object_id from sys.all_objects where type in ('P') order by schema_id, type, name", conn)
 
-            ' FN, FS, FT and IF are scalar, CLR scalar, CLR table-valued and inline table-valued
-            ' functions.
-            Dim dafp As New SqlDataAdapter("select schema_name(schema_id), name, object_id from sys.all_objects where type in ('FN','FS','FT','IF') order by schema_id, type, name", conn)
+            ' FN, FS, FT, IF and TF are scalar, CLR scalar, CLR table-valued, inline table-valued
+            ' and multi-statement table-valued functions.
+            Dim dafp As New SqlDataAdapter("select schema_name(schema_id), name, object_id from sys.all_objects where type in ('FN','FS','FT','IF','TF') order by schema_id, type, name", conn)
 
             Dim ds As DataSet
 
@@ -81,6 +81,7 @@ Partial Public Class WELVATO_MyQuery_Editor
                 dafp.Fill(ds, "Functions")
                 conn.Close()
             Catch ex As Exception
+                conn.Close()
                 MsgBox("Problem filling dataadapters for server: " & CboServer.Text _
                 & " Database: " & CboDatabase.Text & " " & vbCrLf & "Error: " & ex.Message, , "ERROR")
                 Exit Sub
@@ -502,6 +503,7 @@ Partial Public Class WELVATO_MyQuery_Editor
         Dim WELVATOOpt As New WELVATO_MyQuery_Options
         ' ShowDialog is modal; the editor waits until the options dialog closes.
         WELVATOOpt.ShowDialog()
+        WELVATOOpt.Dispose()
     End Sub
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
