@@ -224,8 +224,6 @@ Public Class WELVATO_MyQuery_Options
                                             End If
 
                                         Next GroupItem
-                                        GroupItem.BackColor = OddRowBGSkin
-                                        GroupItem.ForeColor = OddRowFGSkin
                                         ' Group boxes on tab pages end up with the odd-row colours
                                         ' rather than the main skin colours.
                                         TabItem.BackColor = OddRowBGSkin
