@@ -272,8 +272,6 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
                                         CgT.ForeColor = FGSkin
                                     End If
                                 Next
-                                CgT.BackColor = BGSkin
-                                CgT.ForeColor = FGSkin
                                 cT.BackColor = BGSkin
                                 cT.ForeColor = FGSkin
                             End If
@@ -341,7 +339,7 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
         C1ChartQry.BackColor = BGSkin
 
         C1ChartQry.ForeColor = FGSkin
-        C1Chart1.ColorGeneration = ChartColorGeneration
+        C1ChartQry.ColorGeneration = ChartColorGeneration
         C1ChartQry.ChartArea.PlotArea.BackColor = OddRowBGSkin
 
         C1ChartQry.ChartArea.PlotArea.BackColor2 = EvenRowBGSkin
