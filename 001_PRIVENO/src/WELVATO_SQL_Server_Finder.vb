@@ -8,7 +8,10 @@ Public Class WELVATO_SQL_Server_Finder
     ''' Set only by the Cancel button and reset at the start of each scan; both scan loops poll it.
     ''' </summary>
     Dim blnCancel As Boolean
+    ' True while the full scan loop runs, so its DoEvents calls cannot start another scan.
+    Dim blnScanning As Boolean
     Private Sub CmdScanForServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdScanForServers.Click
+        If blnScanning Then Exit Sub
         blnCancel = False
         LblMessage.Text = "Searching for servers. Please stand by."
         ' Clears the previous results so the two scans never mix rows.
@@ -21,7 +24,7 @@ Public Class WELVATO_SQL_Server_Finder
         ' during this call.
         Dim table As DataTable = instance.GetDataSources()
         DisplayData(table)
-        LblMessage.Text = "Scan complete. If WELVATO found any servers they will be listed" & _
+        If Not blnCancel Then LblMessage.Text = "Scan complete. If WELVATO found any servers they will be listed" & _
         vbCrLf & "in the grid."
         Cursor.Current = Cursors.Default
     End Sub
@@ -29,6 +32,7 @@ Public Class WELVATO_SQL_Server_Finder
     ''' Adds the single string column that AddRow fills and binds the grid in unbound mode.
     ''' </summary>
     Sub setgrid()
+        GrdServers.Columns.Clear()
         GrdServers.Columns.Add(New C1.Win.C1TrueDBGrid.C1DataColumn("Instance", GetType(String)))
         GrdServers.SetDataBinding()
     End Sub
@@ -59,6 +63,8 @@ Public Class WELVATO_SQL_Server_Finder
         End Try
     End Sub
     Private Sub CmdFullScanForServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFullScanForServers.Click
+        If blnScanning Then Exit Sub
+        blnScanning = True
         blnCancel = False
         GrdServers.Delete(0, GrdServers.RowCount)
         setgrid()
@@ -83,7 +89,9 @@ Public Class WELVATO_SQL_Server_Finder
             Else                 'this limits the search to only check servers receeded from the active directory rather than "business users";
                 ds.Filter = "(&(ObjectCategory=computer)((operatingSystem=*server*)))"
             End If                         ' End of servers only code.                       
-            For Each sr In ds.FindAll()
+            Using ds
+            Using results As SearchResultCollection = ds.FindAll()
+            For Each sr In results
                 ' DoEvents lets a Cancel click be handled between computers. Each GetServices call
                 ' still blocks the UI until that computer answers or fails.
                 System.Windows.Forms.Application.DoEvents()
@@ -115,11 +123,15 @@ Public Class WELVATO_SQL_Server_Finder
                 Catch ex As Exception
                 End Try
             Next
+            End Using
+            End Using
         Catch ex As Exception
             MsgBox("There was a problem, possibly with identifying" & vbCrLf & _
                 "your network. Try the quick scan as an alternative. " & vbCrLf & _
                 "ERROR:" & ex.Message, , "ERROR")
             Exit Sub
+        Finally
+            blnScanning = False
         End Try
         LblMessage.Text = "Scan complete. If WELVATO found any servers they will be" & vbCrLf & _
             "listed in the grid. "
@@ -187,7 +199,6 @@ Public Class WELVATO_SQL_Server_Finder
                                         If tpx3 Is GetType(DateTimePicker) Then ctx3.BackColor = BGSkin : ctx3.ForeColor = FGSkin
                                         If tpx3 Is GetType(GroupBox) Then ctx3.BackColor = BGSkin : ctx3.ForeColor = FGSkin
                                     Next
-                                    ctx3.BackColor = OddRowBGSkin : ctx3.ForeColor = OddRowFGSkin
                                     ctx2.BackColor = OddRowBGSkin : ctx2.ForeColor = OddRowFGSkin
                                 End If
                             Next     'NEXT control
