@@ -20,8 +20,10 @@ Friend Class WELVATO_Tip
         Catch ex As Exception
             Dim errmessage As String = ex.Message
             SendErrorLog(errmessage)
+            Close_complete = True
             Dispose()
             Close()
+            Exit Sub
         End Try
 
         cmd.Connection = CN_TIP
@@ -112,6 +114,7 @@ Friend Class WELVATO_Tip
         If Close_complete = False Then Update_Tips()
         Try
             cmd.Dispose()
+            CN_TIP.Dispose()
         Catch ex As System.Exception
         End Try
     End Sub
