@@ -249,8 +249,6 @@ Public Class WELVATO_VMWare_Performance
                                             tabCrtl3.ForeColor = FGSkin
                                         End If
                                     Next
-                                    tabCrtl3.BackColor = OddRowBGSkin
-                                    tabCrtl3.ForeColor = OddRowFGSkin
                                     tabCrtl2.BackColor = OddRowBGSkin
                                     tabCrtl2.ForeColor = OddRowFGSkin
                                 End If
@@ -323,9 +321,16 @@ Public Class WELVATO_VMWare_Performance
         AV1(2) = AV1(1)
         AV1(1) = AV1(0)
         ' NextValue returns a Single, which is rounded to a whole number when stored in the Int64
-        ' window, so fractional values are lost. LoadCounters reads no value from PerfCnt1 to
-        ' PerfCnt3, so their first samples are taken here.
-        AV1(0) = PerfCnt1.NextValue()
+        ' window, so fractional values are lost. LoadCounters takes one reading from PerfCnt1 to
+        ' PerfCnt3 to check them, so the samples taken here follow that reading.
+        Try
+            AV1(0) = PerfCnt1.NextValue()
+        Catch ex As Exception
+            Timer1.Enabled = False
+            CmdStop.Text = "Start"
+            MsgBox("Unable to read " & PerfCnt1.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
+            Exit Sub
+        End Try
         ' The current reading is a five-tick moving average, not the latest sample. The Double
         ' quotient is rounded, ties to even, when stored in Int64: 10+10+10+10+13 = 53, and 53 / 5
         ' = 10.6 is stored as 11. The window starts zero-filled, so a steady 50 shows 10, 20, 30,
@@ -368,7 +373,14 @@ Public Class WELVATO_VMWare_Performance
         AV2(3) = AV2(2)
         AV2(2) = AV2(1)
         AV2(1) = AV2(0)
-        AV2(0) = PerfCnt2.NextValue()
+        Try
+            AV2(0) = PerfCnt2.NextValue()
+        Catch ex As Exception
+            Timer1.Enabled = False
+            CmdStop.Text = "Start"
+            MsgBox("Unable to read " & PerfCnt2.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
+            Exit Sub
+        End Try
         AvgValue = (AV2(4) + AV2(3) + AV2(2) + AV2(1) + AV2(0)) / 5
         If AvgCounter = 0 Then
             AVG2(11) = AVG2(10)
@@ -396,7 +408,14 @@ Public Class WELVATO_VMWare_Performance
         AV3(3) = AV3(2)
         AV3(2) = AV3(1)
         AV3(1) = AV3(0)
-        AV3(0) = PerfCnt3.NextValue()
+        Try
+            AV3(0) = PerfCnt3.NextValue()
+        Catch ex As Exception
+            Timer1.Enabled = False
+            CmdStop.Text = "Start"
+            MsgBox("Unable to read " & PerfCnt3.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
+            Exit Sub
+        End Try
         AvgValue = (AV3(4) + AV3(3) + AV3(2) + AV3(1) + AV3(0)) / 5
         If AvgCounter = 0 Then
             AVG3(11) = AVG3(10)
@@ -459,12 +478,13 @@ Public Class WELVATO_VMWare_Performance
 
         Try
             ' Counters are read from the machine named by CurrentDB, the same name shown in the
-            ' chart header. For PerfCnt1 to PerfCnt3 only properties are set; their first value is
-            ' read in Timer1_Tick.
+            ' chart header. For PerfCnt1 to PerfCnt3 one value is read here to check the counter;
+            ' later values are read in Timer1_Tick.
             PerfCnt1.MachineName = CurrentDB
             PerfCnt1.CategoryName = "VM Processor"
             PerfCnt1.CounterName = "% Processor Time"
             PerfCnt1.InstanceName = Instance1
+            PerfCnt1.NextValue()
         Catch ex As Exception
             MsgBox("This machine cannot create an instance of the VM Processor. " & vbNewLine & _
                    "Please insure this machine is a virtual and that VM performance counters " & vbNewLine & _
@@ -481,6 +501,7 @@ Public Class WELVATO_VMWare_Performance
             PerfCnt2.CategoryName = "VM Processor"
             PerfCnt2.CounterName = "Effective VM Speed in MHz"
             PerfCnt2.InstanceName = Instance2
+            PerfCnt2.NextValue()
         Catch ex As Exception
             MsgBox("This machine cannot create an instance of the VM Processor Effective VM Speed. " & vbNewLine & _
                    "Please insure this machine is a virtual and that VM performance counters " & vbNewLine & _
@@ -496,6 +517,7 @@ Public Class WELVATO_VMWare_Performance
                 PerfCnt3.CategoryName = "VM Memory"
             PerfCnt3.CounterName = "Memory Active in MB"
             PerfCnt3.InstanceName = Instance3
+            PerfCnt3.NextValue()
         Catch ex As Exception
             MsgBox("This machine cannot create an instance of the VM Memory Active. " & vbNewLine & _
                    "Please insure this machine is a virtual and that VM performance counters " & vbNewLine & _
