@@ -34,6 +34,8 @@ Public Class WELVATO_Wizard_Setup
     Dim InstanceOK As Boolean
     Dim gridenabled As Boolean
     Dim blnCancel As Boolean
+    ' True while the full scan loop runs, so its DoEvents calls cannot start another scan.
+    Dim blnScanning As Boolean
   
     Private Sub WELVATO_Wizard_Setup_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
        
@@ -229,8 +231,6 @@ Public Class WELVATO_Wizard_Setup
                                             Gp.ForeColor = FGSkin
                                         End If
                                     Next
-                                    Gp.BackColor = OddRowBGSkin
-                                    Gp.ForeColor = OddRowFGSkin
 
                                     tp.BackColor = OddRowBGSkin
                                     tp.ForeColor = OddRowFGSkin
@@ -604,7 +604,11 @@ Public Class WELVATO_Wizard_Setup
                                 ' connection or the version check fails. A network lookup failure
                                 ' returns with InstanceOK still True, so the section is still
                                 ' written.
-                                LoadDBtoINI(strinstance)
+                                Try
+                                    LoadDBtoINI(strinstance)
+                                Finally
+                                    If sscn IsNot Nothing Then sscn.Close()
+                                End Try
                                 If InstanceOK Then
                                     sw.WriteLine("[" + strinstance + "]")
                                     ' ServerAlias is the first two characters of the instance plus
@@ -648,6 +652,7 @@ Public Class WELVATO_Wizard_Setup
                                         sscn = New SqlClient.SqlConnection
                                         sscn.ConnectionString = strConnection
                                         sscn.Open()
+                                        Try
 
                                         review = New SqlClient.SqlCommand
                                         ' Set connection for review.
@@ -666,7 +671,9 @@ Public Class WELVATO_Wizard_Setup
                                         review.Parameters.AddWithValue("@ServerName", strinstance)
                                         review.Parameters.AddWithValue("@ServerType", ProdVersion)
                                         review.ExecuteNonQuery()
-                                        sscn.Close()
+                                        Finally
+                                            sscn.Close()
+                                        End Try
 
                                     End If
                                     sw.WriteLine("DBChkBackups=" & "Y")
@@ -875,6 +882,7 @@ Public Class WELVATO_Wizard_Setup
             reader.Close()
 
         Catch ex As Exception
+            TranBackupList = ""
             If reader IsNot Nothing Then reader.Close()
         End Try
         '
@@ -901,7 +909,7 @@ Public Class WELVATO_Wizard_Setup
                     strProcessors = objItem.NumberOfProcessors
                     instance2 = objItem.NumberofLogicalProcessors
                 Next
-                If instance2 > strProcessors Then
+                If Val(instance2) > Val(strProcessors) Then
                     strProcessors = instance2
                 End If
             Catch
@@ -939,7 +947,7 @@ Public Class WELVATO_Wizard_Setup
                 TotMemory = lngMemory.ToString
 
             Catch
-                TotMemory = 512000000
+                TotMemory = 512
             End Try
         End Try
         ' TotMemory holds megabytes up to here, and this step turns it into the MemTotal value by
@@ -959,7 +967,7 @@ Public Class WELVATO_Wizard_Setup
 
         nam = "Network Interface"
         Try
-            If osname.Length > 0 Then
+            If Strsvrname.Length > 0 Then
                 objCategory = New PerformanceCounterCategory(nam, Strsvrname)
             Else
                 objCategory = New PerformanceCounterCategory(nam)
@@ -1000,6 +1008,8 @@ Public Class WELVATO_Wizard_Setup
                 End If
             End If
         Catch ex As Exception
+            NetworkInterface = ""
+            Bandwidth = ""
             MsgBox("Unable to locate Network card for server: " & Instance & ", The network data " & Chr(13) & Chr(10) & "will not be included for this server. Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Exit Sub
         End Try
@@ -1047,9 +1057,8 @@ Public Class WELVATO_Wizard_Setup
         Try
             setgrid()
             For Each row As DataRow In table.Rows
-                ' DoEvents lets a Cancel click run mid-loop. blnCancel is set back to False only
-                ' in Load, so after a cancel, later scans stop at their first row until the form
-                ' is reopened.
+                ' DoEvents lets a Cancel click run mid-loop. blnCancel is set back to False when
+                ' each scan starts.
                 Application.DoEvents()
                 If blnCancel Then
                     LblMessage.Text = "Process Cancelled."
@@ -1068,6 +1077,8 @@ Public Class WELVATO_Wizard_Setup
         End Try
     End Sub
     Private Sub CmdScanForServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdScanForServers.Click
+        If blnScanning Then Exit Sub
+        blnCancel = False
         LblMessage.Text = "Searching for servers. Please stand by."
 
         ' Rows are cleared first so a rescan replaces the list rather than appending to it.
@@ -1079,7 +1090,7 @@ Public Class WELVATO_Wizard_Setup
         ' Only servers whose SQL Browser answers are listed.
         Dim table As DataTable = instance.GetDataSources
         DisplayData(table)
-        LblMessage.Text = "Scan complete. If WELVATO found any servers they will be listed in the" & Chr(13) & Chr(10) & _
+        If Not blnCancel Then LblMessage.Text = "Scan complete. If WELVATO found any servers they will be listed in the" & Chr(13) & Chr(10) & _
                           "grid. Un-check the enabled flag for servers that should not be" & Chr(13) & Chr(10) & _
                           "monitored. You may also enter any server manually by entering the" & Chr(13) & Chr(10) & _
                           """New Server Name"" and selecting ""Add Server"". "
@@ -1094,6 +1105,9 @@ Public Class WELVATO_Wizard_Setup
     End Sub
 
     Private Sub CmdFullScanForServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFullScanForServers.Click
+        If blnScanning Then Exit Sub
+        blnScanning = True
+        blnCancel = False
         ' this is meant to check all servers for sql service state
         GrdServers.Delete(0, GrdServers.RowCount)
         setgrid()
@@ -1118,7 +1132,8 @@ Public Class WELVATO_Wizard_Setup
                 ' "server" are returned.
                 search.Filter = "(&(ObjectCategory=computer)((operatingSystem=*server*)))"
             End If
-            For Each result In search.FindAll()
+            Using results As SearchResultCollection = search.FindAll()
+            For Each result In results
                 ' Name comes back as "CN=HOST", and the prefix is stripped to leave the host name.
                 ComputerName = result.GetDirectoryEntry().Name
                 ComputerName = ComputerName.Replace("CN=", "")
@@ -1149,9 +1164,12 @@ Public Class WELVATO_Wizard_Setup
                 Catch ex As Exception
                 End Try
             Next result
+            End Using
         Catch ex As Exception
             MsgBox("There was a problem, possibly with identifying your network. " & Chr(13) & Chr(10) & "Try the quick scan as an alternative. " & Chr(13) & Chr(10) & "ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Exit Sub
+        Finally
+            blnScanning = False
         End Try
 
         LblMessage.Text = "Scan complete. If WELVATO found any servers they will be listed in the" & Chr(13) & Chr(10) & _
@@ -1280,6 +1298,7 @@ Public Class WELVATO_Wizard_Setup
                         review.ExecuteNonQuery()
                         sscn.Close()
                     Catch ex2 As Exception
+                        sscn.Close()
                         MsgBox("This Login may already exists see error details:" & ex2.Message, MsgBoxStyle.OkOnly, "Warning")
                     End Try
                 End Try
@@ -1309,9 +1328,11 @@ Public Class WELVATO_Wizard_Setup
                 ' run; nothing is rolled back.
                 If result2 = 22 Then
                     MsgBox("This account for WELVATO History collector is either invalid or lacks the permissions to run the service.", MsgBoxStyle.OkOnly, "Warning")
+                    sscn.Close()
                     Exit Sub
                 End If
                 MsgBox("Unable to set these permissions for WELVATO History collector Error = " & result2, MsgBoxStyle.OkOnly, "Warning")
+                sscn.Close()
                 Exit Sub
             End If
 
@@ -1320,6 +1341,7 @@ Public Class WELVATO_Wizard_Setup
             CmdBack.Enabled = True
             Cursor.Current = Cursors.Default
         Catch ex As Exception
+            If sscn IsNot Nothing Then sscn.Close()
             MsgBox("Unable to save WELVATO Performance Configuration Data Error: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
 
