@@ -980,13 +980,13 @@ Public Class WelvatoCPUMonitor
 
     Private Sub View3dToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles View3dToolStripMenuItem.Click
         Dim frmCPUMonitor3d As New DIABCPUMonitor3d
-        ' Sampling pauses while the modal 3D form is open and resumes when it closes.
+        ' Sampling pauses while the modal 3D form is open and resumes when it closes, if it was running.
         Timer1.Enabled = False
 
         frmCPUMonitor3d.ShowDialog()
         frmCPUMonitor3d.Close()
         frmCPUMonitor3d.Dispose()
-        Timer1.Enabled = True
+        Timer1.Enabled = (CmdStop.Text = "Stop")
 
     End Sub
 
@@ -1063,8 +1063,9 @@ Public Class WelvatoCPUMonitor
         ChartCPU.ChartGroups(0).ChartData.SeriesList(8).LegendEntry = False
 
         LoadCounters()
+        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
-        Timer1.Enabled = True
+        Timer1.Enabled = (CmdStop.Text = "Stop")
 
 
     End Sub
