@@ -73,11 +73,16 @@ Public Class WelvatoCubeMonitor
     ''' The final 0 makes a zero value show as "0" rather than an empty string.
     ''' </summary>
     Dim StrNumFmt As String = "###,###,###,##0"
+    ''' <summary>
+    ''' Set at the end of LoadCounters once the counters are bound to a known server version.
+    ''' </summary>
+    Dim CountersLoaded As Boolean
 
     Private Sub frmCubeMonitor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' Counters are bound before the timer starts, so the first tick reads configured counters.
         LoadCounters()
+        If Not CountersLoaded Then Exit Sub
         ' 100 matches Rdo100, the button the designer checks.
         MaxAxisY = 100
         Counter1 = 0
@@ -254,8 +259,6 @@ Public Class WelvatoCubeMonitor
                                             CPNL.ForeColor = FGSkin
                                         End If
                                     Next
-                                    CPNL.BackColor = OddRowBGSkin
-                                    CPNL.ForeColor = OddRowFGSkin
                                     ' A group box on a tab page ends up with the odd-row colours,
                                     ' not the base skin colours.
                                     TC.BackColor = OddRowBGSkin
@@ -914,10 +917,11 @@ Public Class WelvatoCubeMonitor
             ChartCubeUse.ChartGroups(0).ChartData.SeriesList(8).Label = "Lock Requests/sec"
 
         Else
-            ' Close does not leave this method. The series reset and label setup below still run,
-            ' and so does the rest of the Load handler.
+            ' Close does not leave this method, so it is left here and the Load handler stops
+            ' before starting the timer.
             MsgBox("Cannot determine version of SQL Please check INI File Settings", MsgBoxStyle.OkOnly, "Error")
             Close()
+            Exit Sub
         End If
 
         ChartCubeUse.ChartGroups(0).ChartData.SeriesList(0).PointData.Clear()
@@ -996,6 +1000,7 @@ Public Class WelvatoCubeMonitor
         LblAvg9.Text = ChartCubeUse.ChartGroups(0).ChartData.SeriesList(8).Label
         TxtAvg9.Text = 0
         ChartCubeUse.ChartGroups(0).ChartData.SeriesList(8).LegendEntry = True
+        CountersLoaded = True
 
     End Sub
 
@@ -1138,14 +1143,15 @@ Public Class WelvatoCubeMonitor
 
     Private Sub View3DToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles View3DToolStripMenuItem.Click
         Dim WelvatoCubeMonitor3d As New WELVATOCubeMonitore3D
-        ' Sampling is paused while the modal 3D dialog is open and switched on again when it
-        ' returns.
+        ' Sampling is paused while the modal 3D dialog is open and restored to its earlier state
+        ' when it returns.
+        Dim WasSampling As Boolean = Timer1.Enabled
         Timer1.Enabled = False
         WelvatoCubeMonitor3d.ShowDialog()
         WelvatoCubeMonitor3d.Close()
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
         WelvatoCubeMonitor3d.Dispose()
-        Timer1.Enabled = True
+        Timer1.Enabled = WasSampling
     End Sub
 
 End Class
