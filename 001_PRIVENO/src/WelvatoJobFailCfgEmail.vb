@@ -9,8 +9,8 @@ Public Class WelvatoJobFailCfgEmail
     Dim prevbookmark As Integer
     Dim CurrentBookmark As Integer
     ''' <summary>
-    ''' This holds at most 51 edited rows (indexes 0 to 50): server in column 0, database in column
-    ''' 1. intSvrCnt is the next free row.
+    ''' This holds the edited rows, starting with 51 (indexes 0 to 50) and growing as needed: server
+    ''' in column 0, database in column 1. intSvrCnt is the next free row.
     ''' </summary>
     Dim strSvrArray(50, 2) As String
     Dim intSvrCnt As Short
@@ -133,6 +133,11 @@ Public Class WelvatoJobFailCfgEmail
         ' The grid may already be on another row, so the bookmark from BeforeUpdate is used to
         ' read the row just updated. The current row is restored afterwards.
         GrdEmail.Bookmark = prevbookmark
+        If intSvrCnt > strSvrArray.GetUpperBound(0) Then
+            Dim strNewArray(strSvrArray.GetUpperBound(0) * 2 + 1, 2) As String
+            Array.Copy(strSvrArray, strNewArray, strSvrArray.Length)
+            strSvrArray = strNewArray
+        End If
         strSvrArray(intSvrCnt, 0) = CStr(GrdEmail.Columns(0).Value)
         strSvrArray(intSvrCnt, 1) = CStr(IIf(IsDBNull(GrdEmail.Columns(1).Value), "master", GrdEmail.Columns(1).Value))
         intSvrCnt += CShort(1)
@@ -161,6 +166,7 @@ Public Class WelvatoJobFailCfgEmail
             ' The reload shows what the dialog saved but drops unsaved grid edits.
             LoadGrid()
         End If
+        EmailEdit.Dispose()
 
     End Sub
 
@@ -168,6 +174,7 @@ Public Class WelvatoJobFailCfgEmail
         Dim EmailEdit As New WelvatoJobFailEmailEdit
         Hold_UpdtSave_Flag = "NEW"
         EmailEdit.ShowDialog()
+        EmailEdit.Dispose()
         LoadGrid()
     End Sub
 End Class
