@@ -174,8 +174,6 @@ Public Class WelvatoJobFailCfgServer
                                             TGB.ForeColor = FGSkin
                                         End If
                                     Next
-                                    TGB.BackColor = OddRowBGSkin
-                                    TGB.ForeColor = OddRowFGSkin
                                     Tabc.BackColor = OddRowBGSkin
                                     Tabc.ForeColor = OddRowFGSkin
                                 End If
@@ -313,8 +311,8 @@ Public Class WelvatoJobFailCfgServer
         Me.Close()
     End Sub
     Private Sub GrdServer_AfterDelete(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrdServer.AfterDelete
-        ' Cancel in the prompt does not stop the grid delete. The row is removed from the table
-        ' and then brought back by reloading, which also drops any other unsaved edits.
+        ' Cancel in the prompt stops the grid delete. If a delete still arrives here flagged, the
+        ' row is brought back by reloading, which also drops any other unsaved edits.
         If DoNotDelete = True Then
             Call LoadGrid()
         Else
@@ -333,6 +331,7 @@ Public Class WelvatoJobFailCfgServer
 
         ' Every committed row edit is recorded, including edits to existing rows, so the same name
         ' can appear more than once.
+        If intSvrCnt > UBound(strSvrArray) Then ReDim Preserve strSvrArray(UBound(strSvrArray) + 51)
         strSvrArray(intSvrCnt) = GrdServer.Columns(0).Value
         intSvrCnt = intSvrCnt + 1
 
@@ -353,6 +352,7 @@ Public Class WelvatoJobFailCfgServer
         If intVar = MsgBoxResult.Cancel Then
             ' This flag is read only in AfterDelete. It stays set until the next delete prompt.
             DoNotDelete = True
+            e.Cancel = True
 
         Else
             DoNotDelete = False
