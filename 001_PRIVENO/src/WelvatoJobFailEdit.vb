@@ -158,8 +158,6 @@ Public Class WelvatoJobFailEdit
                                             subsubsubctrl.ForeColor = FGSkin
                                         End If
                                     Next
-                                    subsubsubctrl.BackColor = OddRowBGSkin
-                                    subsubsubctrl.ForeColor = OddRowFGSkin
                                     subsubctrl.BackColor = OddRowBGSkin
                                     subsubctrl.ForeColor = OddRowFGSkin
                                 End If
@@ -219,6 +217,8 @@ Public Class WelvatoJobFailEdit
             ' On failure LblStatus is left as it was, so a success message from an earlier save
             ' can still be showing.
             MsgBox("Update has failed. " + ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+        Finally
+            ResolutionCmd.Dispose()
         End Try
     End Sub
 
