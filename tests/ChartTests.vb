@@ -50,6 +50,7 @@ Public Class ChartTests
             t.Columns.Add("testdate", GetType(Date)) : t.Columns.Add("testname") : t.Columns.Add("testtime", GetType(TimeSpan)) : t.Columns.Add("testamount", GetType(Decimal))
             t.Rows.Add(Now, "Header records inserted default", New TimeSpan(0, 0, 0, 4, 250), DBNull.Value)
             t.Rows.Add(Now, "CPU Utilization", DBNull.Value, 12D)
+            t.Rows.Add(Now, "sum reads per day", DBNull.Value, 86400000D)
             Dim ds As New DataSet : ds.Tables.Add(t)
             SetField(w, "DS", ds)
             SetField(w, "WELVATO_CN", cn)
@@ -64,9 +65,14 @@ Public Class ChartTests
             CType(GetField(f, "DTM_QryEndTime"), DateTimePicker).Value = Today.AddDays(1).AddSeconds(-1)
             GetField(f, "CboServers").Text = "ALL"
             GetField(f, "CboTestType").Text = "Good"
-            CType(GetField(f, "ChkCPUUsed"), CheckBox).Checked = True
+            ' No wait-per-read row was saved: that series and its value label show 0.
+            For Each box As String In {"ChkCPUUsed", "ChkReadsPerSec", "ChkWaitTimeReading", "ChkShowValues"}
+                CType(GetField(f, box), CheckBox).Checked = True
+            Next
             CallPrivate(f, "Button1_Click", Nothing, EventArgs.Empty)
             Dim c As C1.Win.C1Chart.C1Chart = GetField(f, "ChartCurve")
+            Assert.Equal(New PointF(1, 0), c.ChartGroups(0).ChartData.SeriesList(1).PointData(1))
+            Assert.Equal(New PointF(1, 1000), c.ChartGroups(0).ChartData.SeriesList(6).PointData(1))
             Assert.Equal(New PointF(1, 4), c.ChartGroups(0).ChartData.SeriesList(0).PointData(1))
             Assert.Equal(New PointF(1, 12), c.ChartGroups(0).ChartData.SeriesList(4).PointData(1))
             Assert.Equal("SQLA" & vbCrLf & Today.ToString("MM/dd/yy"), GetField(c.ChartArea.AxisX.ValueLabels, "Items")(0).Text)

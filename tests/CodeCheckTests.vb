@@ -29,12 +29,22 @@ Public Class CodeCheckTests
     End Sub
 
     <Fact>
+    Public Sub AGrantOnTheFirstCharacterOrAfterACommentOverTwoLinesIsListedAndAnOpenCommentEndsTheCheck()
+        Using checker As DIABSQLCodeCheck = Check("GRANT SELECT ON Orders TO Sales" & vbLf & "/* one" & vbLf & "two */ GRANT SELECT ON Items TO Sales" & vbLf & "select 1 /* open")
+            Dim listing As String = GetField(checker, "RichTextBox2").Text
+            Assert.StartsWith("Line Number: 0  Found ""grant """, listing)
+            Assert.Contains("Line Number: 2  Found ""grant """, listing)
+            Assert.Equal("Done", GetField(checker, "LblStatus").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TwoJoinedTablesAreListedWithTheirAliasesAndACommentIsLeftOutOfTheirRelation()
-        Using checker As DIABSQLCodeCheck = Check("select o.id, i.qty" & vbLf & "from Orders o" & vbLf & "inner join Items i on i.orderid = /* key */ o.id" & vbLf & "where o.id = 5")
+        Using checker As DIABSQLCodeCheck = Check("select o.id, i.qty" & vbLf & "from Orders o" & vbLf & "inner join Items i on i.orderid = /* key */ o.id" & vbLf & "where o.id = 5" & vbLf & "select @s = 'abc'" & vbLf & "select x.id from Sales x where x.id = 7")
             Dim tables As DataTable = GetField(checker, "DG_TableNames").DataSource
-            Assert.Equal({"Orders o", "Items i"}, tables.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)).ToArray())
+            Assert.Equal({"Orders o", "Sales x", "Items i"}, tables.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)).ToArray())
             Dim relations As DataTable = GetField(checker, "DG_Relations").DataSource
-            Assert.Equal({"i.orderid = o.id", "o.id = 5"}, relations.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " = " & r(1)).ToArray())
+            Assert.Equal({"i.orderid = o.id", "o.id = 5", "x.id = 7"}, relations.Rows.Cast(Of DataRow).Select(Function(r) r(0) & " = " & r(1)).ToArray())
         End Using
     End Sub
 

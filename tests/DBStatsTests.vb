@@ -101,6 +101,19 @@ Public Class DBStatsTests
     End Sub
 
     <Fact>
+    Public Sub TheCubeMonitorOfAVersionItHasNoCountersForClosesWithoutStartingItsTimer()
+        SetGlobals("CurrentDB", "127.0.0.1", "CurrentInstance", "NA", "CurrentSQLVer", "2017", "strSkin", "Default")
+        Dim boxes As List(Of Form) = WithDialogs("MessageBoxForm",
+                                                 Sub()
+                                                     Using f As New WelvatoCubeMonitor
+                                                         f.Show()
+                                                         Assert.False(GetField(f, "Timer1").Enabled)
+                                                     End Using
+                                                 End Sub)
+        Assert.NotEmpty(boxes)
+    End Sub
+
+    <Fact>
     Public Sub AQueryOnAServerThatIsDownShowsTheConnectionFailure()
         Dim server As String = "127.0.0.1," & ClosedPort()
         SetGlobals("CurrentDBInstance", server, "CurrentConnection", "", "CurrentTimeOut", "2")

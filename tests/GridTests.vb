@@ -39,7 +39,10 @@ Public Class GridTests
         found.Rows.Add("SRV02", "SQLEXPRESS")
         Using frm As New PRIVENO.WELVATO_SQL_Server_Finder
             frm.DisplayData(found)
+            ' A second scan shows its rows in the same columns.
+            frm.DisplayData(found)
             Dim grid As C1TrueDBGrid = frm.Controls.Find("GrdServers", True)(0)
+            Assert.Equal(1, grid.Columns.Count)
             Assert.Equal(2, grid.RowCount)
             Assert.Equal("SRV01", grid.Columns(0).CellText(0))
             Assert.Equal("SRV02\SQLEXPRESS", grid.Columns("Instance").CellText(1))
