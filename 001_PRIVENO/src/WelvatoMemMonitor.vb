@@ -242,8 +242,6 @@ Public Class WelvatoMemMonitor
                                             ctl4.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctl4.BackColor = OddRowBGSkin
-                                    ctl4.ForeColor = OddRowFGSkin
                                     ctl3.BackColor = OddRowBGSkin
                                     ctl3.ForeColor = OddRowFGSkin
                                 End If
