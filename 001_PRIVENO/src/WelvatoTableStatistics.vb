@@ -178,8 +178,6 @@ Public Class WelvatoTableStatistics
                                             subCtl.ForeColor = FGSkin
                                         End If
                                     Next
-                                    subCtl.BackColor = OddRowBGSkin
-                                    subCtl.ForeColor = OddRowFGSkin
                                     cntrl.BackColor = OddRowBGSkin
                                     cntrl.ForeColor = OddRowFGSkin
                                 End If
