@@ -355,8 +355,6 @@ Public Class WelvatoTrcit
                                         End If
                                     Next
                                     ' ** Set GroupBox GetType **
-                                    sgctl.BackColor = OddRowBGSkin
-                                    sgctl.ForeColor = OddRowFGSkin
                                     ' Group boxes and tab pages get the odd-row colors, not the
                                     ' main skin colors.
                                     cctl.BackColor = OddRowBGSkin
