@@ -276,8 +276,6 @@ Public Class WelvatoSQLMonitor
                                             thistab3.ForeColor = FGSkin
                                         End If
                                     Next
-                                    thistab3.BackColor = OddRowBGSkin
-                                    thistab3.ForeColor = OddRowFGSkin
                                     ' Tab pages and the group boxes inside them end with the
                                     ' odd-row colours, while the controls inside take the base
                                     ' skin colours.
@@ -1133,18 +1131,19 @@ Public Class WelvatoSQLMonitor
     End Sub
 
     ''' <summary>
-    ''' Sampling is paused while the modal 3D view is open and resumed when it closes.
+    ''' Sampling is paused while the modal 3D view is open and restored to its earlier state when it closes.
     ''' </summary>
     Private Sub View3DToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles View3DToolStripMenuItem.Click
         Dim ViewChart3D As New DIABSQLMonitor3D
 
+        Dim WasSampling As Boolean = Timer1.Enabled
         Timer1.Enabled = False
         ViewChart3D.ShowDialog()
         ViewChart3D.Close()
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed
         ' explicitly here.
         ViewChart3D.Dispose()
-        Timer1.Enabled = True
+        Timer1.Enabled = WasSampling
 
 
     End Sub
