@@ -26,6 +26,7 @@ Public Class WelvatoQkDiagnostics3D
         Call LoadPagingCounter()
         Call LoadMemoryCounters()
         Call LoadDiskCounters()
+        If ChartDiag.IsDisposed Then Exit Sub
 
         ' IntTime must stay one less than the grid's ColumnCount, since the shift loop indexes
         ' slots 0 to IntTime.
@@ -203,8 +204,6 @@ Public Class WelvatoQkDiagnostics3D
 
                                     Next
 
-                                    GGChildLabelControl.BackColor = OddRowBGSkin
-                                    GGChildLabelControl.ForeColor = OddRowFGSkin
                                     GChildLabelControl.BackColor = OddRowBGSkin
                                     GChildLabelControl.ForeColor = OddRowFGSkin
                                 End If
@@ -412,6 +411,9 @@ Public Class WelvatoQkDiagnostics3D
     Private Sub Frm3dQuickDiagnostics_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ChartDiag.Dispose()
         Timer1.Dispose()
+        For Each pc As PerformanceCounter In PerfCnt
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
     End Sub
 
     Private Sub Rdo2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rdo2.CheckedChanged
