@@ -110,6 +110,19 @@ Partial Public Class DiabdiskMonitor
 
     Private Sub DiabdiskMonitor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Timer1.Enabled = False
+        PerfCnt0.Dispose()
+        PerfCnt1.Dispose()
+        PerfCnt2.Dispose()
+        PerfCnt3.Dispose()
+        PerfCnt4.Dispose()
+        PerfCnt5.Dispose()
+        PerfCnt6.Dispose()
+        PerfCnt7.Dispose()
+        PerfCnt8.Dispose()
+        PerfCnt9.Dispose()
+        PerfCnt10.Dispose()
+        PerfCnt11.Dispose()
+        PerfCnt12.Dispose()
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
