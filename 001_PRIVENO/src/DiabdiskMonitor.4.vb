@@ -393,6 +393,7 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
+        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         ' 1000 ms gives one sample per second for every configured drive.
         Timer1.Interval = 1000
@@ -444,6 +445,7 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
+        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         Timer1.Interval = 1000
         Timer1.Enabled = True
@@ -492,6 +494,7 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
+        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         Timer1.Interval = 1000
         Timer1.Enabled = True
