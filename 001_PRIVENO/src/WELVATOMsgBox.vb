@@ -202,8 +202,6 @@ Public Class WELVATOMsgBox
                                             ctrl4.ForeColor = FGSkin
                                         End If
                                     Next
-                                    ctrl4.BackColor = OddRowBGSkin
-                                    ctrl4.ForeColor = OddRowFGSkin
                                     ctrl3.BackColor = OddRowBGSkin
                                     ctrl3.ForeColor = OddRowFGSkin
                                 End If
@@ -390,7 +388,7 @@ Public Class WELVATOMsgBox
         FmtWords("DECLARE", Color.Green, 7)
         FmtWords("DATEPART", Color.Green, 8)
         FmtWords("@@ERROR", Color.Green, 7)
-        FmtWords("RAISEERROR", Color.Green, 10)
+        FmtWords("RAISERROR", Color.Green, 9)
         FmtWords("FETCH", Color.Green, 5)
         FmtWords("WHILE", Color.Green, 5)
 
@@ -480,6 +478,7 @@ Public Class WELVATOMsgBox
                 CharStart = InStr(FirstLiteral, RichTextBox1.Text, vbLf)
                 If CharStart = 0 Then
                     CharStart = RichTextBox1.Text.Length
+                    LastTemp = RichTextBox1.Text.Length
                 Else
                     SecondLiteral = CharStart + 1
                     LastTemp = CharStart
@@ -516,6 +515,7 @@ Public Class WELVATOMsgBox
                 CharStart = InStr(FirstLiteral, RichTextBox1.Text, "*/")
                 If CharStart = 0 Then
                     CharStart = RichTextBox1.Text.Length
+                    LastTemp = RichTextBox1.Text.Length
                 Else
                     SecondLiteral = CharStart + 1
                     LastTemp = CharStart
