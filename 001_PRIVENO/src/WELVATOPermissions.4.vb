@@ -46,9 +46,8 @@ Partial Public Class WELVATOPermissions
             DS = New DataSet
             DA.Fill(DS, "TableData")
         Catch ex As Exception
-            ' Execution continues after this message, and the builder and binding below run with
-            ' whatever DS holds.
             MsgBox("There was a problem selecting data for table: WELVATO_ServerUserExclusions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -105,6 +104,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_Server_RecordExclusions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -156,6 +156,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_DatabaseRoleInclusions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -256,6 +257,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("Ther was a problem selecting data for table: WELVATO_DatabaseActionExclusions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -305,6 +307,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("Ther was a problem selecting data for table: WELVATO_ObjectExclusions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -359,6 +362,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_Server_Ignore_Records Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
@@ -410,6 +414,7 @@ Partial Public Class WELVATOPermissions
             DA.Fill(DS, "TableData")
         Catch ex As Exception
             MsgBox("There was a problem selecting data for table: WELVATO_Database_Ignore_Records Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+            Exit Sub
         End Try
         'Update Grid Here.
 
