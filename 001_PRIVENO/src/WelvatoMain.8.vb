@@ -307,6 +307,7 @@ Partial Public Class WelvatoMain
         Dim SecndTableCreate, SecndInsert As String
 
         Try
+            If CNExcep IsNot Nothing Then CNExcep.Close()
             CNExcep = New OleDbConnection
 
             ' OLE DB Services = -2 turns off OLE DB session pooling for this connection. The batch's
