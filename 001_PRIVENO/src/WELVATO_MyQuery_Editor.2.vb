@@ -40,6 +40,7 @@ Partial Public Class WELVATO_MyQuery_Editor
         If strWELVATOServer = "" Then
             MsgBox("To use this feature you need a WELVATO Database installed. Go to the WELVATO configuration screen to install this.", , "Warning")
             Me.Close()
+            Exit Sub
         End If
 
         Try
@@ -221,6 +222,12 @@ Partial Public Class WELVATO_MyQuery_Editor
             Next
         End If
     End Sub
+    Private Sub WELVATO_MyQuery_Editor_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If WELVATO_CN IsNot Nothing Then
+            WELVATO_CN.Dispose()
+            WELVATO_CN = Nothing
+        End If
+    End Sub
 
     ''' <summary>
     ''' This fills three combo boxes, one per menu level. Col1 holds top-level items (Parent '0'),
@@ -281,7 +288,7 @@ Partial Public Class WELVATO_MyQuery_Editor
     Private Sub LoadServerListBox()
         Dim intFirst As Integer
 
-        For intFirst = 0 To strArray.Length - 2
+        For intFirst = 0 To strArray.GetUpperBound(0)
             ' Listing stops at the first row with an empty server name.
             If strArray(intFirst, 0) = "" Then Exit For
             CboServer.Items.Add(strArray(intFirst, 0))
@@ -301,9 +308,9 @@ Partial Public Class WELVATO_MyQuery_Editor
                 ' "Servers" are skipped. intArrayCnt starts at -1, so the first header fills row
                 ' 0.
                 If (Strings.Left(inFile, 1) = "[") And (Not Mid(inFile, 2, 7) = "Servers") Then
-                    intArrayCnt = intArrayCnt + 1
-                    strArray(intArrayCnt, 0) = Mid(inFile, 2, Len(inFile) - 2)
-                ElseIf Strings.Left(inFile, 9) = "ServerVer" Then
+                    If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt = intArrayCnt + 1
+                    If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(inFile, 2, Len(inFile) - 2)
+                ElseIf Strings.Left(inFile, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then
                     ' Mid from position 11 drops the 10-character "ServerVer=" prefix, so
                     ' "ServerVer=10" stores "10" beside the most recent header's name.
                     strArray(intArrayCnt, 1) = Mid(inFile, 11)
