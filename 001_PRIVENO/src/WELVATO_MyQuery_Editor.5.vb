@@ -208,6 +208,7 @@ Partial Public Class WELVATO_MyQuery_Editor
         MyQueryDatabase = CboDatabase.Text
         MyQueryScript = TempRTextBox.Text
         CodeCheck.ShowDialog()
+        CodeCheck.Dispose()
     End Sub
 
     ''' <summary>The current tab's text, or only its selected part, as Execute, Parse and Plan take it.</summary>
