@@ -223,7 +223,11 @@ Partial Public Class WELVATO_PerfHist
 
 
     '------------------------------------------------- T1_Timer.Elapsed-------------------------------------curr--------------------------------
+    Dim T1_TickLock As New Object
     Private Sub T1_Timer_Elapsed(ByVal sender As Object, ByVal e As ElapsedEventArgs)
+        If Not Monitor.TryEnter(T1_TickLock) Then
+            Exit Sub
+        End If
         Try
             ' PerfTimer is the number of one-minute ticks between counter reads.
             PerfCounter += 1
@@ -309,6 +313,8 @@ Partial Public Class WELVATO_PerfHist
                 EventLog1.WriteEntry("Error in the T1_Timer start routine for the WELVATO Service, ERROR: " & ex.Message & "WelvatoServerCN.state = " & Me.T1_WELVATOServiceCN.State.ToString & "T1_ReaderCN.state = " & Me.T1_ReaderCN.State.ToString, EventLogEntryType.Error)
 
             End If
+        Finally
+            Monitor.Exit(T1_TickLock)
         End Try
 
     End Sub
@@ -317,7 +323,7 @@ Partial Public Class WELVATO_PerfHist
 
     '-------------------------------------------------- gets the data -------------------------------------begin---------------------------------
     Private Sub T1_GetCounterResults(Counter_ID As Integer, Servers As String, Objects As String, Counters As String, instances As String, T1_CurrentTime As String)
-        Dim PerfMonitor As New PerformanceCounter()
+        Dim PerfMonitor As PerformanceCounter = Nothing
         Dim PerfMonitorValue As Int64
         Dim InsertSQLCmd As New SqlCommand
         Dim InsertSQLStr As String
@@ -361,6 +367,11 @@ Partial Public Class WELVATO_PerfHist
             EventLog1.WriteEntry("Error in the WELVATO Service GetCounterResults Function: Server: " & Servers & "  ERROR:" & ex.Message, EventLogEntryType.Error)
             PerfMonitorValue = 0
 
+        Finally
+            If PerfMonitor IsNot Nothing Then
+                PerfMonitor.Dispose()
+            End If
+            InsertSQLCmd.Dispose()
         End Try
 
     End Sub
@@ -442,7 +453,7 @@ Partial Public Class WELVATO_PerfHist
                                                          " (CASE WHEN statement_end_offset = -1  " & _
                                                          " THEN LEN(CONVERT(nvarchar(MAX),text)) * 2  " & _
                                                          " ELSE statement_end_offset  " & _
-                                                         " END - statement_start_offset)/2) " & _
+                                                         " END - statement_start_offset)/2 + 1) " & _
                                                          " ) AS query_text, " & _
                                                          "  getdate(), CASE WHEN st.dbid = 32767 THEN 'resourceDb' " & _
                                                          " WHEN st.dbid IS NULL THEN 'DYNAMIC' " & _
@@ -453,7 +464,7 @@ Partial Public Class WELVATO_PerfHist
                     ' Each row carries the server name as listed in WELVATO_Perfmon_SQL_Servers.
                     T2_QueryCollectSQLCmd.Parameters.AddWithValue("@server_name", dr(0).ToString)
 
-                    Dim dr1 As SqlDataReader
+                    Dim dr1 As SqlDataReader = Nothing
                     Try
                         dr1 = T2_QueryCollectSQLCmd.ExecuteReader()
                         Do While dr1.Read()
@@ -482,6 +493,11 @@ Partial Public Class WELVATO_PerfHist
                         ' A failing server is logged and the loop moves to the next one; rows
                         ' already read are kept.
                         EventLog2.WriteEntry("Unable to insert data from server " & dr(0).ToString & "Error: " & ex.Message, EventLogEntryType.Error)
+                    Finally
+                        If dr1 IsNot Nothing Then
+                            dr1.Close()
+                        End If
+                        T2_QueryCN.Close()
                     End Try
 
                 Catch ex As Exception
@@ -536,6 +552,8 @@ Partial Public Class WELVATO_PerfHist
 
         Catch ex As Exception
             EventLog2.WriteEntry("Error in the T2_GetHistData Routine for the WELVATO Service ERROR: " & ex.Message, EventLogEntryType.Error)
+        Finally
+            If T2_ReaderCN IsNot Nothing Then T2_ReaderCN.Close()
         End Try
 
     End Sub
