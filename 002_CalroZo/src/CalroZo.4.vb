@@ -60,6 +60,8 @@ Partial Public Class CalroZo
                 If T3_strArray(l).ServerName <> "" And T3_strArray(l).DBChkFailedJobs = "Y" Then
                     Try
                         T3_AlternateConnection = ""
+                        ' Provider default, used when this server has no configured timeout.
+                        ConTimeOut = 15
                         ServerName = T3_strArray(l).ServerName
 
                         LastDateCmd.Connection = WelvatoConnect
@@ -226,7 +228,7 @@ Partial Public Class CalroZo
                         "       where Cast(Cast(run_date as varchar) + ' ' +  " & _
                         "left(right('000000' + cast(run_time as varchar),6),2) + ':' +  " & _
                         "substring(right('000000' + cast(run_time as varchar),6),3,2) + ':' +  " & _
-                        "Right(right('000000' + cast(run_time as varchar),6),2)as datetime) > '" & DateToCheck & "' " & _
+                        "Right(right('000000' + cast(run_time as varchar),6),2)as datetime) > '" & DateToCheck.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' " & _
                         " and sjh.run_status = 0 " & _
                         "   and sj.name not in (select job_name from @welvato_jobs_to_ignore)" & _
                         " order by run_date desc, run_time desc, sjh.step_id   "
