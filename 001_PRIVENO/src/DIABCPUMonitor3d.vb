@@ -222,9 +222,7 @@ Public Class DIABCPUMonitor3d
         ' Disposing the timer stops ticks from reaching the disposed chart.
         ChartDiag.Dispose()
         Timer1.Dispose()
-        For Each pc As PerformanceCounter In PerfCnt
-            If pc IsNot Nothing Then pc.Dispose()
-        Next
+        DisposeCounters(PerfCnt)
     End Sub
 
 End Class

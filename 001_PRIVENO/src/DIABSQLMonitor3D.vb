@@ -587,12 +587,6 @@ Public Class DIABSQLMonitor3D
         ' disposed.
         ChartDiag.Dispose()
         Timer1.Dispose()
-        Dim k As Short
-        For k = 0 To 32
-            If PerfCnt(k) IsNot Nothing Then
-                PerfCnt(k).Dispose()
-                PerfCnt(k) = Nothing
-            End If
-        Next k
+        DisposeCounters(PerfCnt)
     End Sub
 End Class

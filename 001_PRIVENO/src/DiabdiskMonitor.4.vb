@@ -344,6 +344,8 @@ Partial Class DiabdiskMonitor
         ChartDiskUse.ChartGroups(0).ChartData.SeriesList(9).PointData.Length = 120
         ChartDiskUse.ChartGroups(0).ChartData.SeriesList(10).PointData.Length = 120
         ChartDiskUse.ChartGroups(0).ChartData.SeriesList(11).PointData.Length = 120
+        ' With 5 Min chosen, each series gets its 300 points back.
+        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
     End Sub
 
@@ -393,7 +395,6 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
-        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         ' 1000 ms gives one sample per second for every configured drive.
         Timer1.Interval = 1000
@@ -445,7 +446,6 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
-        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         Timer1.Interval = 1000
         Timer1.Enabled = True
@@ -494,7 +494,6 @@ Partial Class DiabdiskMonitor
         PerfCnt11 = New System.Diagnostics.PerformanceCounter
 
         LoadCounters()
-        If Rdo5Min.Checked Then Rdo5Min_CheckedChanged(Rdo5Min, EventArgs.Empty)
 
         Timer1.Interval = 1000
         Timer1.Enabled = True

@@ -623,7 +623,8 @@ Partial Module ModLocal
                 OutString = OutString & instring.Substring(xCount, 80)
                 xCount = xCount + 80
                 ' Only the next 80 characters are searched for a space to break the line on.
-                For EndPlace = xCount + 1 To Math.Min(xCount + 80, instring.Length - 1)
+                Dim LastPlace As Integer = Math.Min(xCount + 80, instring.Length - 1)
+                For EndPlace = xCount + 1 To LastPlace
                     If instring.Substring(EndPlace, 1) = " " Then
                         Goback = EndPlace - xCount
                         OutString = OutString & instring.Substring(xCount, Goback) & " " & vbCrLf
@@ -631,7 +632,7 @@ Partial Module ModLocal
                         Exit For
                     End If
                 Next
-                If EndPlace > Math.Min(xCount + 80, instring.Length - 1) Then xCount = xCount - 1
+                If EndPlace > LastPlace Then xCount = xCount - 1
             Next
             Block80 = OutString
         Catch exx As Exception
@@ -739,6 +740,15 @@ Partial Module ModLocal
 
         Cursor.Current = Cursors.Default
         MsgBox("WELVATO procedures successfully updated/created.", MsgBoxStyle.OkOnly, "Success")
+    End Sub
+
+    ''' <summary>
+    ''' Disposes the counters a monitor window made, for its FormClosing. Unused slots are Nothing.
+    ''' </summary>
+    Public Sub DisposeCounters(ByVal counters() As PerformanceCounter)
+        For Each pc As PerformanceCounter In counters
+            If pc IsNot Nothing Then pc.Dispose()
+        Next
     End Sub
 
 End Module

@@ -567,8 +567,6 @@ Public Class WELVATOCubeMonitore3D
         ' closing.
         ChartDiag.Dispose()
         Timer1.Dispose()
-        For Each pc As PerformanceCounter In PerfCnt
-            If pc IsNot Nothing Then pc.Dispose()
-        Next
+        DisposeCounters(PerfCnt)
     End Sub
 End Class

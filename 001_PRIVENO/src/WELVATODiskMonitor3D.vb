@@ -401,9 +401,7 @@ Public Class WELVATODiskMonitor3D
         ' Disposing the timer stops its ticks, so none run against the disposed chart.
         Me.ChartDiag.Dispose()
         Me.Timer1.Dispose()
-        For Each pc As System.Diagnostics.PerformanceCounter In PerfCnt
-            If pc IsNot Nothing Then pc.Dispose()
-        Next
+        DisposeCounters(PerfCnt)
     End Sub
 
     Private Sub Label2_Click(sender As System.Object, e As System.EventArgs) Handles Label2.Click

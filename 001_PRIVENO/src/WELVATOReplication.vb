@@ -368,11 +368,7 @@ Public Class WELVATOReplication
             Next
         Catch ex As Exception
             MsgBox("Sorry, there was a problem retrieving the replication counts. ERROR:" & ex.ToString, MsgBoxStyle.OkOnly, "ERROR")
-            Try
-                insertcommand.CommandText = "drop table #repl_records"
-                insertcommand.ExecuteNonQuery()
-            Catch
-            End Try
+            DropReplRecords(insertcommand)
             Exit Sub
         End Try
 
@@ -708,11 +704,7 @@ Public Class WELVATOReplication
                                             ' Any failure ends the whole scan at once. Entries
                                             ' after it are not counted and the grid keeps its
                                             ' previous data.
-                                            Try
-                                                insertcommand.CommandText = "drop table #repl_records"
-                                                insertcommand.ExecuteNonQuery()
-                                            Catch
-                                            End Try
+                                            DropReplRecords(insertcommand)
                                             Return ArticlesNotFound
                                         End Try
                                         Exit Do
@@ -740,11 +732,7 @@ Public Class WELVATOReplication
         Catch ex As Exception
             Cursor.Current = Cursors.Default
             MsgBox("Sorry, there is a problem accumulating record counts for monitored articles Error:" & ex.Message.ToString, vbOKOnly, "Error")
-            Try
-                insertcommand.CommandText = "drop table #repl_records"
-                insertcommand.ExecuteNonQuery()
-            Catch
-            End Try
+            DropReplRecords(insertcommand)
             Return ArticlesNotFound
         End Try
         'Drop the temp table
@@ -998,5 +986,15 @@ Public Class WELVATOReplication
         End Try
         MsgBox("Actual row counts for table: " & tblname & " are." & vbNewLine & "Local Table: " & LocalCount.ToString & vbNewLine & "Dest. Table: " & DestCount.ToString, MsgBoxStyle.OkOnly, "Count Results")
 
+    End Sub
+
+    ' Drops #repl_records on CN after a failed count, so the next validation or scan can create it
+    ' again. It fails quietly where the table was never made.
+    Private Sub DropReplRecords(ByVal cmd As SqlCommand)
+        Try
+            cmd.CommandText = "drop table #repl_records"
+            cmd.ExecuteNonQuery()
+        Catch
+        End Try
     End Sub
 End Class

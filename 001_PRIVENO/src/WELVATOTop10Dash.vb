@@ -1225,9 +1225,7 @@ Public Class WELVATOTop10Dash
         ChartQryTotTime.Dispose()
         CN.Close()
         CN.Dispose()
-        For Each pc As PerformanceCounter In PerfCnt
-            If pc IsNot Nothing Then pc.Dispose()
-        Next
+        DisposeCounters(PerfCnt)
         Me.Dispose()
     End Sub
 

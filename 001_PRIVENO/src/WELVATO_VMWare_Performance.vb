@@ -323,14 +323,7 @@ Public Class WELVATO_VMWare_Performance
         ' NextValue returns a Single, which is rounded to a whole number when stored in the Int64
         ' window, so fractional values are lost. LoadCounters takes one reading from PerfCnt1 to
         ' PerfCnt3 to check them, so the samples taken here follow that reading.
-        Try
-            AV1(0) = PerfCnt1.NextValue()
-        Catch ex As Exception
-            Timer1.Enabled = False
-            CmdStop.Text = "Start"
-            MsgBox("Unable to read " & PerfCnt1.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
-            Exit Sub
-        End Try
+        If Not ReadSample(PerfCnt1, AV1(0)) Then Exit Sub
         ' The current reading is a five-tick moving average, not the latest sample. The Double
         ' quotient is rounded, ties to even, when stored in Int64: 10+10+10+10+13 = 53, and 53 / 5
         ' = 10.6 is stored as 11. The window starts zero-filled, so a steady 50 shows 10, 20, 30,
@@ -373,14 +366,7 @@ Public Class WELVATO_VMWare_Performance
         AV2(3) = AV2(2)
         AV2(2) = AV2(1)
         AV2(1) = AV2(0)
-        Try
-            AV2(0) = PerfCnt2.NextValue()
-        Catch ex As Exception
-            Timer1.Enabled = False
-            CmdStop.Text = "Start"
-            MsgBox("Unable to read " & PerfCnt2.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
-            Exit Sub
-        End Try
+        If Not ReadSample(PerfCnt2, AV2(0)) Then Exit Sub
         AvgValue = (AV2(4) + AV2(3) + AV2(2) + AV2(1) + AV2(0)) / 5
         If AvgCounter = 0 Then
             AVG2(11) = AVG2(10)
@@ -408,14 +394,7 @@ Public Class WELVATO_VMWare_Performance
         AV3(3) = AV3(2)
         AV3(2) = AV3(1)
         AV3(1) = AV3(0)
-        Try
-            AV3(0) = PerfCnt3.NextValue()
-        Catch ex As Exception
-            Timer1.Enabled = False
-            CmdStop.Text = "Start"
-            MsgBox("Unable to read " & PerfCnt3.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
-            Exit Sub
-        End Try
+        If Not ReadSample(PerfCnt3, AV3(0)) Then Exit Sub
         AvgValue = (AV3(4) + AV3(3) + AV3(2) + AV3(1) + AV3(0)) / 5
         If AvgCounter = 0 Then
             AVG3(11) = AVG3(10)
@@ -440,6 +419,22 @@ Public Class WELVATO_VMWare_Performance
         ChartMemUse.ChartGroups(0).ChartData.SeriesList(2).PointData(Counter2) = New PointF(Counter2, -1000)
 
     End Sub
+
+    ''' <summary>
+    ''' Reads one sample of a counter for Timer1_Tick. A failed read stops monitoring, says so and
+    ''' returns False, so the tick ends there.
+    ''' </summary>
+    Private Function ReadSample(ByVal counter As PerformanceCounter, ByRef sample As Int64) As Boolean
+        Try
+            sample = counter.NextValue()
+            Return True
+        Catch ex As Exception
+            Timer1.Enabled = False
+            CmdStop.Text = "Start"
+            MsgBox("Unable to read " & counter.CounterName & ", monitoring stopped. " & "Error:" & ex.Message, , "ERROR")
+            Return False
+        End Try
+    End Function
 
     Private Sub LoadCounters()
         ChartMemUse.Header.Text = "VMware Analysis For " & CurrentDB

@@ -411,9 +411,7 @@ Public Class WelvatoQkDiagnostics3D
     Private Sub Frm3dQuickDiagnostics_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ChartDiag.Dispose()
         Timer1.Dispose()
-        For Each pc As PerformanceCounter In PerfCnt
-            If pc IsNot Nothing Then pc.Dispose()
-        Next
+        DisposeCounters(PerfCnt)
     End Sub
 
     Private Sub Rdo2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Rdo2.CheckedChanged
