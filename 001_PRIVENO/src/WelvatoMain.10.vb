@@ -110,7 +110,7 @@ Partial Public Class WelvatoMain
             ' Subject and body are read from the form's mailSubject and mailbody fields, so they
             ' must be set before this is called.
             Using email_Error As New Mail.MailMessage(ModLocal.strFrom, ModLocal.strRecipients, mailSubject, mailbody)
-                Dim smtpmailserver As New System.Net.Mail.SmtpClient(ModLocal.strEmailServer)
+                Using smtpmailserver As New System.Net.Mail.SmtpClient(ModLocal.strEmailServer)
                 ' With neither a user nor a port configured, the client uses its default port and
                 ' the logged-on Windows credentials. Otherwise a given port overrides the default,
                 ' and a given user replaces the default credentials.
@@ -133,6 +133,7 @@ Partial Public Class WelvatoMain
 
 
                 End If
+                End Using
             End Using
         Catch FExc As FormatException
             ' Send failures are written to the event log instead of being rethrown, so a failed
@@ -200,10 +201,12 @@ Partial Public Class WelvatoMain
         ForceAutoSize = False
         FormBorderStyle = Windows.Forms.FormBorderStyle.SizableToolWindow
         AutoScroll = True
+        ' Off restores the height saved when auto scroll was turned on.
+        If Not ForceAutoScroll Then
+            OrgFrmHeight = setFrmHeight ' save current setting
+            setFrmHeight = setFrmHeight + 26 ' increase it by enough to span screen taskbar)
+        End If
         ForceAutoScroll = True
-        ' Off restores whatever height was saved by the most recent On.
-        OrgFrmHeight = setFrmHeight ' save current setting
-        setFrmHeight = setFrmHeight + 26 ' increase it by enough to span screen taskbar)
         Me.Size = New System.Drawing.Size(FrmWidth, setFrmHeight)
     End Sub
 
