@@ -551,12 +551,12 @@ Partial Public Class WelvatoMain
                     End Try
 
                 End If
-                ' Log backups are checked only when the full-backup check left DBBkError clear.
+                ' Log backups are checked only when the full-backup check did not set DBError.
                 ' This query counts databases whose latest log ('L') backup is more than
                 ' TranBackupAge hours old; any count above 0 flags them. A database with no log
                 ' backup at all is not returned, so it is not flagged here. No e-mail is sent from
                 ' this check.
-                If Not DBError And Not DBBkError And CycleCount >= ModLocal.BaseCycleCount And strArray(Me.LoopCnt).DBChkBackups = "Y" And Not strArray(Me.LoopCnt).TranBackups = "" Then
+                If Not DBError And CycleCount >= ModLocal.BaseCycleCount And strArray(Me.LoopCnt).DBChkBackups = "Y" And Not strArray(Me.LoopCnt).TranBackups = "" Then
 
                     cmdstring = " select count(*)   from (  SELECT database_name,   CONVERT( SmallDateTime , MAX(backup_finish_date)) as Last_Backup,   DATEDIFF(hh, MAX(backup_finish_date),Getdate()) as Days_Since_Last   FROM msdb.dbo.backupset   WHERE type = 'L'  and database_name in " & strArray(Me.LoopCnt).TranBackups & " GROUP BY database_name  having DATEDIFF(hh, MAX(backup_finish_date),Getdate()) > " & strArray(Me.LoopCnt).TranBackupAge & ")as A "
 
