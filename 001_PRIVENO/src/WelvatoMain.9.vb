@@ -122,6 +122,7 @@ Partial Public Class WelvatoMain
                                                 GoTo NewErr
                                             End If
                                         Catch ex As Exception
+                                            If CN_Subscription IsNot Nothing Then CN_Subscription.Close()
                                             ' CurrentDB is the server last picked from a toolbar
                                             ' button, so that is the name the log reports.
                                             SendErrorLog("Article validation for replication failed for server " & CurrentDB & ". Error = " & vbCrLf & ex.Message.ToString)
@@ -257,7 +258,12 @@ NewErr:
     Private Sub RebuildToolStrip()
         ' This removes every control, including the server buttons. ToolBarShowAll below adds them
         ' again after the settings are reloaded.
+        Dim oldControls(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(oldControls, 0)
         Me.Controls.Clear() ' close errythang
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
         'add commandbuttons and text boxes
         'they will automatically be redrawn when the timer kicks in.
         CmdConfigure = New System.Windows.Forms.Button
@@ -462,8 +468,8 @@ NewErr:
             ' The style state is changed before the rebuild so that the recreated controls are
             ' drawn flat.
             Application.VisualStyleState = VisualStyles.VisualStyleState.NoneEnabled
-            RebuildToolStrip()
             strDisplay = "Traditional"
+            RebuildToolStrip()
         Catch ex As Exception
             MsgBox("Problems setting the visualstylestate to nonenabled. ERROR:", , "ERROR")
         End Try
