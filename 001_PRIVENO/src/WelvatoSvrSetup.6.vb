@@ -434,7 +434,7 @@ Partial Public Class WelvatoSvrSetup
             ' Verify Eamail settings using the send email command button
             Using Message As New System.Net.Mail.MailMessage(TxtFrom.Text, TxtRecipients.Text,
                                       "WELVATO Test Email Message", "This is a test please ignore")
-                Dim SmtpMail As System.Net.Mail.SmtpClient = New System.Net.Mail.SmtpClient(TxtEmailServer.Text)
+                Using SmtpMail As New System.Net.Mail.SmtpClient(TxtEmailServer.Text)
                 ' If Email Port and Email User are blank, try to send as current user
                 If TxtEmailPort.Text = "" And TxtEmailUser.Text = "" Then
                     SmtpMail.UseDefaultCredentials = True
@@ -454,6 +454,7 @@ Partial Public Class WelvatoSvrSetup
 
                     SmtpMail.Send(Message)
                 End If
+                End Using
             End Using
 
         Catch ex As FormatException
@@ -613,6 +614,7 @@ Partial Public Class WelvatoSvrSetup
             sscn.Close()
 
         Catch Excp
+            If sscn.State = ConnectionState.Open Then sscn.Close()
             'Try another way of collecting memory information
             Try
                 objWMIService = GetObject("winmgmts:" & "{impersonationLevel=impersonate}!\\" & ServerOnly & "\root\cimv2")
