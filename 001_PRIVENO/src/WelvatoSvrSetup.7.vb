@@ -466,6 +466,7 @@ Partial Public Class WelvatoSvrSetup
                             ' gave a reading above zero.
                             ErrorMessage = ex.Message
                         End Try
+                        myPCounter.Dispose()
                     End If
                 Next
                 If bwidth > 0 Then
