@@ -33,7 +33,6 @@ Partial Public Class WelvatoSvrSetup
         strConnection = "Data Source=" & TxtWelvatoServer.Text & ";Initial Catalog=WELVATO;Integrated Security=True;Connect Timeout=15"
         sscn = New SqlClient.SqlConnection
         sscn.ConnectionString = strConnection
-        sscn.Open()
         sscm = New SqlClient.SqlCommand
         sscm.Connection = sscn
 
@@ -73,6 +72,7 @@ Partial Public Class WelvatoSvrSetup
                                " END "
         End If
         Try
+            sscn.Open()
             sscm.ExecuteNonQuery()
             sscn.Close()
             LblSetupMsg.Text = "Auto Scroll has been updated successfully."
@@ -80,6 +80,8 @@ Partial Public Class WelvatoSvrSetup
         Catch ex As Exception
             MsgBox("There was a problem updating the Auto Scroll option, ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             LblSetupMsg.Text = "Auto Scroll update failed."
+        Finally
+            sscn.Close()
         End Try
 
     End Sub
@@ -93,7 +95,6 @@ Partial Public Class WelvatoSvrSetup
         strConnection = "Data Source=" & TxtWelvatoServer.Text & ";Initial Catalog=WELVATO;Integrated Security=True;Connect Timeout=15"
         sscn = New SqlClient.SqlConnection
         sscn.ConnectionString = strConnection
-        sscn.Open()
         sscm = New SqlClient.SqlCommand
         sscm.Connection = sscn
 
@@ -131,12 +132,15 @@ Partial Public Class WelvatoSvrSetup
                                " END "
         End If
         Try
+            sscn.Open()
             sscm.ExecuteNonQuery()
             sscn.Close()
             LblSetupMsg.Text = "Auto Scroll has been updated successfully."
         Catch ex As Exception
             MsgBox("There was a problem updating the Auto Scroll option, ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             LblSetupMsg.Text = "Auto Scroll update failed."
+        Finally
+            sscn.Close()
         End Try
     End Sub
 
@@ -148,7 +152,6 @@ Partial Public Class WelvatoSvrSetup
         strConnection = "Data Source=" & TxtWelvatoServer.Text & ";Initial Catalog=WELVATO;Integrated Security=True;Connect Timeout=15"
         sscn = New SqlClient.SqlConnection
         sscn.ConnectionString = strConnection
-        sscn.Open()
         sscm = New SqlClient.SqlCommand
         sscm.Connection = sscn
         'updated Group scheme to key sped up processing
@@ -185,6 +188,7 @@ Partial Public Class WelvatoSvrSetup
                                " END "
         End If
         Try
+            sscn.Open()
             sscm.ExecuteNonQuery()
             sscn.Close()
             LblSetupMsg.Text = "Show Errors Only has been updated successfully."
@@ -195,6 +199,8 @@ Partial Public Class WelvatoSvrSetup
         Catch ex As Exception
             MsgBox("There was a problem updating the Show Errors Only option, ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             LblSetupMsg.Text = "Show Errors only update failed."
+        Finally
+            sscn.Close()
         End Try
     End Sub
 
@@ -207,7 +213,6 @@ Partial Public Class WelvatoSvrSetup
         strConnection = "Data Source=" & TxtWelvatoServer.Text & ";Initial Catalog=WELVATO;Integrated Security=True;Connect Timeout=15"
         sscn = New SqlClient.SqlConnection
         sscn.ConnectionString = strConnection
-        sscn.Open()
         sscm = New SqlClient.SqlCommand
         sscm.Connection = sscn
 
@@ -245,6 +250,7 @@ Partial Public Class WelvatoSvrSetup
                                " END "
         End If
         Try
+            sscn.Open()
             sscm.ExecuteNonQuery()
             sscn.Close()
             LblSetupMsg.Text = "Sort by namel has been updated successfully."
@@ -254,6 +260,8 @@ Partial Public Class WelvatoSvrSetup
         Catch ex As Exception
             MsgBox("There was a problem updating the Sort Alpha option, ERROR:" & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             LblSetupMsg.Text = "Sort Alpha update failed."
+        Finally
+            sscn.Close()
         End Try
     End Sub
 
