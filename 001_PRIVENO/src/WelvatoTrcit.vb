@@ -466,10 +466,9 @@ Public Class WelvatoTrcit
         intTraceID = 0
         Dim cmdTraceID As SqlCommand
         cmdTraceID = New SqlCommand
-        ' This matches only the two fixed names under C:\, which are the base and first rollover
-        ' names of the fallback path. When no row comes back, ExecuteScalar gives Nothing, which
-        ' converts to 0 here.
-        cmdTraceID.CommandText = "select traceid from fn_trace_getinfo(0) where (value = 'C:\WELVATO_Trace.trc' or value = 'C:\WELVATO_Trace_1.trc')"
+        ' This matches the base and first rollover names of the trace file path set above. When
+        ' no row comes back, ExecuteScalar gives Nothing, which converts to 0 here.
+        cmdTraceID.CommandText = "select traceid from fn_trace_getinfo(0) where (value = '" & Replace(strTraceFilePath, "'", "''") & ".trc' or value = '" & Replace(strTraceFilePath, "'", "''") & "_1.trc')"
         cmdTraceID.Connection = TRCN
         intTraceID = cmdTraceID.ExecuteScalar
 
@@ -534,6 +533,7 @@ Public Class WelvatoTrcit
             cmd.ExecuteNonQuery()
         Catch sqlEx As SqlException
             ErrorSQL(sqlEx)
+            Exit Sub
         Catch ex As Exception
             MsgBox("Their was a problem creating the trace, Common causes are: " & Chr(13) & Chr(10) & _
                    "The previous Trace file was not deleted check for a file " & Chr(13) & Chr(10) & _
@@ -742,6 +742,7 @@ Public Class WelvatoTrcit
             cmd.ExecuteNonQuery()
         Catch sqlEx As SqlException
             ErrorSQL(sqlEx)
+            Exit Sub
         Catch ex As Exception
             MsgBox("Their was a problem starting the trace, Error:" & ex.ToString, MsgBoxStyle.OkOnly, "Error")
             Exit Sub
@@ -828,9 +829,9 @@ Public Class WelvatoTrcit
         End If
 
         ' Rows.Count counts every row accumulated since binding, not only this tick's rows. While
-        ' the table holds at most one row the lower bound does not move, so the next tick reads
-        ' again from the same start.
-        If DS.Tables("TraceData").Rows.Count > 1 Then
+        ' the table is empty the lower bound does not move, so the next tick reads again from the
+        ' same start.
+        If DS.Tables("TraceData").Rows.Count > 0 Then
             FmtDtStartTime = FmtDtEndTime
 
         End If
@@ -988,10 +989,10 @@ Public Class WelvatoTrcit
                 .CommandTimeout = 500
             End With
             ' For duration traces, a second filter on the same column goes through cmd2 with
-            ' comparison 1 and Value left as Nothing. It runs only after the first filter call
+            ' comparison 1 and Value set to SQL NULL. It runs only after the first filter call
             ' succeeds.
             sqlParam2CompOpIN.Value = 1
-            sqlParam2ValueBigInt.Value = Nothing
+            sqlParam2ValueBigInt.Value = DBNull.Value
             With cmd2
                 .Connection = TRCN
                 .CommandType = CommandType.StoredProcedure
@@ -1044,7 +1045,7 @@ Public Class WelvatoTrcit
     ''' Text. The flag is cleared only when StartTrace runs again.
     ''' </summary>
     Private Sub GrdWelvatoTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrdWelvatoTrace.DoubleClick
-        If DS.Tables("TraceData").Rows.Count > 1 Then
+        If DS IsNot Nothing AndAlso DS.Tables("TraceData").Rows.Count > 0 Then
             If IsDBNull(GrdWelvatoTrace.Columns(3).Value) = False Then
                 TxtTraceit.Text = CStr(GrdWelvatoTrace.Columns(3).Value)
                 ' ** Set boolean that activates query execution routine on RowColChange **
@@ -1235,8 +1236,8 @@ Public Class WelvatoTrcit
         End Try
 
         ' This handler and the timer append to the same TraceData table but keep separate lower
-        ' bounds (DtStartTime here, FmtDtStartTime there). The dates here go into the SQL through
-        ' Visual Basic's default Date-to-string conversion for the current culture. The window
+        ' bounds (DtStartTime here, FmtDtStartTime there). The dates here go into the SQL in a
+        ' fixed yyyyMMdd form that does not depend on the current culture. The window
         ' includes the start and excludes the end.
         strsql = " select case A.eventclass when '10' then 'RPC:Completed'   when '12' then 'SQL:BatchCompleted'   " & _
                 "when '14' then 'Audit Login'   when '15' then 'Audit Logout'   when '16' then 'Attention'   when '21' then 'EventLog'   " & _
@@ -1248,7 +1249,7 @@ Public Class WelvatoTrcit
                 "A.error as Error, A.duration as Duration   from   (select cast(eventclass as varchar(50)) as eventclass, loginname, " & _
                 "applicationname,   cast(textdata as varchar(4000)) as textdata,   " & _
                 "starttime, databaseid,  hostname, spid, reads, writes, error, duration     from ::fn_trace_gettable('" & Replace(strTraceFilePath, "'", "''") & ".trc', default)   " & _
-                "where starttime >= '" & DtStartTime & "'  and starttime < '" & DtEndTime & "') A "
+                "where starttime >= '" & DtStartTime.ToString("yyyyMMdd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture) & "'  and starttime < '" & DtEndTime.ToString("yyyyMMdd HH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture) & "') A "
         ' ** Create dataadapter to fill the array with trace file **
         DA = New SqlDataAdapter(strsql, TRCN)
         ' ** Attempt to fill the array if error display MsgBox and message **
@@ -1333,8 +1334,8 @@ Public Class WelvatoTrcit
 
     ''' <summary>
     ''' This is the same teardown as KillTrace, but errors show in message boxes and the OLE delete
-    ''' targets only the base ".trc" name. Every failure path exits before TRCN.Close, so the
-    ''' connection is closed only when all steps succeed or are skipped.
+    ''' targets only the base ".trc" name. A failure to end the trace exits before TRCN.Close; a
+    ''' failed file delete closes the connection before it exits.
     ''' </summary>
     Private Sub FrmTrace_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
@@ -1393,6 +1394,7 @@ Public Class WelvatoTrcit
                                "One of the two is required to delete the remote server trace file at " & Chr(13) & Chr(10) & _
                                strTraceFilePath & ".trc" & Chr(13) & Chr(10) & _
                                "Error:" & xp_del.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                        TRCN.Close()
                         Exit Sub
                     End Try
                 End If
@@ -1411,6 +1413,7 @@ Public Class WelvatoTrcit
                        strTraceFilePath & ".trc" & Chr(13) & Chr(10) & _
                        "OA Error:" & oace.Message.ToString & Chr(13) & Chr(10) & _
                        "xp_cmdshell Error:" & xp_del.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                TRCN.Close()
                 Exit Sub
             End Try
 
