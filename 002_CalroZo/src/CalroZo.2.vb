@@ -39,6 +39,7 @@ Partial Public Class CalroZo
 
             If strArray(LoopCnt).DriveAccessTimeError = "" Then strArray(LoopCnt).DriveAccessTimeError = "OK"
             If strArray(LoopCnt).FragmentError = "" Then strArray(LoopCnt).FragmentError = "OK"
+            If strArray(LoopCnt).BlockingError = "" Then strArray(LoopCnt).BlockingError = "OK"
 
             'Set DB Login and check DB connection
             If strArray(LoopCnt).CheckDB = "Y" Then
@@ -100,10 +101,9 @@ Partial Public Class CalroZo
                     EventLog1.WriteEntry("Problem executing T2_DBConnect ERROR:" & ex.Message, EventLogEntryType.Error)
                 End Try
 
-                ' String.Contains matches substrings, so any instance whose name appears anywhere
-                ' in the list is treated as failed. This comes after the connection status is
-                ' saved, so only the later checks are skipped.
-                If T2_ProblemServers.Contains(CurrentDBInstance) Then
+                ' An instance in the problem list is treated as failed. This comes after the
+                ' connection status is saved, so only the later checks are skipped.
+                If IsInProblemList(T2_ProblemServers, CurrentDBInstance) Then
                     CNError = "Failed"
                 End If
 
@@ -404,8 +404,7 @@ Partial Public Class CalroZo
     Private Function CheckDiskQueue() As Int16
         Dim diskqueueLength As Int16
         Try
-            Dim pc As PerformanceCounter
-            pc = New PerformanceCounter()
+            Using pc As New PerformanceCounter()
             pc.MachineName = CurrentServer
             pc.CategoryName = "LogicalDisk"
             pc.CounterName = "Current Disk Queue Length"
@@ -425,6 +424,7 @@ Partial Public Class CalroZo
                 End If
             End If
             diskqueueReturned = diskqueueLength
+            End Using
 
         Catch ex As Exception
             EventLog1.WriteEntry("Unable to Check Disk Queue counter in Category: LogicalDisk, Counter: Current Disk Queue Length, Instance: _Total, Server = " & CurrentServer & " ERROR:" & ex.Message, EventLogEntryType.Error)
