@@ -287,6 +287,7 @@ Partial Public Class CalroZo
         End If
         cmd.Connection = T2RemoteCN
         'Check that the database full backup exists
+        Dim myReader As SqlDataReader = Nothing
         Try
             ' FullBackupAge is compared in hours although the alias says days. The union adds
             ' online, writable databases with no backup history at all, except tempdb and
@@ -308,7 +309,6 @@ Partial Public Class CalroZo
             cmd.CommandText = SQL
             T2_MissingBackups = ""
             'Create a SQLDataReader object to summon the data from the database.
-            Dim myReader As SqlDataReader
             myReader = cmd.ExecuteReader
             If myReader.HasRows Then
                 Do While myReader.Read
@@ -331,6 +331,8 @@ Partial Public Class CalroZo
                                   " for Full Backups, server: " & CurrentServer & "ERROR = " & vbCrLf & ex.Message, EventLogEntryType.Error)
             BkupError = "Failed"
             T2_msg_back = "Error Encountered checking Full Backups see event log"
+        Finally
+            If myReader IsNot Nothing Then myReader.Close()
         End Try
     End Sub
     Private Sub T2_CheckDBForFailedJobs()
