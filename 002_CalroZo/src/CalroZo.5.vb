@@ -47,7 +47,7 @@ Partial Public Class CalroZo
     ''' mail went out.
     ''' </summary>
     Public Sub T3_SendEmail(ByVal TypeError As String)
-        Dim SmtpClient As SmtpClient
+        Dim SmtpClient As SmtpClient = Nothing
         Try
             Using mail As New MailMessage(T3_strFrom, T3_strRecipients, T3_mailSubject, T3_mailbody)
                 SmtpClient = New SmtpClient(T3_strEmailServer)
@@ -74,6 +74,8 @@ Partial Public Class CalroZo
              Chr(13) & Chr(10) & "server is correct" & smte.Message, EventLogEntryType.Error)
         Catch ex As Exception
             EventLog3.WriteEntry("There was a problem sending Email " & ex.Message, EventLogEntryType.Error)
+        Finally
+            If SmtpClient IsNot Nothing Then SmtpClient.Dispose()
         End Try
     End Sub
 
@@ -106,7 +108,7 @@ Partial Public Class CalroZo
 
     Private Sub T2_CheckDBFileSize()
         Dim cmdFileSpace As New SqlCommand
-        Dim FileRdr As SqlDataReader
+        Dim FileRdr As SqlDataReader = Nothing
         Dim str_ConnServ As String
         T2_msg_back = ""
         ' sys.master_files does not exist on SQL Server 2000, so that version reads sysaltfiles
@@ -139,7 +141,7 @@ Partial Public Class CalroZo
                 While FileRdr.Read
                     ' Builds a list such as "Sales ID:1, Logs ID:2, " from the database name and
                     ' filegroup id.
-                    T2_BigFiles = T2_BigFiles + FileRdr.GetString(0) & " ID:" & CStr(FileRdr.GetInt32(1)) & ", "
+                    T2_BigFiles = T2_BigFiles + FileRdr.GetString(0) & " ID:" & CStr(FileRdr.GetValue(1)) & ", "
                 End While
                 DBFileError = "Failed"
                 T2_msg_back = "Database file group has a near full condition check: " & T2_BigFiles
@@ -160,6 +162,8 @@ Partial Public Class CalroZo
             Chr(13) & Chr(10) & ex.Message, EventLogEntryType.Error)
             DBFileError = "Failed"
             T2_msg_back = "Error encountered while trying to check database file sizes, see event log."
+        Finally
+            If FileRdr IsNot Nothing Then FileRdr.Close()
         End Try
     End Sub
 
@@ -251,7 +255,7 @@ Partial Public Class CalroZo
         ' a subscriber. ReplError is set to Failed when the counts differ by the allowed variance
         ' or more. Only one record is handled per call.
         Dim Source_ArticleCnt As Integer
-        Dim CN_SQL_WELVATODatabase As SqlConnection
+        Dim CN_SQL_WELVATODatabase As SqlConnection = Nothing
         Dim cmdRepl_DBTables As SqlCommand
         Dim Dest_ArticleCnt As Integer
         Dim ArticleVariance As Integer
@@ -386,6 +390,8 @@ Partial Public Class CalroZo
                                             ReplError = "Failed"
                                             T3_msg_back = "Exception occured while checking replication please check the eventlog"
                                             Exit Sub
+                                        Finally
+                                            If CN_SQL_WELVATODatabase IsNot Nothing Then CN_SQL_WELVATODatabase.Close()
                                         End Try
 
 
@@ -410,11 +416,11 @@ Partial Public Class CalroZo
         ' For every database registered for T3_CurrentServer, runs the server check and then the
         ' database check, stopping at the first database that reports an unexpected permission.
         ' intCountPermErrs is read after each call, so each check must set it.
-        Dim CN_WELVATO_Database As OleDb.OleDbConnection
+        Dim CN_WELVATO_Database As OleDb.OleDbConnection = Nothing
         Dim cmd_GetDatabase As OleDb.OleDbCommand
-        Dim rs_GetDatabase As OleDb.OleDbDataReader
-        ' SQLPermCN is opened in T3_BuildPermissionReaderTables and is closed only after the loop
-        ' below, together with SQLDestCN.
+        Dim rs_GetDatabase As OleDb.OleDbDataReader = Nothing
+        ' SQLPermCN is opened in T3_BuildPermissionReaderTables and is closed only once the loop
+        ' below ends or fails, together with SQLDestCN.
         T3_BuildPermissionReaderTables()
         T3_LoadPermissionTempTables()
         T3_msg_back = ""
@@ -446,16 +452,17 @@ Partial Public Class CalroZo
                     Exit While
                 End If
             End While
-            rs_GetDatabase.Close()
-            CN_WELVATO_Database.Close()
-            SQLPermCN.Close()
-            SQLDestCN.Close()
 
         Catch ex As Exception
             EventLog3.WriteEntry("Sub CheckPermissionDatabases has encounterd a problem on server " & T3_CurrentDBInstance & " ERROR:" & ex.Message, EventLogEntryType.Error)
             PermError = "Failed"
             T3_msg_back = "Issues monitoring Permission on this server please check eventlog"
 
+        Finally
+            If rs_GetDatabase IsNot Nothing Then rs_GetDatabase.Close()
+            If CN_WELVATO_Database IsNot Nothing Then CN_WELVATO_Database.Close()
+            SQLPermCN.Close()
+            SQLDestCN.Close()
         End Try
     End Sub
 
