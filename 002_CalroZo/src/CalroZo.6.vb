@@ -189,6 +189,7 @@ Partial Public Class CalroZo
                 cmdBldTable.ExecuteNonQuery()
             Catch ex As Exception
                 EventLog3.WriteEntry("Load Permission Temp Tables Failed Error: " & vbCrLf & ex.Message.ToString & vbCrLf & "Command Executed: " & cmdBldTable.CommandText & "SERVER: " & T3_CurrentServer)
+                T3_UpdateWELVATOServerStatus("Failed", T3_CurrentDBInstance, T3_CurrentServer, 99, 10, "Issues monitoring this server please check eventlog", "N")
                 Exit Sub
             End Try
 
