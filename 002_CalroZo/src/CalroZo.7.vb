@@ -24,6 +24,7 @@ Partial Public Class CalroZo
         Dim UserFromString As String
         Dim PasswordFromString As String
 
+        If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDb.OleDbConnection
         Dim tempUserRoleAccess As String
         Dim GetRolesTempuserData As String
@@ -155,8 +156,8 @@ Partial Public Class CalroZo
             UserEnd = (connectString.IndexOf(";", UserStart)) - UserStart
             ' When no ";" follows, IndexOf returns -1 and the length is negative, so the value
             ' runs to the end of the string. An empty value such as "User ID=;" gives a length of
-            ' 0 and also takes this branch.
-            If UserEnd < 1 Then
+            ' 0, so the result is empty.
+            If UserEnd < 0 Then
                 UserStart = connectString.IndexOf("User")
                 UserStart = (connectString.IndexOf("=", UserStart)) + 1
                 UserEnd = connectString.Length - UserStart
@@ -184,7 +185,7 @@ Partial Public Class CalroZo
             UserStart = connectString.IndexOf("User")
             UserStart = (connectString.IndexOf("=", UserStart)) + 1
             UserEnd = (connectString.IndexOf(";", UserStart)) - UserStart
-            If UserEnd < 1 Then
+            If UserEnd < 0 Then
                 UserStart = connectString.IndexOf("User")
                 UserStart = (connectString.IndexOf("=", UserStart)) + 1
                 UserEnd = connectString.Length - UserStart
@@ -208,7 +209,7 @@ Partial Public Class CalroZo
         If CurrentConnection = "" Then
             Try
                 ' Try TCP
-                If T2_ProblemServers.Contains(CurrentDBInstance) = True Then
+                If IsInProblemList(T2_ProblemServers, CurrentDBInstance) = True Then
                     ' CurrentTimeOut is a String, and + with an Integer adds numerically, so "8"
                     ' becomes 13, stored as "13". The raised value stays in CurrentTimeOut after
                     ' this call.
@@ -224,8 +225,8 @@ Partial Public Class CalroZo
 
                 ' A successful connect removes the "|instance" entry, so the next failure gets a
                 ' fresh second chance.
-                If T2_ProblemServers.Contains(CurrentDBInstance) = True Then
-                    T2_ProblemServers = T2_ProblemServers.Replace("|" & CurrentDBInstance, "")
+                If IsInProblemList(T2_ProblemServers, CurrentDBInstance) = True Then
+                    T2_ProblemServers = RemoveFromProblemList(T2_ProblemServers, CurrentDBInstance)
                 End If
             Catch ex As Exception
                 ' If the named-pipes attempt then succeeds, ConnectionStatus keeps this text. Only
@@ -238,8 +239,8 @@ Partial Public Class CalroZo
                     T2RemoteCN.ConnectionString = strConnection
                     T2RemoteCN.Open()
                     CNError = "OK"
-                    If T2_ProblemServers.Contains(CurrentDBInstance) = True Then
-                        T2_ProblemServers = T2_ProblemServers.Replace("|" & CurrentDBInstance, "")
+                    If IsInProblemList(T2_ProblemServers, CurrentDBInstance) = True Then
+                        T2_ProblemServers = RemoveFromProblemList(T2_ProblemServers, CurrentDBInstance)
                     End If
                 Catch ex2 As Exception
                     ' This is the second-chance rule. On a first failure the instance is appended
@@ -249,7 +250,7 @@ Partial Public Class CalroZo
                     If T2_SecondChance = "N" Then
                         CNError = "Failed"
                     Else
-                        If T2_ProblemServers.Contains(CurrentDBInstance) = True Then
+                        If IsInProblemList(T2_ProblemServers, CurrentDBInstance) = True Then
                             CNError = "Failed"
                         Else
                             T2_ProblemServers = T2_ProblemServers & "|" & CurrentDBInstance
@@ -289,7 +290,7 @@ Partial Public Class CalroZo
             Try
                 ' Try TCP
                 T3RemoteCN = New SqlConnection
-                If T3_ProblemServers.Contains(T3_CurrentDBInstance) = True Then
+                If IsInProblemList(T3_ProblemServers, T3_CurrentDBInstance) = True Then
                     T3_CurrentTimeOut = T3_CurrentTimeOut + 5
                 End If
                 T3RemoteCN.ConnectionString = "Data Source=" & T3_CurrentDBInstance & ";Initial Catalog=master;Integrated Security=True;Connect Timeout=" & T3_CurrentTimeOut
@@ -297,8 +298,8 @@ Partial Public Class CalroZo
                 T3_CNError = "OK"
 
                 T3_ConnectionStatus = "OK"
-                If T3_ProblemServers.Contains(T3_CurrentDBInstance) = True Then
-                    T3_ProblemServers = T3_ProblemServers.Replace("|" & T3_CurrentDBInstance, "")
+                If IsInProblemList(T3_ProblemServers, T3_CurrentDBInstance) = True Then
+                    T3_ProblemServers = RemoveFromProblemList(T3_ProblemServers, T3_CurrentDBInstance)
                 End If
             Catch ex As Exception
                 T3_ConnectionStatus = "TCP/IP Failure using Named Pipes"
@@ -308,8 +309,8 @@ Partial Public Class CalroZo
                     T3RemoteCN.ConnectionString = "Data Source=np:" & T3_CurrentDBInstance & ";Initial Catalog=master;Integrated Security=True;Connect Timeout=" & T3_CurrentTimeOut
                     T3RemoteCN.Open()
                     T3_CNError = "OK"
-                    If T3_ProblemServers.Contains(T3_CurrentDBInstance) = True Then
-                        T3_ProblemServers = T3_ProblemServers.Replace("|" & T3_CurrentDBInstance, "")
+                    If IsInProblemList(T3_ProblemServers, T3_CurrentDBInstance) = True Then
+                        T3_ProblemServers = RemoveFromProblemList(T3_ProblemServers, T3_CurrentDBInstance)
                     End If
                 Catch ex2 As Exception
                     ' The rule is the same as in T2_DBConnect. A first failure only lists the
@@ -317,7 +318,7 @@ Partial Public Class CalroZo
                     If T3_SecondChance = "N" Then
                         T3_CNError = "Failed"
                     Else
-                        If T3_ProblemServers.Contains(T3_CurrentDBInstance) = True Then
+                        If IsInProblemList(T3_ProblemServers, T3_CurrentDBInstance) = True Then
                             T3_CNError = "Failed"
 
                         Else
@@ -337,6 +338,16 @@ Partial Public Class CalroZo
             End Try
         End If
     End Sub
+
+    Private Function IsInProblemList(ByVal ProblemList As String, ByVal Instance As String) As Boolean
+        Return (ProblemList & "|").Contains("|" & Instance & "|")
+    End Function
+
+    Private Function RemoveFromProblemList(ByVal ProblemList As String, ByVal Instance As String) As String
+        Dim Result As String = (ProblemList & "|").Replace("|" & Instance & "|", "|")
+        Return Result.Substring(0, Result.Length - 1)
+    End Function
+
     ''' <summary>
     ''' This is the same parsing as GetUserFromString, keyed on "Pwd". "Data Source=s1;Pwd=x" has no
     ''' trailing ";", so it takes the rest-of-string branch and gives "x". A connection string that
@@ -350,7 +361,7 @@ Partial Public Class CalroZo
             PWDStart = connectString.IndexOf("Pwd")
             PWDStart = (connectString.IndexOf("=", PWDStart)) + 1
             PWDEnd = (connectString.IndexOf(";", PWDStart)) - PWDStart
-            If PWDEnd < 1 Then
+            If PWDEnd < 0 Then
                 PWDStart = connectString.IndexOf("Pwd")
                 PWDStart = (connectString.IndexOf("=", PWDStart)) + 1
                 PWDEnd = connectString.Length - PWDStart
@@ -376,7 +387,7 @@ Partial Public Class CalroZo
             PWDStart = connectString.IndexOf("Pwd")
             PWDStart = (connectString.IndexOf("=", PWDStart)) + 1
             PWDEnd = (connectString.IndexOf(";", PWDStart)) - PWDStart
-            If PWDEnd < 1 Then
+            If PWDEnd < 0 Then
                 PWDStart = connectString.IndexOf("Pwd")
                 PWDStart = (connectString.IndexOf("=", PWDStart)) + 1
                 PWDEnd = connectString.Length - PWDStart
