@@ -217,6 +217,7 @@ Partial Public Class CalroZo
         If Not IO.File.Exists(g_strINIFilePath) Then
             EventLog1.WriteEntry("You have a missing WELVATO.INI file. WELVATO Database Scanner cannot start properly until this is resolved Path = " & g_strINIFilePath)
             Me.Stop()
+            Exit Sub
         End If
         GetINISettings()
         Try
@@ -234,6 +235,7 @@ Partial Public Class CalroZo
             Catch ex2 As Exception
                 EventLog1.WriteEntry("Error OnStart requesting the WELVATOServer NP ERROR: " & ex2.Message, EventLogEntryType.Error)
                 Me.Stop()
+                Exit Sub
             End Try
         End Try
         Try
@@ -249,6 +251,7 @@ Partial Public Class CalroZo
             If Not RunWELVATOAsService Then
                 EventLog1.WriteEntry("RunWELVATOAsService set to False, Stopping Service", EventLogEntryType.Warning)
                 Me.Stop()
+                Exit Sub
             End If
             cmd.CommandText = "select TimerShortInterval from CalroZo_Configuration"
             intScannerShortInterval = CLng(cmd.ExecuteScalar())
@@ -262,7 +265,9 @@ Partial Public Class CalroZo
             intScannerLongInterval = intScannerLongInterval * 60000
             EventLog1.WriteEntry("Long Interval set to " & CStr(intScannerLongInterval), EventLogEntryType.Information)
         Catch ex As Exception
-            EventLog1.WriteEntry("Error deleting from WELVATO_Server_messages on service start. ERROR: " & ex.Message, EventLogEntryType.Error)
+            EventLog1.WriteEntry("Error clearing WELVATO_Server_messages or reading CalroZo_Configuration on service start. ERROR: " & ex.Message, EventLogEntryType.Error)
+            Me.Stop()
+            Exit Sub
         End Try
         Try
             ' The Timer3 work gets its own connection. A SqlConnection cannot serve commands from
@@ -279,6 +284,7 @@ Partial Public Class CalroZo
             Catch ex2 As Exception
                 EventLog1.WriteEntry("Error OnStart requesting the WELVATOServer NP ERROR: " & ex2.Message, EventLogEntryType.Error)
                 Me.Stop()
+                Exit Sub
             End Try
         End Try
         Load_Variables()
@@ -345,6 +351,7 @@ Partial Public Class CalroZo
                 blninprocess = False
             End If
         Catch ex As Exception
+            blninprocess = False
             EventLog1.WriteEntry("Problem executing Timer1_Elapsed Sub ERROR:" & ex.Message, EventLogEntryType.Error)
         End Try
     End Sub
@@ -365,6 +372,7 @@ Partial Public Class CalroZo
                 T3_blninprocess = False
             End If
         Catch ex As Exception
+            T3_blninprocess = False
             EventLog3.WriteEntry("Problem executing Timer3_Elapsed Sub ERROR:" & ex.Message, EventLogEntryType.Error)
         End Try
     End Sub
