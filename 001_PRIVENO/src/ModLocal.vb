@@ -385,7 +385,7 @@ Partial Module ModLocal
             valueLength = connectString.IndexOf(";", position) - position
 
             ' the user name is the last value, just take the rest of the string
-            If valueLength < 1 Then
+            If valueLength < 0 Then
 
                 position = connectString.IndexOf("User")
                 position = connectString.IndexOf("=", position) + 1
@@ -416,7 +416,7 @@ Partial Module ModLocal
             valueLength = connectString.IndexOf(";", position) - position
 
             ' the password is the last value, just take the rest of the string
-            If valueLength < 1 Then
+            If valueLength < 0 Then
 
                 position = connectString.IndexOf("Pwd")
                 position = connectString.IndexOf("=", position) + 1
