@@ -78,6 +78,10 @@ Public Class WelvatoSQLMonitor
     Dim DoCounter8 As Boolean
     Dim DoCounter9 As Boolean
     Dim DoCounter10 As Boolean
+    ''' <summary>
+    ''' Set at the end of LoadCounters once the counters are bound to a known server version.
+    ''' </summary>
+    Dim CountersLoaded As Boolean
 
     ''' <summary>
     ''' Releases the nine performance counters and the chart when the form closes.
@@ -107,6 +111,7 @@ Public Class WelvatoSQLMonitor
         ' LoadCounters must run before the timer starts, because the first tick writes into series
         ' points whose length LoadCounters sets.
         LoadCounters()
+        If Not CountersLoaded Then Exit Sub
         MaxAxisY = 100
         Counter1 = 0
         Counter2 = 1
@@ -839,7 +844,7 @@ Public Class WelvatoSQLMonitor
                                          "An instruction is the basic unit of execution in a processor, " & vbCrLf & _
                                          "and a thread is the object that executes instructions. Every " & vbCrLf & _
                                          "running process has at least one thread.")
-        ElseIf CurrentSQLVer = "2005" Or "2008" Or "2012" Or "2014" Then
+        ElseIf CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
             ' Slots 5 to 7 read different counters than in the 2000 branch (batch requests,
             ' transactions, compilations), so the chart labels and text labels below follow
             ' whichever branch ran.
@@ -919,6 +924,7 @@ Public Class WelvatoSQLMonitor
         Else
             MsgBox("Unable to determine the SQL Version please check the INI File. ", MsgBoxStyle.OkOnly, "Error")
             Me.Close()
+            Exit Sub
         End If
 
         ' Points are cleared before the length is set, so each series starts with empty slots
@@ -1014,7 +1020,7 @@ Public Class WelvatoSQLMonitor
         LblAvg9.Text = PerfCnt9.CounterName
         TxtAvg9.Text = 0
         ChartSQLUse.ChartGroups(0).ChartData.SeriesList(8).LegendEntry = True
-
+        CountersLoaded = True
 
     End Sub
 
