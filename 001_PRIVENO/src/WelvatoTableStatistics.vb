@@ -321,6 +321,8 @@ Public Class WelvatoTableStatistics
                 DA.Fill(DS, "TblStats")
             Catch ex As Exception
                 MessageBox.Show("ERROR: Procedure WELVATO_Get_Table_Statistics Failed" & vbCrLf & ex.Message.ToString, "Query Failed", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Cursor.Current = Cursors.Default
+                Exit Sub
             End Try
             GrdTblStats.DataSource = DS.Tables("TblStats")
             ' These indexes follow the SELECT column order: 0 Table, 1 Index, 3 Index Type, 6 AVG
