@@ -120,7 +120,11 @@ Partial Public Class CalroZo
                             ' The server is skipped only when both attempts fail, and both errors
                             ' are logged.
                             Try
-                                tmpWelvatoConnect.ConnectionString = "Provider=SQLOLEDB;Network Library=dbnmpntw;OLE DB Services = -2;Initial Catalog=msdb;Connect Timeout=" & ConTimeOut & ";Integrated Security=SSPI;Data Source=" & ServerName
+                                If T3_AlternateConnection <> "" Then
+                                    tmpWelvatoConnect.ConnectionString = "Provider=SQLOLEDB;Network Library=dbnmpntw;OLE DB Services = -2;Initial Catalog=msdb;Connect Timeout=" & ConTimeOut & ";Persist Security Info = False;Data Source=" & ServerName & ";User ID = " & T3_AltUser & ";Password = " & T3_AltPwd
+                                Else
+                                    tmpWelvatoConnect.ConnectionString = "Provider=SQLOLEDB;Network Library=dbnmpntw;OLE DB Services = -2;Initial Catalog=msdb;Connect Timeout=" & ConTimeOut & ";Integrated Security=SSPI;Data Source=" & ServerName
+                                End If
                                 tmpWelvatoConnect.Open()
                             Catch ex2 As Exception
                                 EventLog3.WriteEntry("There was a problem extracting failed history records while accessing server: " & _
@@ -182,7 +186,6 @@ Partial Public Class CalroZo
                         End Using
 
                         SrcFilterTbl.Close()
-                        TmpConnect.Close()
                         SQLFilterCN.Close()
 
 
@@ -236,6 +239,7 @@ Partial Public Class CalroZo
                         adh = New OleDbDataAdapter(SQL, tmpWelvatoConnect)
                         ds = New DataSet()
                         adh.Fill(ds, "HistoryRecords")
+                        TmpConnect.Close()
                         dv = New DataView(ds.Tables("HistoryRecords"))
                         MsgInsertCmd.Connection = WelvatoConnect
                         For rowIdx = 0 To dv.Count - 1
@@ -292,6 +296,7 @@ NextServer:
             WelvatoConnect.Close()
         Catch ex As Exception
             EventLog3.WriteEntry("There was a problem extracting failed history records error: " & ex.Message, EventLogEntryType.Error)
+            WelvatoConnect.Close()
         End Try
     End Sub
 
@@ -431,9 +436,9 @@ NextServer:
         ' Send an email if enabled by the service.
         Try
             Using msg As New MailMessage(strFrom, strRecipients, mailSubject, mailbody)
-                Dim mClient As New SmtpClient(strEmailServer)
+                Using mClient As New SmtpClient(strEmailServer)
                 ' With neither a user nor a port configured, the mail goes out with default
-                ' credentials. Exit Sub still disposes msg because it leaves the Using block.
+                ' credentials. Exit Sub still disposes msg and mClient because it leaves the Using blocks.
                 If strEmailUser = "" And strEmailPort = "" Then
                     mClient.UseDefaultCredentials = True
                     mClient.Send(msg)
@@ -451,6 +456,7 @@ NextServer:
                 End If
 
                 mClient.Send(msg)
+                End Using
             End Using
         Catch exfe As System.FormatException
             EventLog1.WriteEntry("Formatting Exception with email " & exfe.Message, EventLogEntryType.Error)
