@@ -245,6 +245,7 @@ Partial Public Class WELVATO_PerfHist
                 Try
                     T1_ReaderCN.ConnectionString = "Data Source=" & T1_WELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 1500"
                     T1_ReaderCN.Open()
+                    T1_ReaderSQLCmd.Connection = T1_ReaderCN
 
                 Catch ex As Exception
                     EventLog1.WriteEntry("WELVATO database connection T1_ReaderCN did not open. Service will stop ERROR:" & ex.Message, EventLogEntryType.Error)
