@@ -100,12 +100,14 @@ Public Class DBStatsTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub TheCubeMonitorOfAVersionItHasNoCountersForClosesWithoutStartingItsTimer()
-        SetGlobals("CurrentDB", "127.0.0.1", "CurrentInstance", "NA", "CurrentSQLVer", "2017", "strSkin", "Default")
+    <Theory>
+    <InlineData(GetType(WelvatoCubeMonitor), "2017")>
+    <InlineData(GetType(WelvatoSQLMonitor), "2O17")>
+    Public Sub AMonitorOfAVersionItHasNoCountersForClosesWithoutStartingItsTimer(ByVal monitor As Type, ByVal version As String)
+        SetGlobals("CurrentDB", "127.0.0.1", "CurrentInstance", "NA", "CurrentSQLVer", version, "strSkin", "Default")
         Dim boxes As List(Of Form) = WithDialogs("MessageBoxForm",
                                                  Sub()
-                                                     Using f As New WelvatoCubeMonitor
+                                                     Using f As Form = Activator.CreateInstance(monitor)
                                                          f.Show()
                                                          Assert.False(GetField(f, "Timer1").Enabled)
                                                      End Using

@@ -29,6 +29,33 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub WithSecondChanceAServerDownOnTwoPassesIsFailedThoughAServerWhoseNameStartsItsNameIsUp()
+        Dim up As String = StandIn()
+        Dim ini As String = WriteIni(Path.GetTempFileName(), "127.0.0.1," & ClosedPort(), ClosedPort(), up & "0", up)
+        File.WriteAllText(ini, File.ReadAllText(ini).Replace("SecondChance=N", "SecondChance=Y"))
+        Dim svc As New CalroZo.CalroZo
+        CType(GetField(svc, "EventLog1"), EventLog).Source = "WELVATO Database Scanner"
+        SetField(svc, "g_strINIFilePath", ini)
+        CallPrivate(svc, "GetINISettings")
+        SetField(svc, "T2_ProblemServers", "")
+        CallPrivate(svc, "GetDBStatus")
+        CallPrivate(svc, "GetDBStatus")
+        Assert.Equal("Failed", GetField(CType(GetField(svc, "strArray"), Array).GetValue(0), "CNError"))
+    End Sub
+
+    <Fact>
+    Public Sub AScanPassThatThrowsLeavesTheNextPassFreeToRun()
+        Dim svc As New CalroZo.CalroZo
+        CType(GetField(svc, "EventLog1"), EventLog).Source = "WELVATO Database Scanner"
+        CType(GetField(svc, "EventLog3"), EventLog).Source = "WELVATO Database Scanner"
+        ' Before OnStart the timers are not made, so setting their interval throws.
+        CallPrivate(svc, "Timer1_Elapsed", Nothing, Nothing)
+        CallPrivate(svc, "Timer3_Elapsed", Nothing, Nothing)
+        Assert.False(GetField(svc, "blninprocess"))
+        Assert.False(GetField(svc, "T3_blninprocess"))
+    End Sub
+
+    <Fact>
     Public Sub AServerThatCalroZoFindsDownIsTheMessageTheMainWindowInServiceModeShows()
         Dim down As String = "127.0.0.1," & ClosedPort()
         Dim ini As String = WriteIni(Path.GetTempFileName(), StandIn(), ClosedPort(), down)
