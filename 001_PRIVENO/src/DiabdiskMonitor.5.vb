@@ -110,19 +110,7 @@ Partial Public Class DiabdiskMonitor
 
     Private Sub DiabdiskMonitor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Timer1.Enabled = False
-        PerfCnt0.Dispose()
-        PerfCnt1.Dispose()
-        PerfCnt2.Dispose()
-        PerfCnt3.Dispose()
-        PerfCnt4.Dispose()
-        PerfCnt5.Dispose()
-        PerfCnt6.Dispose()
-        PerfCnt7.Dispose()
-        PerfCnt8.Dispose()
-        PerfCnt9.Dispose()
-        PerfCnt10.Dispose()
-        PerfCnt11.Dispose()
-        PerfCnt12.Dispose()
+        DisposeCounters({PerfCnt0, PerfCnt1, PerfCnt2, PerfCnt3, PerfCnt4, PerfCnt5, PerfCnt6, PerfCnt7, PerfCnt8, PerfCnt9, PerfCnt10, PerfCnt11, PerfCnt12})
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
