@@ -1,6 +1,7 @@
 -- The WELVATO database for the SQL Server stand-in (SQLite): the tables the suite's SqlClient
 -- statements use, their columns as the program's own CREATE TABLE statements make them
--- (001_PRIVENO/src/ModLocal.2.vb to ModLocal.4.vb), and the rows that creation inserts.
+-- (001_PRIVENO/src/ModLocal.CreateTables.vb, ModLocal.CreateHistoryAndServerTables.vb and
+-- ModLocal.CreateDatabaseTablesAndFunctions.vb), and the rows that creation inserts.
 CREATE TABLE CalroZo_Configuration (
     TimerShortInterval int NULL, TimerLongInterval int NULL, RunWELVATOAsService bit NULL);
 INSERT INTO CalroZo_Configuration (TimerShortInterval, TimerLongInterval, RunWELVATOAsService) VALUES (2, 10, 0);
