@@ -186,7 +186,7 @@ Public Class PerfHistConfigTests
         SetGlobals("strWELVATOServer", StandIn())
         Dim cn As SqlConnection = WelvatoConnection()
         cn.Open()
-        ' Rows as the collector's T2 inserts them (WELVATO_PerfHist.2.vb): one query collected twice, another once.
+        ' Rows as the collector's T2 inserts them (WELVATO_PerfHist.Timers.vb): one query collected twice, another once.
         Dim ins As New SqlCommand("insert into WELVATO_Perfmon_Query_Impact_History (impact,last_logical_read, last_logical_write,last_worker_time,last_elapsed_time,sql_text,insertDate,Database_Name,server_name,last_execute_date)  values (@impact,@last_logical_read,@last_logical_write,@last_worker_time,@last_elapsed_time,@sql_text,@insertDate,@Database_Name,@server_name,@last_execute_date)", cn)
         Dim names() As String = {"@impact", "@last_logical_read", "@last_logical_write", "@last_worker_time", "@last_elapsed_time", "@sql_text", "@insertDate", "@Database_Name", "@server_name", "@last_execute_date"}
         For Each v As Object() In {New Object() {300, 300, 0, 600, 700, "select a" & vbLf & "from t", Now.AddMinutes(-20), "master", "SQLQH", Now.AddMinutes(-21)},
