@@ -1,6 +1,6 @@
 -- The WELVATO database for the SQL Server stand-in (SQLite): the tables the suite's SqlClient
 -- statements use, their columns as the program's own CREATE TABLE statements make them
--- (001_PRIVENO/src/ModLocal.CreateTables.vb, ModLocal.CreateHistoryAndServerTables.vb and
+-- (PRIVENO/src/ModLocal.CreateTables.vb, ModLocal.CreateHistoryAndServerTables.vb and
 -- ModLocal.CreateDatabaseTablesAndFunctions.vb), and the rows that creation inserts.
 CREATE TABLE CalroZo_Configuration (
     TimerShortInterval int NULL, TimerLongInterval int NULL, RunWELVATOAsService bit NULL);

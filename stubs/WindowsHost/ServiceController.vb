@@ -43,7 +43,7 @@ Namespace System.ServiceProcess
         ''' <summary>The exe of one of the suite's services: its place in the build under the folder, above the program's own, that holds the suite's parts; Nothing when it isn't there.</summary>
         Private Shared Function Find(ByVal name As String) As String
             Dim dir As String = Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory)
-            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir, "002_CalroZo"))
+            Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir, "CalroZo"))
                 dir = Path.GetDirectoryName(dir)
             Loop
             If dir Is Nothing OrElse Not Installed.ContainsKey(name) OrElse Not File.Exists(Path.Combine(dir, Installed(name))) Then Return Nothing
@@ -51,8 +51,8 @@ Namespace System.ServiceProcess
         End Function
 
         Private Shared ReadOnly Installed As New Dictionary(Of String, String) From {
-            {"WELVATO Database Scanner", "002_CalroZo/src/bin/Debug/net48/CalroZo.exe"},
-            {"WELVATO History Collector", "003_WELVATOServicePerfHist/src/bin/Debug/net48/WELVATOServicePerfHist.exe"}}
+            {"WELVATO Database Scanner", "CalroZo/src/bin/Debug/net48/CalroZo.exe"},
+            {"WELVATO History Collector", "WELVATOServicePerfHist/src/bin/Debug/net48/WELVATOServicePerfHist.exe"}}
 
         ''' <summary>Where the logon account given by Win32_Service.Change is kept: beside the service's exe.</summary>
         Friend ReadOnly Property AccountFile As String
