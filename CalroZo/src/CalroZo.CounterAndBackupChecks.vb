@@ -343,8 +343,7 @@ Partial Public Class CalroZo
         ' The cutoff seven days back becomes a yyyyMMdd integer, so numeric order matches date
         ' order when compared with run_date.
         myDate = DateAdd(DateInterval.Day, -7, Now)
-        Dim XcnckStr As String = myDate.ToString("yyyyMMdd")
-        Dim XCnk As Integer = CInt(XcnckStr)
+        Dim AcceptableDateInt As Integer = CInt(myDate.ToString("yyyyMMdd"))
         ' Only a Closed connection is reopened. If both the default and the named-pipe attempt
         ' fail, the query below fails and JobError is set to Failed.
         If T2DIABCN.State = ConnectionState.Closed Then
@@ -364,7 +363,7 @@ Partial Public Class CalroZo
         End If
         Try
             cmd.Connection = T2DIABCN
-            cmd.CommandText = "select count(*) from WELVATO_FailedJobsHistory where ServerName = @ServerName and resolved = 0 and run_date >= " & XCnk
+            cmd.CommandText = "select count(*) from WELVATO_FailedJobsHistory where ServerName = @ServerName and resolved = 0 and run_date >= " & AcceptableDateInt
             ' A Nothing server name is sent as an empty string.
             cmd.Parameters.AddWithValue("@ServerName", If(CurrentServer, ""))
             rtn = cmd.ExecuteScalar

@@ -461,8 +461,8 @@ Partial Public Class CalroZo
     ''' throws, it returns the default 0.
     ''' </summary>
     Private Function CheckDriveAccessTime() As Int64
-        Dim DiskTransfers As Int64
-        DiskTransfers = 0
+        Dim AccessTimeMs As Int64
+        AccessTimeMs = 0
         Try
             Dim pc As PerformanceCounter
             pc = New PerformanceCounter()
@@ -472,18 +472,18 @@ Partial Public Class CalroZo
             pc.InstanceName = "_Total"
             ' The counter gives seconds, so it is scaled to milliseconds and rounded into an
             ' Int64. For example, 0.008 s gives 8 ms.
-            DiskTransfers = pc.NextValue() * 1000
+            AccessTimeMs = pc.NextValue() * 1000
 
-            If DiskTransfers = 0 Then
-                DiskTransfers = pc.NextValue() * 1000
-                If DiskTransfers = 0 Then
+            If AccessTimeMs = 0 Then
+                AccessTimeMs = pc.NextValue() * 1000
+                If AccessTimeMs = 0 Then
                     System.Threading.Thread.Sleep(1000)
-                    DiskTransfers = pc.NextValue() * 1000
+                    AccessTimeMs = pc.NextValue() * 1000
                 End If
             End If
 
-            CheckDriveAccessTime = DiskTransfers
-            DriveAccessTimeReturned = DiskTransfers
+            CheckDriveAccessTime = AccessTimeMs
+            DriveAccessTimeReturned = AccessTimeMs
 
         Catch ex As Exception
             EventLog1.WriteEntry("Unable to Load Drive Access time Counter Server = " & CurrentServer & " ERROR:" & ex.Message, EventLogEntryType.Error)

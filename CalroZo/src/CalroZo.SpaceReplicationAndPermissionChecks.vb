@@ -274,7 +274,7 @@ Partial Public Class CalroZo
         Dim strWhere As String
         Dim strPK As String
         Dim strFields As String
-        Dim strSrcSrvr As String
+        Dim strAllowedVariance As String
         Dim mySQLstring As String
         Dim accessCN As OleDb.OleDbConnection
         T3_msg_back = ""
@@ -321,7 +321,7 @@ Partial Public Class CalroZo
                                             ' We found our END marker, so get the allowed variance from the PREVIOUS postition to this one
                                             ' The length = current position - previous position (we already found the next position)
                                             intLength = intPosition - intNameID
-                                            strSrcSrvr = Mid$(strArticles, intNameID, intLength)
+                                            strAllowedVariance = Mid$(strArticles, intNameID, intLength)
                                             intNameID = intPosition + 1
                                             CN_SQL_WELVATODatabase = New SqlConnection
                                             ' A nonblank T3_AlternateConnection switches the
@@ -367,12 +367,12 @@ Partial Public Class CalroZo
                                             CN_SQL_WELVATODatabase.Close()
 
                                             ArticleVariance = Math.Abs(Source_ArticleCnt - Dest_ArticleCnt)
-                                            ' strSrcSrvr holds the allowed variance and is
-                                            ' converted to a number here. Equality counts as a
+                                            ' The allowed variance is converted to a number
+                                            ' here. Equality counts as a
                                             ' failure: 1000 rows against 990 with an allowed
                                             ' variance of 10 fails. A non-numeric value raises an
                                             ' exception, which the handlers below catch.
-                                            If ArticleVariance >= strSrcSrvr Then 'compare to the variance allowed 
+                                            If ArticleVariance >= strAllowedVariance Then 'compare to the variance allowed 
                                                 ReplError = "Failed"
                                                 T3_msg_back = "Replication is out of Sync. "
                                                 Exit Sub

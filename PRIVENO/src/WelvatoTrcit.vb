@@ -1112,7 +1112,7 @@ Public Class WelvatoTrcit
             Exit Sub
         End Try
 
-        Dim strTraceAliveCHK As String
+        Dim strOAFileDelete As String
 
 
         Dim CheckOADelete As Long
@@ -1123,7 +1123,7 @@ Public Class WelvatoTrcit
                 ' and 0 on success. The "*.trc" wildcard removes the base file and its rollover
                 ' file together. Any nonzero result falls back to xp_cmdshell del, which removes
                 ' only the base file.
-                strTraceAliveCHK = "declare @FS int, @HR int, @ERR int execute @HR = sp_OACreate 'Scripting.FileSystemObject', @FS OUT; " & _
+                strOAFileDelete = "declare @FS int, @HR int, @ERR int execute @HR = sp_OACreate 'Scripting.FileSystemObject', @FS OUT; " & _
                       " set @ERR = @@ERROR if (@ERR <> 0 or @HR <> 0) goto error; " & _
                       " execute @HR = sp_OAMethod @FS, 'DeleteFile', NULL, '" & Replace(strTraceFilePath, "'", "''") & "*.trc'; " & _
                       " set @ERR = @@ERROR if (@ERR <> 0 or @HR <> 0) goto error; " & _
@@ -1134,7 +1134,7 @@ Public Class WelvatoTrcit
                       " Else select @ERR;   "
                 cmd = New SqlCommand
                 cmd.Connection = TRCN
-                cmd.CommandText = strTraceAliveCHK
+                cmd.CommandText = strOAFileDelete
                 CheckOADelete = cmd.ExecuteScalar
 
                 If CheckOADelete <> 0 Then
@@ -1359,14 +1359,14 @@ Public Class WelvatoTrcit
             Exit Sub
         End Try
 
-        Dim strTraceAliveCHK As String
+        Dim strOAFileDelete As String
 
 
         Dim CheckOADelete As Long
         ' Version without shellcmd  
         Try
             If blnTraceAlive = True Then
-                strTraceAliveCHK = "declare @FS int, @HR int, @ERR int execute @HR = sp_OACreate 'Scripting.FileSystemObject', @FS OUT; " & _
+                strOAFileDelete = "declare @FS int, @HR int, @ERR int execute @HR = sp_OACreate 'Scripting.FileSystemObject', @FS OUT; " & _
                       " set @ERR = @@ERROR if (@ERR <> 0 or @HR <> 0) goto error; " & _
                       " execute @HR = sp_OAMethod @FS, 'DeleteFile', NULL, '" & Replace(strTraceFilePath, "'", "''") & ".trc'; " & _
                       " set @ERR = @@ERROR if (@ERR <> 0 or @HR <> 0) goto error; " & _
@@ -1377,7 +1377,7 @@ Public Class WelvatoTrcit
                       " Else select @ERR;   "
                 cmd = New SqlCommand
                 cmd.Connection = TRCN
-                cmd.CommandText = strTraceAliveCHK
+                cmd.CommandText = strOAFileDelete
                 CheckOADelete = cmd.ExecuteScalar
 
                 If CheckOADelete <> 0 Then

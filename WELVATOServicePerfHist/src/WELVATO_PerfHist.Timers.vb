@@ -385,7 +385,7 @@ Partial Public Class WELVATO_PerfHist
 
         Dim connection As String
         Dim QueryArrayCnt As Int16
-        Dim impact As String
+        Dim sqlText As String
         connection = Nothing
         ' Room for 501 rows of 12 columns. At most 10 rows per server covers 50 servers. Only
         ' columns 0 to 9 are used.
@@ -516,14 +516,14 @@ Partial Public Class WELVATO_PerfHist
                 If objList(j, 5) = "" Then
                     Exit For
                 End If
-                impact = CStr(objList(j, 5))
-                Dim impactLength As Integer = impact.Length()
+                sqlText = CStr(objList(j, 5))
+                Dim sqlTextLength As Integer = sqlText.Length()
                 ' Caps the text at 7999 characters: a 12000-character statement keeps its first
                 ' 7999.
-                If impactLength > 7999 Then
-                    impactLength = 7999
+                If sqlTextLength > 7999 Then
+                    sqlTextLength = 7999
                 End If
-                impact = impact.Substring(0, impactLength)
+                sqlText = sqlText.Substring(0, sqlTextLength)
 
                 ' varchar(8000)
                 T2_ReaderSQLCmd.Parameters.Clear()
@@ -539,7 +539,7 @@ Partial Public Class WELVATO_PerfHist
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@last_logical_write", objList(j, 2))
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@last_worker_time", objList(j, 3))
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@last_elapsed_time", objList(j, 4))
-                T2_ReaderSQLCmd.Parameters.AddWithValue("@sql_text", impact)
+                T2_ReaderSQLCmd.Parameters.AddWithValue("@sql_text", sqlText)
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@insertDate", T2_CurrentTime)
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@Database_Name", objList(j, 7))
                 T2_ReaderSQLCmd.Parameters.AddWithValue("@server_name", objList(j, 8))
