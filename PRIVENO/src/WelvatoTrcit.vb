@@ -907,8 +907,8 @@ Public Class WelvatoTrcit
         sqlParamTraceIN = New SqlParameter("@TraceID", SqlDbType.Int)
         sqlParam2TraceIN = New SqlParameter("@TraceID", SqlDbType.Int)
 
-        sqlParamColIDIN = New SqlParameter("@columid", SqlDbType.Int)
-        sqlParam2ColIDIN = New SqlParameter("@columid", SqlDbType.Int)
+        sqlParamColIDIN = New SqlParameter("@columnid", SqlDbType.Int)
+        sqlParam2ColIDIN = New SqlParameter("@columnid", SqlDbType.Int)
 
         sqlParamLogOpIN = New SqlParameter("@logical_operator", SqlDbType.Int)
         sqlParam2LogOpIN = New SqlParameter("@logical_operator", SqlDbType.Int)
