@@ -41,7 +41,7 @@ Partial Public Class DIABSQLCodeCheck
 
             Dim n As Integer
             Dim TempText As Char
-            Dim InnerSelectEnd As Integer
+            Dim InnerSelectStart As Integer
             Dim CloseParenPos As Integer
             Dim TblStart As Integer
             Dim IsSelectFound As Boolean
@@ -118,7 +118,7 @@ Partial Public Class DIABSQLCodeCheck
                             ' A sub-select is recognised when SELECT follows the parenthesis
                             ' directly or after one character, as in "(SELECT" or "( SELECT".
                             If TempText = "(" And (rdr.ToUpper().Substring(n + 1, 6) = "SELECT" Or rdr.ToUpper().Substring(n + 2, 6) = "SELECT") Then
-                                InnerSelectEnd = n
+                                InnerSelectStart = n
                                 passthru = 0
                                 ' passthru counts open parentheses, so the loop stops at the
                                 ' parenthesis that closes the sub-select. For "(SELECT (1) FROM b)
@@ -144,7 +144,7 @@ Partial Public Class DIABSQLCodeCheck
                                     ' at position 0, CloseParenPos is 16 and the text is "(SELECT
                                     ' a FROM b". The line number given is the line of the closing
                                     ' parenthesis.
-                                    InnerSelectText = rdr.Substring(InnerSelectEnd, CloseParenPos - InnerSelectEnd)
+                                    InnerSelectText = rdr.Substring(InnerSelectStart, CloseParenPos - InnerSelectStart)
                                     n = CloseParenPos
                                     InnerSelect(InnerSelectText, StartLNNO)
                                 End If

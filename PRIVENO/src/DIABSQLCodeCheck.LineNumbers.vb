@@ -142,10 +142,10 @@ Partial Public Class DIABSQLCodeCheck
             Try
                 Dim ThisIsWrongStartSearch As Integer
                 Dim CommentStartSearch As Integer
-                Dim TableCount As Integer
+                Dim SelectCount As Integer
                 Dim CommentSearchPatterm As Integer
                 Dim LineNumber As Integer
-                TableCount = 0
+                SelectCount = 0
                 ' Counts whole-word SELECTs from StartSearch, skipping line and block comments,
                 ' and stops at the StatementCount-th. ThisIsWrongStartSearch then holds its
                 ' position, or the last one found if there are fewer.
@@ -171,9 +171,9 @@ Partial Public Class DIABSQLCodeCheck
                             Chk_Alpha_Back = InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZ_0123456789", ScanText.Substring(CommentStartSearch + 6, 1).ToUpper)
                         End If
                         If Chk_Alpha_Front = 0 And Chk_Alpha_Back = 0 Then
-                            TableCount = TableCount + 1
+                            SelectCount = SelectCount + 1
                             ThisIsWrongStartSearch = CommentStartSearch
-                            If TableCount >= StatementCount Then 'We have a possible hit needs to be checked though
+                            If SelectCount >= StatementCount Then 'We have a possible hit needs to be checked though
                                 Exit For 'It is likely not the right search start
                             End If
                         End If
@@ -237,7 +237,7 @@ Partial Public Class DIABSQLCodeCheck
                             CommentCount = 0
                             CommentPos = 0
                             StatementCount = StatementCount + 1
-                            If StatementCount > TableCount + 1 Then
+                            If StatementCount > SelectCount + 1 Then
                                 Exit Function 'We passed the end of statement Don't look further
                             End If
                             Exit For

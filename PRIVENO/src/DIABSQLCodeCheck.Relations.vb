@@ -20,7 +20,7 @@ Partial Public Class DIABSQLCodeCheck
     Private Sub CompareRelations()
         'This compares the right variables with the left variables. 
         Try
-            Dim VBBottom As Integer
+            Dim LineNumber As Integer
             Dim Position As Integer
             Dim RightParenPosition As Integer
             Dim ii As Integer = 0
@@ -46,8 +46,8 @@ Partial Public Class DIABSQLCodeCheck
                 RightTable = ""
                 RightAlias = ""
                 RightColumnType = ""
-                VBBottom = Joined_Columns_Array(ii, 2)
-                LblStatus.Text = "Comparing Relations at Line Number: " & VBBottom
+                LineNumber = Joined_Columns_Array(ii, 2)
+                LblStatus.Text = "Comparing Relations at Line Number: " & LineNumber
                 Me.Refresh()
 
                 If LeftColumn.IndexOf("(") = 0 Then
@@ -96,7 +96,7 @@ Partial Public Class DIABSQLCodeCheck
                 Position = LeftColumn.IndexOf(".")
                 If Position <> -1 Then
                     Position = LeftColumn.IndexOf(".")
-                    LeftTable = Find_Table_using_Alias(LeftColumn, VBBottom)
+                    LeftTable = Find_Table_using_Alias(LeftColumn, LineNumber)
                     LeftColumn = LeftColumn.Substring(Position + 1)
                     LeftColumnType = Find_Col_Type_using_table_and_column(LeftColumn, LeftTable)
                 End If
@@ -104,7 +104,7 @@ Partial Public Class DIABSQLCodeCheck
                     'The following will try to find the type when the column is a variable from a select.
                     Position = LeftColumn.IndexOf("@")
                     If Position <> -1 Then
-                        LeftColumnType = Find_Col_Type_as_variable(LeftColumn, VBBottom)
+                        LeftColumnType = Find_Col_Type_as_variable(LeftColumn, LineNumber)
                         If LeftColumnType = "" Then
                             ' "NF" marks a variable whose type could not be resolved. It
                             ' suppresses the mismatch message.
@@ -114,7 +114,7 @@ Partial Public Class DIABSQLCodeCheck
                 End If
                 If LeftColumnType = "" Then
                     'The following will try to find the type when the column is a variable from the table list.
-                    LeftColumnType = Find_Col_Type_using_nearest_Table(VBBottom, LeftColumn)
+                    LeftColumnType = Find_Col_Type_using_nearest_Table(LineNumber, LeftColumn)
                     ' TableName is read straight after the lookup, which relies on that call
                     ' leaving the matched table there.
                     LeftTable = TableName
@@ -142,7 +142,7 @@ SkipLeftColumn:
                 Position = RightColumn.IndexOf(".")
                 If Position <> -1 Then
                     Position = RightColumn.IndexOf(".")
-                    RightTable = Find_Table_using_Alias(RightColumn, VBBottom)
+                    RightTable = Find_Table_using_Alias(RightColumn, LineNumber)
                     RightColumn = RightColumn.Substring(Position + 1)
                     RightColumnType = Find_Col_Type_using_table_and_column(RightColumn, RightTable)
                 End If
@@ -150,7 +150,7 @@ SkipLeftColumn:
                     'The following will try to find the type when the column is a variable from a select.
                     Position = RightColumn.IndexOf("@")
                     If Position <> -1 Then
-                        RightColumnType = Find_Col_Type_as_variable(RightColumn, VBBottom)
+                        RightColumnType = Find_Col_Type_as_variable(RightColumn, LineNumber)
                         If RightColumnType = "" Then
                             RightColumnType = "NF"
                         End If
@@ -158,7 +158,7 @@ SkipLeftColumn:
                 End If
                 If RightColumnType = "" Then
                     'The following will try to find the type when the column is a variable from the table list.
-                    RightColumnType = Find_Col_Type_using_nearest_Table(VBBottom, RightColumn)
+                    RightColumnType = Find_Col_Type_using_nearest_Table(LineNumber, RightColumn)
                     RightTable = TableName
                 End If
                 If RightColumnType = "" Then
@@ -177,8 +177,8 @@ SkipRightColum:
                     If (LeftColumnType = "BIT" And RightColumnType = "NUMERIC") Or (LeftColumnType = "NUMERIC" And RightColumnType = "BIT") Then
                         GoTo nextrecord
                     End If
-                    HiLightLineNumber(VBBottom, "Yellow")
-                    dtTextBox.Rows.Add(VBBottom, "Left Variable: " & LeftTable & "." & LeftColumn & " TYPE= " & LeftColumnType & ControlChars.CrLf _
+                    HiLightLineNumber(LineNumber, "Yellow")
+                    dtTextBox.Rows.Add(LineNumber, "Left Variable: " & LeftTable & "." & LeftColumn & " TYPE= " & LeftColumnType & ControlChars.CrLf _
                                   & "may not equal Right Variable: " & RightTable & "." & RightColumn & " TYPE= " & RightColumnType & ControlChars.CrLf _
                                   & "Please double check the datatypes. Unmatched data types can cause " _
                                   & ControlChars.CrLf & "indexes to be ignored, and extra work converting the data." & ControlChars.CrLf & ControlChars.CrLf)
@@ -256,12 +256,12 @@ SkipRightColum:
                     'Next find indexes when left or right column is not part of temp table or database.
                     If isOneColumn = False Then
                         If LeftTable <> "" Then
-                            HiLightLineNumber(VBBottom, "Yellow")
-                            dtTextBox.Rows.Add(VBBottom, "  Column: " & LeftColumn & " in table/view:" & LeftTable & " Does not have an index. Consider adding indexes to columns " & ControlChars.CrLf &
+                            HiLightLineNumber(LineNumber, "Yellow")
+                            dtTextBox.Rows.Add(LineNumber, "  Column: " & LeftColumn & " in table/view:" & LeftTable & " Does not have an index. Consider adding indexes to columns " & ControlChars.CrLf &
                                                "That are used in comparisons. " & ControlChars.CrLf & ControlChars.CrLf)
                         Else
-                            HiLightLineNumber(VBBottom, "Yellow")
-                            dtTextBox.Rows.Add(VBBottom, "  Column: " & LeftColumn & " Does not have an index in the current database. Consider adding indexes to columns " & ControlChars.CrLf &
+                            HiLightLineNumber(LineNumber, "Yellow")
+                            dtTextBox.Rows.Add(LineNumber, "  Column: " & LeftColumn & " Does not have an index in the current database. Consider adding indexes to columns " & ControlChars.CrLf &
                                                "That are used in comparisons." & ControlChars.CrLf & ControlChars.CrLf)
                         End If
                     End If
@@ -326,12 +326,12 @@ SkipRightColum:
 
                     If isOneColumn = False Then
                         If RightTable <> "" Then
-                            HiLightLineNumber(VBBottom, "Yellow")
-                            dtTextBox.Rows.Add(VBBottom, "  Column: " & RightColumn & " in table:" & RightTable & " Does not have an index. Consider adding indexes to columns " & ControlChars.CrLf &
+                            HiLightLineNumber(LineNumber, "Yellow")
+                            dtTextBox.Rows.Add(LineNumber, "  Column: " & RightColumn & " in table:" & RightTable & " Does not have an index. Consider adding indexes to columns " & ControlChars.CrLf &
                                                "That are used in comparisons." & ControlChars.CrLf & ControlChars.CrLf)
                         Else
-                            HiLightLineNumber(VBBottom, "Yellow")
-                            dtTextBox.Rows.Add(VBBottom, "  Column: " & RightColumn & " Does not have an index in the current database. Consider adding indexes to columns " & ControlChars.CrLf &
+                            HiLightLineNumber(LineNumber, "Yellow")
+                            dtTextBox.Rows.Add(LineNumber, "  Column: " & RightColumn & " Does not have an index in the current database. Consider adding indexes to columns " & ControlChars.CrLf &
                                                "That are used in comparisons." & ControlChars.CrLf & ControlChars.CrLf)
                         End If
                     End If
@@ -499,7 +499,7 @@ nextrecord:
             Dim blnFoundComma As Boolean
             Dim blnFoundSpace As Boolean
             Dim blnStartType As Boolean
-            Dim MethodCalled As Boolean
+            Dim NameStarted As Boolean
             Dim TempTableName As String
 
             For ii = 0 To Cleantext.Length
@@ -530,7 +530,7 @@ nextrecord:
                 If Holding <> -1 Then
                     'This section will attempt to extract the name of the temp table name if a column! declaration exists.
                     TempTableName = ""
-                    MethodCalled = False
+                    NameStarted = False
                     ' For a table variable the name is read right after "DECLARE" (7 characters);
                     ' otherwise it is read after "CREATE TABLE" (12 characters).
                     If holding3 = Holding Then
@@ -545,10 +545,10 @@ nextrecord:
                         TextCharacter = Cleantext.Substring(jj, 1)
                         CharCheck = InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz1234567890@[]-._#", TextCharacter)
                         If CharCheck <> 0 Then
-                            MethodCalled = True
+                            NameStarted = True
                             TempTableName = TempTableName & TextCharacter
                         End If
-                        If CharCheck = 0 And MethodCalled = True Then Exit For
+                        If CharCheck = 0 And NameStarted = True Then Exit For
                         If TextCharacter = ControlChars.Lf Then
                             TempTableName = ""
                             Exit For

@@ -206,7 +206,7 @@ Partial Public Class DIABSQLCodeCheck
     Private Sub GetVariables()
         Try
 
-            Dim TableFound As Boolean
+            Dim InVariableName As Boolean
             Dim TypeFound As Boolean
             Dim ValidName As Boolean
             Dim ValidType As Boolean
@@ -215,7 +215,7 @@ Partial Public Class DIABSQLCodeCheck
             Dim ScanChar As Char
             Dim Start As Int32
             Dim Length As Int32
-            Dim NextSpace As Int32
+            Dim AtPos As Int32
             Dim SearchText As String
             Dim VariableStart As Int32
             Dim VariableEnd As Int32
@@ -223,7 +223,7 @@ Partial Public Class DIABSQLCodeCheck
             Dim VariableType As String
             Dim OrigFontstyle As Font
             OrigFontstyle = RichTextBox1.SelectionFont
-            TableFound = False
+            InVariableName = False
             TypeFound = False
             ValidName = False
             ValidType = False
@@ -246,13 +246,13 @@ Partial Public Class DIABSQLCodeCheck
                     CastInProgress = False
                 End If
                 If SearchText.Substring(VariableStart, 1) = "@" And Not CastInProgress Then
-                    NextSpace = SearchText.IndexOf("@", VariableStart)
-                    TableFound = True
+                    AtPos = SearchText.IndexOf("@", VariableStart)
+                    InVariableName = True
                     ' Name characters go to VariableName until a separator. The next word is kept
                     ' as the type only if it starts with a listed type name; otherwise the name is
                     ' dropped. So "@total = 0" records nothing.
-                    For VariableEnd = NextSpace To RichTextBox1.Text.Length
-                        ' Mid is 1-based while NextSpace is a 0-based index, so the first
+                    For VariableEnd = AtPos To RichTextBox1.Text.Length
+                        ' Mid is 1-based while AtPos is a 0-based index, so the first
                         ' character read is the one just before the "@". A separator there is
                         ' ignored, but a name character there would be prefixed to the variable
                         ' name.
@@ -260,30 +260,30 @@ Partial Public Class DIABSQLCodeCheck
                         ' The type ends at the first character outside this set, so "VARCHAR(50)"
                         ' is recorded as "VARCHAR".
                         CharFound = InStr("ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789=_@", ScanChar)
-                        If CharFound <> 0 And TableFound = True Then
+                        If CharFound <> 0 And InVariableName = True Then
                             ValidName = True
                             VariableName = VariableName + ScanChar
                         ElseIf CharFound <> 0 And TypeFound = True Then
                             ValidType = True
                             VariableType = VariableType + ScanChar
                         ElseIf CharFound = 0 And ValidName = True Then
-                            TableFound = False
+                            InVariableName = False
                         ElseIf CharFound = 0 And ValidType = True Then
                             Variable_Array(VariableCnt, 0) = VariableName
                             Variable_Array(VariableCnt, 1) = VariableType
                             ' The line number is taken from the offset of the "@".
-                            Variable_Array(VariableCnt, 2) = getlinenumber_Holdtext(SearchText, NextSpace)
+                            Variable_Array(VariableCnt, 2) = getlinenumber_Holdtext(SearchText, AtPos)
                             dtv.Rows.Add(New Object() {VariableName, VariableType, Variable_Array(VariableCnt, 2)})
                             VariableName = ""
                             VariableType = ""
                             VariableCnt = VariableCnt + 1
-                            TableFound = False
+                            InVariableName = False
                             TypeFound = False
                             ValidName = False
                             ValidType = False
                             Start = VariableEnd
                             Exit For
-                        ElseIf CharFound <> 0 And TableFound = False And ValidName = True Then
+                        ElseIf CharFound <> 0 And InVariableName = False And ValidName = True Then
                             If Mid(SearchText.ToUpper, VariableEnd, 3) <> "AS " Then
                                 ' This is a prefix match, so "INTEGER" is accepted through "INT".
                                 If Mid(SearchText.ToUpper, VariableEnd, 3) = "INT" Or Mid(SearchText.ToUpper, VariableEnd, 6) = "BIGINT" Or _
@@ -307,7 +307,7 @@ Partial Public Class DIABSQLCodeCheck
                                 Else
                                     VariableName = ""
                                     VariableType = ""
-                                    TableFound = False
+                                    InVariableName = False
                                     TypeFound = False
                                     ValidName = False
                                     ValidType = False
@@ -340,7 +340,7 @@ Partial Public Class DIABSQLCodeCheck
                 Dim PeriodPos2 As Int32
                 Dim dr As SqlDataReader
                 Dim ValidTable As Int32
-                Dim FoardSlashPos As Int32
+                Dim SecondPeriodPos As Int32
                 Dim TableName As String
                 RecCnt = Table_Count
                 TableName = Table_Names_Array(Table_Count, 0)
@@ -354,12 +354,12 @@ Partial Public Class DIABSQLCodeCheck
                 If PeriodPos <> -1 Then
                     PeriodPos2 = TableName.LastIndexOf(".")
                     If PeriodPos <> PeriodPos2 Then
-                        FoardSlashPos = TableName.IndexOf(".", PeriodPos + 1)
-                        If FoardSlashPos = PeriodPos2 Then
+                        SecondPeriodPos = TableName.IndexOf(".", PeriodPos + 1)
+                        If SecondPeriodPos = PeriodPos2 Then
                             DbLevel = TableName.Substring(0, PeriodPos)
                             TableName = TableName.Substring(PeriodPos2 + 1)
                         Else
-                            DbLevel = TableName.Substring(PeriodPos + 1, FoardSlashPos - PeriodPos - 1)
+                            DbLevel = TableName.Substring(PeriodPos + 1, SecondPeriodPos - PeriodPos - 1)
                             TableName = TableName.Substring(PeriodPos2 + 1)
                         End If
                     Else
@@ -432,7 +432,7 @@ Partial Public Class DIABSQLCodeCheck
                 Dim PeriodPos2 As Int32
                 Dim dr As SqlDataReader
                 Dim ValidTable As Int32
-                Dim FoardSlashPos As Int32
+                Dim SecondPeriodPos As Int32
                 Dim DbLevel As String
                 Dim TableName As String
                 RecCnt = Table_Count
@@ -442,13 +442,13 @@ Partial Public Class DIABSQLCodeCheck
                 If PeriodPos <> -1 Then
                     PeriodPos2 = TableName.LastIndexOf(".")
                     If PeriodPos <> PeriodPos2 Then
-                        FoardSlashPos = TableName.IndexOf(".", PeriodPos + 1)
-                        If FoardSlashPos = PeriodPos2 Then
+                        SecondPeriodPos = TableName.IndexOf(".", PeriodPos + 1)
+                        If SecondPeriodPos = PeriodPos2 Then
 
                             DbLevel = TableName.Substring(0, PeriodPos)
                             TableName = TableName.Substring(PeriodPos2 + 1)
                         Else
-                            DbLevel = TableName.Substring(PeriodPos + 1, FoardSlashPos - PeriodPos - 1)
+                            DbLevel = TableName.Substring(PeriodPos + 1, SecondPeriodPos - PeriodPos - 1)
                             TableName = TableName.Substring(PeriodPos2 + 1)
                         End If
                     Else
