@@ -63,11 +63,11 @@ Public Class ExecutionPlan
         Dim CostNode As Double
 
         Dim Operation As String
-        Dim LogicalOP As String
+        Dim PhysicalOp As String
         Dim Statement As String
         Dim Estimated_Total_Cost As Double, Estimated_Avg_Row_Size As Integer
         Dim Argument, Estimated_IO_Cost, Estimated_Rows, Estimated_CPU_Cost As String
-        Dim Estimated_Executions, nodetext As String
+        Dim Estimated_Executions, LogicalOp As String
         Dim Parent_Cost, Stmt_Cost, Stmt_Cost_Pct As Double
         Dim Stmt_Rows, Stmt_Executions As String
 
@@ -124,8 +124,8 @@ Public Class ExecutionPlan
             CostIni = CInt(row(1))
             nodename = row(2).ToString
             ParentID = row(3).ToString
-            LogicalOP = "  "
-            nodetext = "  "
+            PhysicalOp = "  "
+            LogicalOp = "  "
             Estimated_Rows = "0"
             Estimated_IO_Cost = "0"
             Estimated_CPU_Cost = "0"
@@ -134,8 +134,8 @@ Public Class ExecutionPlan
             Estimated_Executions = "0"
             Operation = ""
             Argument = ""
-            If IsDBNull(row(4)) = False Then LogicalOP = row(4).ToString
-            If IsDBNull(row(5)) = False Then nodetext = row(5).ToString
+            If IsDBNull(row(4)) = False Then PhysicalOp = row(4).ToString
+            If IsDBNull(row(5)) = False Then LogicalOp = row(5).ToString
             If IsDBNull(row(6)) = False Then
                 Argument = row(6).ToString
                 ' Break the argument before these keywords so the tooltip is readable; the matches
@@ -187,15 +187,15 @@ Public Class ExecutionPlan
                     CostParentPct = Math.Round((Estimated_Total_Cost / Parent_Cost) * 100)
                     ' Column 4 holds the physical operator; nested-loop steps always show both
                     ' operator names.
-                    If LogicalOP = "Nested Loops" Then
-                        nodeDesc = LogicalOP & " " & nodetext & " Cost%" & CostParentPct & "%"
+                    If PhysicalOp = "Nested Loops" Then
+                        nodeDesc = PhysicalOp & " " & LogicalOp & " Cost%" & CostParentPct & "%"
                     Else
                         Dim startIndex As Integer = Statement.IndexOf("CT:(") + 4
                         Dim endIndex As Integer = Statement.IndexOf("]),")
                         ' Show the logical operator only when it differs from the physical one.
-                        If LogicalOP <> nodetext Then
-                            nodeDesc = LogicalOP & " " & nodetext & " Cost: " & CostParentPct & "% "
-                        Else : nodeDesc = LogicalOP & " Cost: " & CostParentPct & "% "
+                        If PhysicalOp <> LogicalOp Then
+                            nodeDesc = PhysicalOp & " " & LogicalOp & " Cost: " & CostParentPct & "% "
+                        Else : nodeDesc = PhysicalOp & " Cost: " & CostParentPct & "% "
                         End If
                     End If
 
