@@ -277,7 +277,7 @@ Partial Public Class WelvatoMain
 
     End Sub
     Private Sub ChkDiskSpace2(ByVal Drive As String, ByVal MachineName As String)
-        Dim PercentFree As Long
+        Dim PercentUsed As Long
         Dim FreeSpace As Long
         Dim Disksize As Long
         Dim objWMIService As Object
@@ -291,13 +291,13 @@ Partial Public Class WelvatoMain
             For Each objItem In objItems
                 FreeSpace = objItem.FreeSpace
                 Disksize = objItem.Size
-                ' Despite its name, this holds the percentage used. For example, 20 GB free of 100
+                ' The percentage used: for example, 20 GB free of 100
                 ' GB gives 100 - 20 = 80. A zero-size disk gives NaN, CLng throws, and the error
                 ' is logged below.
-                PercentFree = CLng(100 - ((FreeSpace / Disksize) * 100))
+                PercentUsed = CLng(100 - ((FreeSpace / Disksize) * 100))
                 ' The threshold comes from the entry at LoopCnt, so LoopCnt must point at the
                 ' server being checked. A value equal to the threshold does not raise the flag.
-                If PercentFree > strArray(LoopCnt).DriveFullPercent Then
+                If PercentUsed > strArray(LoopCnt).DriveFullPercent Then
                     ' DiskSpaceError is only ever set here, never cleared, so the caller has to
                     ' reset it before each server.
                     DiskSpaceError = True

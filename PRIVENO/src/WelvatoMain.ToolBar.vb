@@ -20,11 +20,11 @@ Partial Public Class WelvatoMain
         Dim Ndx As Integer
         Dim ColRV As Boolean
 
-        Dim ArticleName As String
+        Dim CurChar As String
         Dim SaveArticleName As String
         Dim SaveDB As String
-        Dim SavePub As String
-        Dim PubName As String
+        Dim SubscriptionServer As String
+        Dim MaxTolerance As String
 
         Dim CMD1 As SqlCommand
         Dim RVInt1 As Integer
@@ -47,44 +47,44 @@ Partial Public Class WelvatoMain
         Ndx = 1  'point at the first character
 
         Do
-            ArticleName = Mid(Articles, Ndx, 1)
-            If ArticleName = "," Then
+            CurChar = Mid(Articles, Ndx, 1)
+            If CurChar = "," Then
                 CharCnt = Ndx - ListPos
                 SaveArticleName = Mid(Articles, ListPos, CharCnt)
                 ListPos = Ndx + 1
                 Do
                     Ndx = Ndx + 1
-                    ArticleName = Mid(Articles, Ndx, 1)
-                    If ArticleName = "," Then
+                    CurChar = Mid(Articles, Ndx, 1)
+                    If CurChar = "," Then
                         CharCnt = Ndx - ListPos
                         SaveDB = Mid(Articles, ListPos, CharCnt)
                         ListPos = Ndx + 1
                         Do
                             Ndx = Ndx + 1
-                            ArticleName = Mid(Articles, Ndx, 1)
-                            If ArticleName = "," Then
+                            CurChar = Mid(Articles, Ndx, 1)
+                            If CurChar = "," Then
                                 CharCnt = Ndx - ListPos
-                                SavePub = Mid(Articles, ListPos, CharCnt)
+                                SubscriptionServer = Mid(Articles, ListPos, CharCnt)
                                 ListPos = Ndx + 1
                                 Do
                                     Ndx = Ndx + 1
-                                    ArticleName = Mid(Articles, Ndx, 1)
-                                    If ArticleName = "|" Then
+                                    CurChar = Mid(Articles, Ndx, 1)
+                                    If CurChar = "|" Then
                                         Try
                                             CharCnt = Ndx - ListPos
-                                            PubName = Mid(Articles, ListPos, CharCnt)
+                                            MaxTolerance = Mid(Articles, ListPos, CharCnt)
                                             ListPos = Ndx + 1
                                             'connect to the replication Publishing master database
 
                                             CN_Subscription = New SqlConnection
                                             ' A non-empty alternate connection switches from
                                             ' Windows authentication to SQL logins using AltUser
-                                            ' and AltPwd. SavePub names the server for the
+                                            ' and AltPwd. SubscriptionServer names the server for the
                                             ' subscription side.
                                             If AlternateConnection <> "" Then
-                                                CN_Subscription.ConnectionString = "Data Source=" & SavePub & ";Initial Catalog=" & SaveDB & ";Integrated Security=False;Connect Timeout=30;User ID = " & AltUser & ";Pwd = " & AltPwd
+                                                CN_Subscription.ConnectionString = "Data Source=" & SubscriptionServer & ";Initial Catalog=" & SaveDB & ";Integrated Security=False;Connect Timeout=30;User ID = " & AltUser & ";Pwd = " & AltPwd
                                             Else
-                                                CN_Subscription.ConnectionString = "Data Source=" & SavePub & ";Initial Catalog=" & SaveDB & ";Integrated Security=True;Connect Timeout=30"
+                                                CN_Subscription.ConnectionString = "Data Source=" & SubscriptionServer & ";Initial Catalog=" & SaveDB & ";Integrated Security=True;Connect Timeout=30"
                                             End If
                                             CN_Subscription.Open()
                                             ' The same statement runs on both connections. The
@@ -113,7 +113,7 @@ Partial Public Class WelvatoMain
                                             ' 1000 and 940 rows against a threshold of 50 gives
                                             ' 60, so the result is False. A non-numeric threshold
                                             ' throws here and is only logged.
-                                            If RVDiff >= CDbl(PubName) Then
+                                            If RVDiff >= CDbl(MaxTolerance) Then
                                                 ColRV = False
                                                 ' The first article over its threshold ends the
                                                 ' whole check, so later records are never compared.
@@ -128,19 +128,19 @@ Partial Public Class WelvatoMain
                                             SendErrorLog("Article validation for replication failed for server " & CurrentDB & ". Error = " & vbCrLf & ex.Message.ToString)
                                         End Try
 
-                                        ' This leaves only the innermost loop. ArticleName is "|"
+                                        ' This leaves only the innermost loop. CurChar is "|"
                                         ' at this point, so each enclosing Loop Until also ends
                                         ' and scanning resumes after the "|".
                                         Exit Do   ''exit the do to the next character
                                     End If
 
-                                Loop Until ArticleName = "|"
+                                Loop Until CurChar = "|"
 
                             End If
-                        Loop Until ArticleName = "|"
+                        Loop Until CurChar = "|"
 
                     End If
-                Loop Until ArticleName = "|"
+                Loop Until CurChar = "|"
 
             End If
 
