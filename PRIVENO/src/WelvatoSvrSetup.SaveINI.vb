@@ -291,7 +291,7 @@ Partial Public Class WelvatoSvrSetup
         If ReplGrid.Visible Then
             SaveReplicationGrid()
         Else
-            LdeReplicationGrid()
+            LoadReplicationGrid()
         End If
         ReplGrid.Visible = Not ReplGrid.Visible
         TxtReplicationArticles.Visible = Not ReplGrid.Visible

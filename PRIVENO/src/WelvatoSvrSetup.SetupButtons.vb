@@ -230,7 +230,7 @@ Partial Public Class WelvatoSvrSetup
         TxtDiskQueue.Text = CStr(5)
         DBChkCube.Checked = False                       'This is an optional check - not included in EZ Setup 
         TxtReplicationArticles.Text = ""                'This value will have to be completed by the client
-        Dim strString As String
+        Dim ServerOnly As String
         Dim strAdd As String
         Dim LastStrChar As Integer
         Dim objWMIService As Object
@@ -243,14 +243,14 @@ Partial Public Class WelvatoSvrSetup
         Dim NICInstanceNames() As String
         Dim bwidth As Long
         Dim ErrorMessage As String
-        Dim MachineName As String
+        Dim PerformanceCategory As String
         Dim strError As String
         Dim objResult As Object
         Dim ObjInstance As Object
         Dim SQLTypeCmd As SqlCommand
         Dim SQLTypeString As String
         Dim rd As SqlDataReader = Nothing
-        Dim procedure As String
+        Dim DatabaseList As String
         Dim SQLPhysMem As String
         Dim TotalMemMB As Long
         Dim OtherProperty As String
@@ -328,25 +328,25 @@ Partial Public Class WelvatoSvrSetup
                " ", sscn)
             rd = SQLTypeCmd.ExecuteReader()
             While rd.Read()
-                ' When there are no rows, procedure is still Nothing, so LastIndexOf throws. The
+                ' When there are no rows, DatabaseList is still Nothing, so LastIndexOf throws. The
                 ' catch then substitutes "master,msdb".
-                procedure = procedure + rd(0) + ","
+                DatabaseList = DatabaseList + rd(0) + ","
             End While
-            LastStrChar = procedure.LastIndexOf(",")
+            LastStrChar = DatabaseList.LastIndexOf(",")
             ' This trims the trailing comma. For example, "a,b," becomes "a,b".
             If LastStrChar > 0 Then
-                procedure = procedure.Remove(LastStrChar, 1)
+                DatabaseList = DatabaseList.Remove(LastStrChar, 1)
             End If
-            TxtFullBkup.Text = procedure
+            TxtFullBkup.Text = DatabaseList
             rd.Close()
         Catch ex As Exception
             MsgBox("Unable to select Full backup Information. " & vbCrLf & "This may be caused by no backups ever being taken for this server. " & vbCrLf & "master and msdb will be substituted" & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.OkOnly, "Information")
             TxtFullBkup.Text = "master,msdb"
             If rd IsNot Nothing Then rd.Close()
         End Try
-        ' Setting procedure to "" means an empty log-backup list gives an empty box rather than an
+        ' Setting DatabaseList to "" means an empty log-backup list gives an empty box rather than an
         ' exception.
-        procedure = ""
+        DatabaseList = ""
         ' This is the same query for transaction log ('L') backups, with no substitute on failure.
         SQLTypeCmd = New SqlCommand("select distinct bs.database_name " & _
                 " from msdb.dbo.backupset bs,master.dbo.sysdatabases db " & _
@@ -355,13 +355,13 @@ Partial Public Class WelvatoSvrSetup
         Try
             rd = SQLTypeCmd.ExecuteReader()
             While rd.Read()
-                procedure = procedure + rd(0) + ","
+                DatabaseList = DatabaseList + rd(0) + ","
             End While
-            LastStrChar = procedure.LastIndexOf(",")
+            LastStrChar = DatabaseList.LastIndexOf(",")
             If LastStrChar > 0 Then
-                procedure = procedure.Remove(LastStrChar, 1)
+                DatabaseList = DatabaseList.Remove(LastStrChar, 1)
             End If
-            TxtTranBkup.Text = procedure
+            TxtTranBkup.Text = DatabaseList
             rd.Close()
         Catch ex As Exception
             MsgBox("Unable to select Transaction backup Information. " & vbCrLf & "This may be caused by no backups ever being taken for this server. " & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.OkOnly, "Information")
@@ -420,23 +420,23 @@ Partial Public Class WelvatoSvrSetup
                 MsgBox("Unable to collect memory information, please enter it manually. " & vbCrLf & "This may be caused by read permissions not established on sys.dm_os_sys_info or WMI " & vbCrLf & "ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "Information")
             End Try
         End Try
-        MachineName = ""
-        strString = ""
+        PerformanceCategory = ""
+        ServerOnly = ""
         strAdd = ""
         PointInServer = TxtServer.Text.IndexOf("\")
         If PointInServer = -1 Then          'This is a default instance
-            strString = TxtServer.Text
+            ServerOnly = TxtServer.Text
         Else
-            strString = TxtServer.Text.Substring(0, PointInServer)
+            ServerOnly = TxtServer.Text.Substring(0, PointInServer)
         End If
         ErrorMessage = ""
-        MachineName = "Network Interface"
+        PerformanceCategory = "Network Interface"
         Try
-            If strString.Length > 0 Then
+            If ServerOnly.Length > 0 Then
                 ' An empty host name reads the local machine's counters.
-                myPCounterCategory = New PerformanceCounterCategory(MachineName, strString)
+                myPCounterCategory = New PerformanceCounterCategory(PerformanceCategory, ServerOnly)
             Else
-                myPCounterCategory = New PerformanceCounterCategory(MachineName)
+                myPCounterCategory = New PerformanceCounterCategory(PerformanceCategory)
             End If
             NICInstanceNames = myPCounterCategory.GetInstanceNames
             bwidth = 0
@@ -448,7 +448,7 @@ Partial Public Class WelvatoSvrSetup
                     TxtNetworkInterface.Text = NICInstanceNames(i)
                     If TxtNetworkInterface.Text <> "" Then
                         myPCounter = New PerformanceCounter
-                        myPCounter.MachineName = strString
+                        myPCounter.MachineName = ServerOnly
                         myPCounter.CategoryName = "Network Interface"
                         myPCounter.CounterName = "Current Bandwidth"
                         myPCounter.InstanceName = TxtNetworkInterface.Text

@@ -24,7 +24,7 @@ Partial Public Class WelvatoSvrSetup
     ''' Builds the Articles table from TxtReplicationArticles and binds it to ReplGrid. Empty text
     ''' binds an empty grid that still has the four columns.
     ''' </summary>
-    Private Sub LdeReplicationGrid()
+    Private Sub LoadReplicationGrid()
         Dim LastSeperator, strSeperatorType As String
         Dim Dt As DataTable
         Dim Clm1, Clm2, Clm3, Clm4 As DataColumn
@@ -136,7 +136,7 @@ Partial Public Class WelvatoSvrSetup
 
 #Region "Save Articles in Grid to TextOje"
     ''' <summary>
-    ''' Writes the grid rows back to TxtReplicationArticles in the text format LdeReplicationGrid
+    ''' Writes the grid rows back to TxtReplicationArticles in the text format LoadReplicationGrid
     ''' parses.
     ''' </summary>
     Private Sub SaveReplicationGrid()
