@@ -144,7 +144,7 @@ Partial Public Class WELVATOPermissions
 
     Private Sub AllServerRoleAccessToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles AllServerRoleAccessToolStripMenuItem.Click
         Dim CmdMySQL As New OleDbCommand
-        Dim Sp_helpUSer As String
+        Dim TempUserTable As String
         Dim SPHelpUserSQL As String
         CmdeditRecord.Enabled = False
         CmdAddNewRecord.Enabled = False
@@ -186,11 +186,11 @@ Partial Public Class WELVATOPermissions
                     ' INSERT ... EXEC needs the temp table to match the procedure's result set
                     ' column for column. From 2005 on, sp_helpuser also returns DefSchemaName, so
                     ' this table has one more column than the 2000 one.
-                    Sp_helpUSer = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),   LoginName nvarchar(250), " & _
+                    TempUserTable = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),   LoginName nvarchar(250), " & _
                     "defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
                     SPHelpUserSQL = sp_helpuser_2005
                 Else
-                    Sp_helpUSer = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),   LoginName nvarchar(250), " & _
+                    TempUserTable = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),   LoginName nvarchar(250), " & _
                        "defdbname nvarchar(250), userid int, sid nvarchar(500)) "
                     SPHelpUserSQL = " insert into #tempuserroleaccess  exec sp_helpuser "
                 End If
@@ -198,7 +198,7 @@ Partial Public Class WELVATOPermissions
                 ' name. The WHERE clause keeps both, so server role members and database users
                 ' share one grid.
                 CmdMySQL.CommandText = " create table #DBUserRoleAccess(DBase nvarchar(50),UserName nvarchar(100), GroupName nvarchar(100), " & _
-                    "LoginName nvarchar(100)) " & Sp_helpUSer & _
+                    "LoginName nvarchar(100)) " & TempUserTable & _
                     " create table #TempSrvRoleAccess(ServerRole nvarchar(100),MemberName nvarchar(100), MemberSID nvarchar(250)) " & _
                     " insert into #TempSrvRoleAccess  exec sp_helpsrvrolemember " & SPHelpUserSQL & _
                     " insert into #DBUserRoleAccess" & vbTab & vbTab & vbTab & "  " & _

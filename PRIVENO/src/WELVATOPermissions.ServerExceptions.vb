@@ -83,14 +83,14 @@ Partial Public Class WELVATOPermissions
                 cmdBldTable.ExecuteNonQuery()
                 ' Rows are read over SQLPermCN and written over SQLDestCN, so the source and
                 ' destination may be on different servers.
-                Using MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_ObjectExclusions.ExecuteReader
+                Using myReader As SqlClient.SqlDataReader = cmdRead_WELVATO_ObjectExclusions.ExecuteReader
                 ' No column mappings are set, so SqlBulkCopy matches columns by position. The
                 ' SELECT column order must match the CREATE TABLE order.
                 Using bc As New SqlClient.SqlBulkCopy(SQLDestCN)
                     bc.DestinationTableName = "##WELVATO_ObjectExclusions"
-                    bc.WriteToServer(MyWebReader)
+                    bc.WriteToServer(myReader)
                 End Using
-                MyWebReader.Close()
+                myReader.Close()
                 End Using
                 LblMsg.Text = "Success Database Exceptions have been loaded. "
             Catch ex As Exception
@@ -109,12 +109,12 @@ Partial Public Class WELVATOPermissions
                 cmdBldTable = New System.Data.SqlClient.SqlCommand("Drop Table ##WELVATO_Server_RecordExclusions; Create Table ##WELVATO_Server_RecordExclusions (ServerName varchar(50), UserName varchar(100), Role varchar(100));", SQLDestCN)
                 cmdBldTable.CommandTimeout = 180
                 cmdBldTable.ExecuteNonQuery()
-                Using MyWebReader As SqlClient.SqlDataReader = cmdRead_WELVATO_Server_RecordExclusions.ExecuteReader
+                Using myReader As SqlClient.SqlDataReader = cmdRead_WELVATO_Server_RecordExclusions.ExecuteReader
                 Using bc As New SqlClient.SqlBulkCopy(SQLDestCN)
                     bc.DestinationTableName = "##WELVATO_Server_RecordExclusions"
-                    bc.WriteToServer(MyWebReader)
+                    bc.WriteToServer(myReader)
                 End Using
-                MyWebReader.Close()
+                myReader.Close()
                 End Using
                 LblMsg.Text = "Success Server Exceptions have been loaded"
             Catch ex As Exception
@@ -148,8 +148,8 @@ Partial Public Class WELVATOPermissions
         GrdPerm.AllowUpdate = True
         GrdPerm.AllowDelete = False
         GrdPerm.AllowAddNew = False
-        Dim DBUserRoleAccess As String
-        Dim SQLExceptions As String
+        Dim TempUserTable As String
+        Dim HelpUserInsert As String
         If CNExcep IsNot Nothing Then CNExcep.Close()
         CNExcep = New OleDb.OleDbConnection
         CurRecordName = "CmdServerExceptions"
@@ -185,23 +185,23 @@ Partial Public Class WELVATOPermissions
                 ' or the INSERT ... EXEC fails. On these versions the insert statement comes from
                 ' sp_helpuser_2005.
                 If CurrentSQLVer = "2005" Or CurrentSQLVer = "2008" Or CurrentSQLVer = "2012" Or CurrentSQLVer = "2014" Or CurrentSQLVer = "2016" Or CurrentSQLVer = "2017" Or Val(CurrentSQLVer) > 2017 Then
-                    DBUserRoleAccess = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),  " & _
+                    TempUserTable = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),  " & _
                     " LoginName nvarchar(250), defdbname nvarchar(250), defSchemaName nvarchar(250), userid int, sid nvarchar(500)) "
-                    SQLExceptions = sp_helpuser_2005
+                    HelpUserInsert = sp_helpuser_2005
                 Else
-                    DBUserRoleAccess = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),  " & _
+                    TempUserTable = " create Table #tempuserroleaccess(UserName nvarchar(100), GroupName nvarchar(250),  " & _
                     " LoginName nvarchar(250), defdbname nvarchar(250), userid int, sid nvarchar(500)) "
-                    SQLExceptions = " insert into #tempuserroleaccess  exec sp_helpuser "
+                    HelpUserInsert = " insert into #tempuserroleaccess  exec sp_helpuser "
                 End If
 
                 ' Server role members are stored with the server name in DBase, and database role
                 ' members with the database name. The WHERE on DBase keeps both groups. LoginName
                 ' for a server role member is its MemberName.
                 cmd.CommandText = " create table #DBUserRoleAccess(Exclude bit,DBase nvarchar(50),UserName nvarchar(100), GroupName nvarchar(100), LoginName nvarchar(100)) " & _
-                DBUserRoleAccess & _
+                TempUserTable & _
                " create table #TempSrvRoleAccess(ServerRole nvarchar(100),MemberName nvarchar(100), MemberSID nvarchar(250)) " & _
                " insert into #TempSrvRoleAccess  exec sp_helpsrvrolemember " & _
-                SQLExceptions & _
+                HelpUserInsert & _
                " insert into #DBUserRoleAccess" & _
                vbTab & vbTab & vbTab & "  (Exclude,DBase,UserName,GroupName,LoginName) " & _
                 " select 0,'" & SrvName & "',MemberName,ServerRole,MemberName from #TempSrvRoleAccess " & _

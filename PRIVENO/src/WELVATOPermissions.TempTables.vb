@@ -23,7 +23,7 @@ Partial Public Class WELVATOPermissions
         Dim readerServerIgnore As SqlDataReader
         Dim readerObjectExclusions As SqlDataReader
         Dim readerDatabaseActionExclusions As SqlDataReader
-        Dim readerDatabase As SqlDataReader
+        Dim readerDatabaseIgnore As SqlDataReader
         Dim readerServerRecordExclusions As SqlDataReader
 
         ' ConnectionString can only be changed while the connection is closed, so a connection
@@ -273,18 +273,18 @@ Partial Public Class WELVATOPermissions
             MsgBox("Load Permission Temp Tables Failed Error: " & exp.Message.ToString, , "Error")
         End Try
 
-        readerDatabase = cmdRead_WELVATO_Database_Ignore_Records.ExecuteReader
+        readerDatabaseIgnore = cmdRead_WELVATO_Database_Ignore_Records.ExecuteReader
         Using bulkCopy As SqlBulkCopy = New SqlBulkCopy(SQLDestCN)
             bulkCopy.DestinationTableName = "##WELVATO_Database_Ignore_Records"
 
             Try
-                bulkCopy.WriteToServer(readerDatabase)
+                bulkCopy.WriteToServer(readerDatabaseIgnore)
             Catch exp As Exception
                 MsgBox("Load Permission Temp Tables Failed Error: " & exp.Message.ToString, , "Error")
             End Try
 
         End Using
-        readerDatabase.Close()
+        readerDatabaseIgnore.Close()
 
         cmdBldTable = New SqlCommand("IF EXISTS (SELECT * FROM sysobjects Where id = OBJECT_ID(N'##WELVATO_Server_RecordExclusions') AND type in (N'U')) DROP Table ##WELVATO_Server_RecordExclusions; " &
                                      "Create Table ##WELVATO_Server_RecordExclusions (ServerName varchar(50), UserName varchar(100), Role varchar(100));", SQLDestCN)

@@ -613,13 +613,13 @@ Public Class WELVATOReplication
         Dim CountSql As String
         Dim CurChar As String
         Dim Dstring As String
-        Dim LocalServer As String
+        Dim ArticleDatabase As String
         Dim DestServer As String
         Dim Linecounter As Integer
         Dim TmpStr As String
         Dim EndPos As Integer = 1
         ' Articles holds entries of four comma-separated fields, each ended by "|". For
-        ' "T1,DB1,S2,X|", Dstring = "T1", LocalServer = "DB1", DestServer = "S2" and TmpStr = "X".
+        ' "T1,DB1,S2,X|", Dstring = "T1", ArticleDatabase = "DB1", DestServer = "S2" and TmpStr = "X".
         ' An entry with fewer than three commas reaches "|" in an outer loop and is passed over
         ' without a count.
         Do
@@ -636,7 +636,7 @@ Public Class WELVATOReplication
                         ' The second field is used as a database name. It goes through
                         ' QuoteIdentifier into the USE of the count query and is stored in the
                         ' [database] column.
-                        LocalServer = Mid(Articles, EndPos, Linecounter)
+                        ArticleDatabase = Mid(Articles, EndPos, Linecounter)
                         EndPos = i + 1
                         Do
                             i = i + 1
@@ -667,7 +667,7 @@ Public Class WELVATOReplication
                                             End If
                                             CN_Subscription.Open()
                                             'Get counts from Publisher
-                                            CountSql = RowCountSql(QuoteIdentifier(LocalServer))
+                                            CountSql = RowCountSql(QuoteIdentifier(ArticleDatabase))
                                             CountCmd = New SqlCommand
                                             CountCmd.Connection = CN
                                             CountCmd.CommandText = CountSql
@@ -692,7 +692,7 @@ Public Class WELVATOReplication
                                             Difference = ArticleCount.ToString - DestArticleCount.ToString
                                             ' Quotes in the three text fields are doubled so a
                                             ' name holding ' stays inside its literal.
-                                            strsql = "insert into #repl_records ([Server],[database],Article,LocalCount,DestCount,Countdiff) values ('" & DestServer.Replace("'", "''") & "','" & LocalServer.Replace("'", "''") & "','" & Dstring.Replace("'", "''") & "'," & ArticleCount.ToString & "," & _
+                                            strsql = "insert into #repl_records ([Server],[database],Article,LocalCount,DestCount,Countdiff) values ('" & DestServer.Replace("'", "''") & "','" & ArticleDatabase.Replace("'", "''") & "','" & Dstring.Replace("'", "''") & "'," & ArticleCount.ToString & "," & _
                                                 DestArticleCount.ToString & "," & Difference & ");"
                                             insertcommand.CommandText = strsql
                                             insertcommand.CommandTimeout = 120

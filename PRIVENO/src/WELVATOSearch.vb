@@ -550,7 +550,7 @@ Public Class WELVATOSearch
         ' Opens the text file in excel.
 
         Dim CurDir As String = Environment.CurrentDirectory
-        Dim ExcelTable As Microsoft.Office.Interop.Excel.Application
+        Dim AppExcel As Microsoft.Office.Interop.Excel.Application
 
         Try
             'Export to caret delimited file
@@ -561,14 +561,14 @@ Public Class WELVATOSearch
             End If
             GrdSearch.ExportToDelimitedFile(CurDir & "\WELVATO_Temp.txt", C1.Win.C1TrueDBGrid.RowSelectorEnum.AllRows, "^", "", "", True)
             'Create a new Excel object
-            ExcelTable = New Microsoft.Office.Interop.Excel.Application
+            AppExcel = New Microsoft.Office.Interop.Excel.Application
             ' Format 6 with the Delimiter argument makes Excel split columns on the given
             ' character. This must stay "^" to match the export above. A ^ inside a cell value
             ' splits that value into extra columns.
-            ExcelTable.Workbooks.Open(CurDir & "\WELVATO_Temp.txt", , , 6, , , , , "^")
+            AppExcel.Workbooks.Open(CurDir & "\WELVATO_Temp.txt", , , 6, , , , , "^")
 
             'Show it
-            ExcelTable.Visible = True
+            AppExcel.Visible = True
         Catch ex As Exception
             MsgBox("There was a problem exporting to excel, ERROR: " & ex.Message, vbOKOnly, "ERROR")
         End Try
