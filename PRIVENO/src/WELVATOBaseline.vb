@@ -1489,8 +1489,8 @@ TheExit:
     End Sub
 
     Private Sub BarGraphsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarGraphsToolStripMenuItem.Click
-        Dim WELVATOBaseline As New WELVATO_Baseline_Charts()
-        WELVATOBaseline.Show(Me)
+        Dim frmBaselineCharts As New WELVATO_Baseline_Charts()
+        frmBaselineCharts.Show(Me)
 
     End Sub
 

@@ -71,146 +71,146 @@ Public Class WELVATOJobFail_Mass_Resolve
             Me.BackColor = BGSkin
             Me.ForeColor = FGSkin
 
-            Dim clickedMenu As Control
-            Dim clickedtapControl As Control
-            Dim clickedGroupBox As Control
+            Dim ctl As Control
+            Dim tabChild As Control
+            Dim pageChild As Control
             ' Only direct children of the form are walked here, plus tab pages and their group
             ' boxes below. On this form that means the TextBox, the two Buttons and the Label.
-            For Each clickedMenu In Me.Controls
+            For Each ctl In Me.Controls
                 ' Select Case compares exact types, so a control derived from one of these classes
                 ' matches no case and keeps its designer colors.
-                Select Case clickedMenu.GetType
+                Select Case ctl.GetType
                     Case GetType(TextBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(Button)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(ListBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(ComboBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(RadioButton)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(GroupBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(CheckBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(Panel)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(RichTextBox)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(MenuStrip)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(Label)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(ToolStrip)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(DateTimePicker)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(TabControl)
-                        For Each clickedtapControl In clickedMenu.Controls
-                            Select Case clickedtapControl.GetType
+                        For Each tabChild In ctl.Controls
+                            Select Case tabChild.GetType
                                 Case GetType(TabPage)
-                                    For Each clickedGroupBox In clickedtapControl.Controls
-                                        Select Case clickedGroupBox.GetType
+                                    For Each pageChild In tabChild.Controls
+                                        Select Case pageChild.GetType
                                             Case GetType(TextBox)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(Button)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(ListBox)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(ComboBox)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(RadioButton)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(CheckBox)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(Label)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(RichTextBox)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(BindingNavigator)
-                                                clickedGroupBox.BackColor = BGSkin
-                                                clickedGroupBox.ForeColor = FGSkin
+                                                pageChild.BackColor = BGSkin
+                                                pageChild.ForeColor = FGSkin
                                             Case GetType(GroupBox)
-                                                Dim clickedgb As Control
-                                                For Each clickedgb In clickedGroupBox.Controls
-                                                    Select Case clickedgb.GetType
+                                                Dim groupChild As Control
+                                                For Each groupChild In pageChild.Controls
+                                                    Select Case groupChild.GetType
                                                         Case GetType(TextBox)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(Button)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(ListBox)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(ComboBox)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(RadioButton)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(CheckBox)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(Label)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(DateTimePicker)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                         Case GetType(GroupBox)
-                                                            clickedgb.BackColor = BGSkin
-                                                            clickedgb.ForeColor = FGSkin
+                                                            groupChild.BackColor = BGSkin
+                                                            groupChild.ForeColor = FGSkin
                                                     End Select
                                                 Next
 
                                                 ' A group box inside a tab page takes the odd-row
                                                 ' colors after its children have taken the normal
                                                 ' skin colors.
-                                                clickedGroupBox.BackColor = OddRowBGSkin
-                                                clickedGroupBox.ForeColor = OddRowFGSkin
+                                                pageChild.BackColor = OddRowBGSkin
+                                                pageChild.ForeColor = OddRowFGSkin
                                         End Select
                                     Next
                                     ' Tab pages take the odd-row colors, so their background
                                     ' differs from the form's.
-                                    clickedtapControl.BackColor = OddRowBGSkin
-                                    clickedtapControl.ForeColor = OddRowFGSkin
+                                    tabChild.BackColor = OddRowBGSkin
+                                    tabChild.ForeColor = OddRowFGSkin
                             End Select
                         Next
 
                     Case GetType(C1.Win.C1TrueDBGrid.C1TrueDBGrid)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(C1.Win.C1Chart.C1Chart)
-                        clickedMenu.BackColor = BGSkin
-                        clickedMenu.ForeColor = FGSkin
+                        ctl.BackColor = BGSkin
+                        ctl.ForeColor = FGSkin
                     Case GetType(C1.Win.C1Chart3D.C1Chart3D)
                         ' 3D charts take the odd-row colors, unlike 2D charts and grids, which
                         ' take the normal skin colors.
-                        clickedMenu.BackColor = OddRowBGSkin
-                        clickedMenu.ForeColor = OddRowFGSkin
+                        ctl.BackColor = OddRowBGSkin
+                        ctl.ForeColor = OddRowFGSkin
                 End Select
             Next
         End If

@@ -14,9 +14,9 @@ Public Class WELVATOMsgBox2
         'Perform skinning.
         If strSkin <> "Default" Then
             Dim Ctrl As Control, CtrlType As Type
-            Dim CtrlRGB As Control, CtrlRGBType As Type
-            Dim CtrlRBG As Control, CtrlRGBType2 As Type
-            Dim CtrlRGB1 As Control = Nothing, CtrlRGBType1 As Type
+            Dim TabPageCtrl As Control, TabPageCtrlType As Type
+            Dim PageCtrl As Control, PageCtrlType As Type
+            Dim GroupCtrl As Control = Nothing, GroupCtrlType As Type
             Me.BackColor = BGSkin
             Me.ForeColor = FGSkin
             For Each Ctrl In Me.Controls()
@@ -69,87 +69,87 @@ Public Class WELVATOMsgBox2
                     ' plus one more level inside group boxes, so anything nested deeper keeps its
                     ' colours.
                     Case GetType(System.Windows.Forms.TabControl)
-                        For Each CtrlRGB In Ctrl.Controls
-                            CtrlRGBType = CtrlRGB.GetType
-                            Select Case CtrlRGBType
+                        For Each TabPageCtrl In Ctrl.Controls
+                            TabPageCtrlType = TabPageCtrl.GetType
+                            Select Case TabPageCtrlType
                                 Case GetType(System.Windows.Forms.TabPage)
-                                    For Each CtrlRBG In CtrlRGB.Controls
-                                        CtrlRGBType2 = CtrlRBG.GetType
-                                        Select Case CtrlRGBType2
+                                    For Each PageCtrl In TabPageCtrl.Controls
+                                        PageCtrlType = PageCtrl.GetType
+                                        Select Case PageCtrlType
                                             Case GetType(System.Windows.Forms.TextBox)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.Button)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.ListBox)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.ComboBox)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.RadioButton)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.CheckBox)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.Label)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.RichTextBox)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.BindingNavigator)
-                                                CtrlRBG.BackColor = BGSkin
-                                                CtrlRBG.ForeColor = FGSkin
+                                                PageCtrl.BackColor = BGSkin
+                                                PageCtrl.ForeColor = FGSkin
                                             Case GetType(System.Windows.Forms.GroupBox)
-                                                For Each CtrlRGB1 In CtrlRBG.Controls
-                                                    CtrlRGBType1 = CtrlRGB1.GetType
-                                                    Select Case CtrlRGBType1
+                                                For Each GroupCtrl In PageCtrl.Controls
+                                                    GroupCtrlType = GroupCtrl.GetType
+                                                    Select Case GroupCtrlType
                                                         Case GetType(System.Windows.Forms.TextBox)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.Button)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.ListBox)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.ComboBox)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.RadioButton)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.CheckBox)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.Label)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(System.Windows.Forms.DateTimePicker)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                         Case GetType(GroupBox)
-                                                            CtrlRGB1.BackColor = BGSkin
-                                                            CtrlRGB1.ForeColor = FGSkin
+                                                            GroupCtrl.BackColor = BGSkin
+                                                            GroupCtrl.ForeColor = FGSkin
                                                     End Select
                                                 Next
-                                                ' This runs after the loop, so CtrlRGB1 is the last
+                                                ' This runs after the loop, so GroupCtrl is the last
                                                 ' child the loop visited. That child and the group
                                                 ' box itself end with the odd-row colours, not the
                                                 ' base colours set above.
-                                                CtrlRGB1.BackColor = OddRowBGSkin
-                                                CtrlRGB1.ForeColor = OddRowFGSkin
-                                                CtrlRBG.BackColor = OddRowBGSkin
-                                                CtrlRBG.ForeColor = OddRowFGSkin
+                                                GroupCtrl.BackColor = OddRowBGSkin
+                                                GroupCtrl.ForeColor = OddRowFGSkin
+                                                PageCtrl.BackColor = OddRowBGSkin
+                                                PageCtrl.ForeColor = OddRowFGSkin
                                         End Select
                                     Next
                                     ' The tab page takes the odd-row colours after its children
                                     ' are done.
-                                    CtrlRGB.BackColor = OddRowBGSkin
-                                    CtrlRGB.ForeColor = OddRowFGSkin
+                                    TabPageCtrl.BackColor = OddRowBGSkin
+                                    TabPageCtrl.ForeColor = OddRowFGSkin
                             End Select
                         Next
                     Case GetType(C1.Win.C1TrueDBGrid.C1TrueDBGrid)
