@@ -247,18 +247,18 @@ Public Class WELVATOMsgBox
     Private Sub CmdFormatSQL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdFormatSQL.Click
         Dim CharStart As Integer = 1
         Dim EndChar As Integer
-        Dim strRtfText As String
+        Dim TxString As String
         Dim i As Integer
         Dim LastTemp As Integer
 
         EndChar = RichTextBox1.Text.Length
-        strRtfText = RichTextBox1.Text
+        TxString = RichTextBox1.Text
 
         'Count on the stupidity of the end user for building unidentified SQL
         For i = 1 To EndChar
 
-            If Mid(strRtfText, CharStart, 2) = "--" Then
-                LastTemp = InStr(CharStart, strRtfText, vbLf)
+            If Mid(TxString, CharStart, 2) = "--" Then
+                LastTemp = InStr(CharStart, TxString, vbLf)
                 If LastTemp <> 0 Then
                     CharStart = LastTemp
 
@@ -266,91 +266,91 @@ Public Class WELVATOMsgBox
                     CharStart = CharStart + 1
                 End If
 
-            ElseIf Mid(strRtfText, CharStart, 2) = "/*" Then
-                LastTemp = InStr(CharStart, strRtfText, "*/")
+            ElseIf Mid(TxString, CharStart, 2) = "/*" Then
+                LastTemp = InStr(CharStart, TxString, "*/")
                 If LastTemp <> 0 Then
                     CharStart = LastTemp
 
                 Else
                     CharStart = CharStart + 1
                 End If
-            ElseIf Mid(UCase(strRtfText), CharStart, 18) = " RIGHT OUTER JOIN " Or Mid(UCase(strRtfText), CharStart, 18) = " RIGHT INNER JOIN " Then
+            ElseIf Mid(UCase(TxString), CharStart, 18) = " RIGHT OUTER JOIN " Or Mid(UCase(TxString), CharStart, 18) = " RIGHT INNER JOIN " Then
                 ' For example, with " WHERE " at position 10, the first 9 characters are kept,
                 ' then vbCrLf and vbTab, then the rest from position 10, so the phrase moves to
                 ' position 13. The jump by the phrase length lands inside the moved phrase, past
                 ' its leading space. Each jump must stay larger than the two or three characters
                 ' inserted, or the scan would meet the same phrase again.
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 18
-            ElseIf Mid(UCase(strRtfText), CharStart, 17) = " LEFT OUTER JOIN " Or Mid(UCase(strRtfText), CharStart, 17) = " LEFT INNER JOIN " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 17) = " LEFT OUTER JOIN " Or Mid(UCase(TxString), CharStart, 17) = " LEFT INNER JOIN " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 17
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 12) = " INNER JOIN " Or Mid(UCase(strRtfText), CharStart, 12) = " OUTER JOIN " Or Mid(UCase(strRtfText), CharStart, 12) = " RIGHT JOIN " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 12) = " INNER JOIN " Or Mid(UCase(TxString), CharStart, 12) = " OUTER JOIN " Or Mid(UCase(TxString), CharStart, 12) = " RIGHT JOIN " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 12
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 11) = " LEFT JOIN " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 11) = " LEFT JOIN " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 11
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 10) = " GROUP BY " Or Mid(UCase(strRtfText), CharStart, 10) = " ORDER BY " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 10) = " GROUP BY " Or Mid(UCase(TxString), CharStart, 10) = " ORDER BY " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 10
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 9) = " EXECUTE " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 9) = " EXECUTE " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 9
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 8) = " SELECT " Or Mid(UCase(strRtfText), CharStart, 8) = " UPDATE " _
-                Or Mid(UCase(strRtfText), CharStart, 8) = " INSERT " Or Mid(UCase(strRtfText), CharStart, 8) = " DELETE " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 8) = " SELECT " Or Mid(UCase(TxString), CharStart, 8) = " UPDATE " _
+                Or Mid(UCase(TxString), CharStart, 8) = " INSERT " Or Mid(UCase(TxString), CharStart, 8) = " DELETE " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 8
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 8) = " HAVING " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 8) = " HAVING " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 8
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 7) = " BEGIN " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 7) = " BEGIN " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 7
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 7) = " WHERE " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 7) = " WHERE " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 7
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 6) = " CASE " Or Mid(UCase(strRtfText), CharStart, 6) = " EXEC " Or Mid(UCase(strRtfText), CharStart, 6) = " JOIN " Or Mid(UCase(strRtfText), CharStart, 6) = " ELSE " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 6) = " CASE " Or Mid(UCase(TxString), CharStart, 6) = " EXEC " Or Mid(UCase(TxString), CharStart, 6) = " JOIN " Or Mid(UCase(TxString), CharStart, 6) = " ELSE " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 6
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 6) = " FROM " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 6) = " FROM " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 6
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 5) = " END " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 5) = " END " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 5
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 5) = " AND " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 5) = " AND " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 5
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 4) = " IF " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 4) = " IF " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & Mid(TxString, CharStart)
                 CharStart = CharStart + 4
 
-            ElseIf Mid(UCase(strRtfText), CharStart, 4) = " OR " Then
-                strRtfText = Microsoft.VisualBasic.Left(strRtfText, CharStart - 1) & vbCrLf & vbTab & Mid(strRtfText, CharStart)
+            ElseIf Mid(UCase(TxString), CharStart, 4) = " OR " Then
+                TxString = Microsoft.VisualBasic.Left(TxString, CharStart - 1) & vbCrLf & vbTab & Mid(TxString, CharStart)
                 CharStart = CharStart + 4
             Else
                 CharStart = CharStart + 1
             End If
-            EndChar = strRtfText.Length
+            EndChar = TxString.Length
         Next
 
         ' FmtWords reads RichTextBox1.Text and colours by selection, so the reformatted text has
         ' to be in place first.
-        RichTextBox1.Text = strRtfText
+        RichTextBox1.Text = TxString
 
         ' The third argument must equal the word's length. It sets how many characters are
         ' coloured and where the right-hand neighbour is read.
@@ -396,10 +396,10 @@ Public Class WELVATOMsgBox
 
     Private Sub FmtWords(ByVal strWord As String, ByVal strColor As System.Drawing.Color, ByVal intlen As Integer)
         Dim CharStart As Integer = 1
-        Dim WordStart As Char
-        Dim WordEnd As Char
-        Dim beforeEnd As Integer
-        Dim afterEnd As Integer
+        Dim PrevChar As Char
+        Dim NextChar As Char
+        Dim intPrevCharAlpha As Integer
+        Dim intNextCharAlpha As Integer
         Dim EndChar As Integer
         Dim TestChars As String
         TestChars = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz@_"
@@ -419,20 +419,20 @@ Public Class WELVATOMsgBox
                     Exit Sub
                 End If
 
-                ' At position 1 there is no preceding character, so WordStart keeps its initial
+                ' At position 1 there is no preceding character, so PrevChar keeps its initial
                 ' value, which is not in TestChars.
                 If CharStart > 1 Then
-                    WordStart = Mid(RichTextBox1.Text, CharStart - 1, 1)
+                    PrevChar = Mid(RichTextBox1.Text, CharStart - 1, 1)
                 End If
 
-                WordEnd = Mid(RichTextBox1.Text, CharStart + intlen, 1)
-                beforeEnd = InStr(TestChars, WordStart)
-                afterEnd = InStr(TestChars, WordEnd)
+                NextChar = Mid(RichTextBox1.Text, CharStart + intlen, 1)
+                intPrevCharAlpha = InStr(TestChars, PrevChar)
+                intNextCharAlpha = InStr(TestChars, NextChar)
 
                 ' A hit counts only as a whole word, so both neighbouring characters must be
                 ' outside TestChars. For example, in "ORDER" the "OR" is followed by "D" and stays
                 ' uncoloured. Digits are not in TestChars, so "MAX1" still has its "MAX" coloured.
-                If beforeEnd = 0 And afterEnd = 0 Then
+                If intPrevCharAlpha = 0 And intNextCharAlpha = 0 Then
                     If InACommentLine(CharStart) = False Then
                         If InAComment(CharStart) = False Then
                             ' InStr positions start at 1 and RichTextBox positions start at 0,
@@ -453,41 +453,41 @@ Public Class WELVATOMsgBox
     ''' Tells whether the 1-based position TxLoc lies after a "--" and before the line feed that
     ''' ends it. It walks the "--" marks in order and stops at the first one whose line reaches
     ''' TxLoc. For example, in "x --ab" &amp; vbLf &amp; "y" the mark is at 3 and the line feed at
-    ''' 7, so position 5 gives True and position 8 gives False. With no "--" at all, CommentLast
+    ''' 7, so position 5 gives True and position 8 gives False. With no "--" at all, TxLocBeg
     ''' stays at the text length and the result is False.
     ''' </summary>
     Private Function InACommentLine(ByVal TxLoc As Integer) As Boolean
-        Dim CharStart As Integer
-        Dim CommentLast As Integer = RichTextBox1.Text.Length
-        Dim LastTemp As Integer = RichTextBox1.Text.Length
-        Dim StartTemp As Integer = 0
-        Dim FirstLiteral As Integer
-        Dim SecondLiteral As Integer
-        CharStart = 0
-        FirstLiteral = 1
-        SecondLiteral = 1
+        Dim CommentTermLoc As Integer
+        Dim TxLocBeg As Integer = RichTextBox1.Text.Length
+        Dim TxLocEnd As Integer = RichTextBox1.Text.Length
+        Dim FoundLoc As Integer = 0
+        Dim TermSearchLoc As Integer
+        Dim SearchLoc As Integer
+        CommentTermLoc = 0
+        TermSearchLoc = 1
+        SearchLoc = 1
 
-        ' TxLoc must not be past the end of the text. The loop stops only once CharStart reaches
-        ' TxLoc, and when no "--" is left CharStart is set to the text length.
-        While CharStart < TxLoc
-            StartTemp = InStr(SecondLiteral, RichTextBox1.Text, "--")
+        ' TxLoc must not be past the end of the text. The loop stops only once CommentTermLoc reaches
+        ' TxLoc, and when no "--" is left CommentTermLoc is set to the text length.
+        While CommentTermLoc < TxLoc
+            FoundLoc = InStr(SearchLoc, RichTextBox1.Text, "--")
 
-            If StartTemp <> 0 Then
-                FirstLiteral = StartTemp
-                CommentLast = StartTemp
-                CharStart = InStr(FirstLiteral, RichTextBox1.Text, vbLf)
-                If CharStart = 0 Then
-                    CharStart = RichTextBox1.Text.Length
-                    LastTemp = RichTextBox1.Text.Length
+            If FoundLoc <> 0 Then
+                TermSearchLoc = FoundLoc
+                TxLocBeg = FoundLoc
+                CommentTermLoc = InStr(TermSearchLoc, RichTextBox1.Text, vbLf)
+                If CommentTermLoc = 0 Then
+                    CommentTermLoc = RichTextBox1.Text.Length
+                    TxLocEnd = RichTextBox1.Text.Length
                 Else
-                    SecondLiteral = CharStart + 1
-                    LastTemp = CharStart
+                    SearchLoc = CommentTermLoc + 1
+                    TxLocEnd = CommentTermLoc
                 End If
             Else
-                CharStart = RichTextBox1.Text.Length
+                CommentTermLoc = RichTextBox1.Text.Length
             End If
         End While
-        If TxLoc > CommentLast And TxLoc < LastTemp Then
+        If TxLoc > TxLocBeg And TxLoc < TxLocEnd Then
             Return True
         Else
             Return False
@@ -496,35 +496,35 @@ Public Class WELVATOMsgBox
     End Function
 
     Private Function InAComment(ByVal TxLoc As Integer) As Boolean
-        Dim CharStart As Integer
-        Dim CommentLast As Integer = RichTextBox1.Text.Length
-        Dim LastTemp As Integer = RichTextBox1.Text.Length
-        Dim StartTemp As Integer = 0
-        Dim FirstLiteral As Integer
-        Dim SecondLiteral As Integer
-        CharStart = 0
-        FirstLiteral = 1
-        SecondLiteral = 1
+        Dim CommentTermLoc As Integer
+        Dim TxLocBeg As Integer = RichTextBox1.Text.Length
+        Dim TxLocEnd As Integer = RichTextBox1.Text.Length
+        Dim FoundLoc As Integer = 0
+        Dim TermSearchLoc As Integer
+        Dim SearchLoc As Integer
+        CommentTermLoc = 0
+        TermSearchLoc = 1
+        SearchLoc = 1
 
-        While CharStart < TxLoc
-            StartTemp = InStr(SecondLiteral, RichTextBox1.Text, "/*")
+        While CommentTermLoc < TxLoc
+            FoundLoc = InStr(SearchLoc, RichTextBox1.Text, "/*")
 
-            If StartTemp <> 0 Then
-                FirstLiteral = StartTemp
-                CommentLast = StartTemp
-                CharStart = InStr(FirstLiteral, RichTextBox1.Text, "*/")
-                If CharStart = 0 Then
-                    CharStart = RichTextBox1.Text.Length
-                    LastTemp = RichTextBox1.Text.Length
+            If FoundLoc <> 0 Then
+                TermSearchLoc = FoundLoc
+                TxLocBeg = FoundLoc
+                CommentTermLoc = InStr(TermSearchLoc, RichTextBox1.Text, "*/")
+                If CommentTermLoc = 0 Then
+                    CommentTermLoc = RichTextBox1.Text.Length
+                    TxLocEnd = RichTextBox1.Text.Length
                 Else
-                    SecondLiteral = CharStart + 1
-                    LastTemp = CharStart
+                    SearchLoc = CommentTermLoc + 1
+                    TxLocEnd = CommentTermLoc
                 End If
             Else
-                CharStart = RichTextBox1.Text.Length
+                CommentTermLoc = RichTextBox1.Text.Length
             End If
         End While
-        If TxLoc > CommentLast And TxLoc < LastTemp Then
+        If TxLoc > TxLocBeg And TxLoc < TxLocEnd Then
             Return True
         Else
             Return False
