@@ -738,7 +738,7 @@ Public Class WELVATO_Wizard_Setup
         Dim lngMemory As Long = 0
         Dim dblist As String = Nothing
 
-        Dim ProdVersionDate As String
+        Dim BandwidthReadError As String
         Dim perfCount As PerformanceCounter
         Dim instancename() As String
         Dim instance2 As String = Nothing
@@ -997,7 +997,7 @@ Public Class WELVATO_Wizard_Setup
                                 Bandwidth = prcount         ' set  bandwidth
                             End If
                         Catch ex As Exception
-                            ProdVersionDate = ex.Message
+                            BandwidthReadError = ex.Message
                         End Try
                     End If
                 Next
