@@ -1480,8 +1480,7 @@ Public Class WELVATOPermAddRecVer2
         If (ComboBox1.Text) <> "" And ComboBox1.Enabled = True Then
             'Call message subroutine
             msg = MsgBox("Do you want to save the current record before clearing fields? ", MsgBoxStyle.YesNo, "Warning")
-            ' 6 is the value of MsgBoxResult.Yes.
-            If msg = 6 Then
+            If msg = MsgBoxResult.Yes Then
                 Call SaveRecord()
             End If
         End If
