@@ -336,9 +336,9 @@ Partial Public Class DIABSQLCodeCheck
             ' This is the distance between the first and last separator. For '12/31/2020' the
             ' slashes are at 3 and 6, giving 3. For 2020-01-31 the dashes are at 4 and 7, also 3.
             ' With no separator both are -1, giving 0.
-            Dim Dim_Position As Integer = CInt([var].LastIndexOf("/") - [var].IndexOf("/"))
+            Dim Dim_Position As Integer = [var].LastIndexOf("/") - [var].IndexOf("/")
             If Dim_Position <> 3 Then
-                Dim_Position = CInt([var].LastIndexOf("-") - [var].IndexOf("-"))
+                Dim_Position = [var].LastIndexOf("-") - [var].IndexOf("-")
             End If
             ' N' must be tested before the plain quote test, or Unicode literals would be classed
             ' as CHARACTER.

@@ -73,14 +73,12 @@ Partial Public Class DIABSQLCodeCheck
     '-------------------------------------------------------------------------------
 
     Private Function getlineNumber(ByVal EndSearch As Integer) As Integer
-        Dim LineNumber As Integer = 0
         Dim Postn As Integer = 0
         Try
             ' Reads the number between the next "^" at or after EndSearch and the following line
             ' feed. For "x = 1^12" plus a line feed it returns 12. Any failure returns 1.
             Postn = MarkedTextBox.IndexOf("^", EndSearch)
-            LineNumber = MarkedTextBox.Substring(Postn + 1, MarkedTextBox.IndexOf(vbLf, Postn) - Postn)
-            Return LineNumber
+            Return MarkedTextBox.Substring(Postn + 1, MarkedTextBox.IndexOf(vbLf, Postn) - Postn)
         Catch ex As Exception
             Return 1
         End Try
@@ -103,13 +101,11 @@ Partial Public Class DIABSQLCodeCheck
     End Function
 
     Private Function getlinenumber_Holdtext(ByVal HoldText As String, ByVal StartSearch As Integer) As Integer
-        Dim LineNumber As Integer = 0
         Dim Postn As Integer = 0
         Try
             ' Same parsing on the passed text; a failure returns 0.
             Postn = HoldText.IndexOf("^", StartSearch)
-            LineNumber = HoldText.Substring(Postn + 1, HoldText.IndexOf(vbLf, Postn) - Postn)
-            Return LineNumber
+            Return HoldText.Substring(Postn + 1, HoldText.IndexOf(vbLf, Postn) - Postn)
 
         Catch ex As Exception
             Return 0
@@ -325,7 +321,6 @@ Partial Public Class DIABSQLCodeCheck
             Dim Primary_Key As String 'Primary Key
             Dim Primary_Line_Number As Integer
             Dim FrgnKey As String 'Found
-            Dim LineNumber As Integer
             Dim Simple_KeySrch As Integer
             Dim MinNumber As Integer
             Dim PosEndVar As Integer
@@ -458,8 +453,7 @@ Partial Public Class DIABSQLCodeCheck
                             End If
                             Try
                                 Postn = SelectText.IndexOf("^", PosEndVar)
-                                LineNumber = SelectText.Substring(Postn + 1, SelectText.IndexOf(vbLf, Postn) - Postn)
-                                Primary_Line_Number = LineNumber
+                                Primary_Line_Number = SelectText.Substring(Postn + 1, SelectText.IndexOf(vbLf, Postn) - Postn)
                             Catch ex As Exception
                                 Primary_Line_Number = 1
                                 ' Without a line marker after the operator the whole statement is

@@ -362,12 +362,10 @@ nextrecord:
     ''' </summary>
     Private Function Fix_IsNull(ByVal invalue As String) As String
         Try
-            Dim tempstring As String
             Dim Holding As Short = invalue.IndexOf(",") - 7
 
             If Holding > 0 Then
-                tempstring = invalue.Substring(7, Holding)
-                Fix_IsNull = tempstring
+                Fix_IsNull = invalue.Substring(7, Holding)
             Else
                 Return invalue
             End If
@@ -384,13 +382,11 @@ nextrecord:
     Private Function Fix_IsRightParentheses(ByVal invalue As String) As String
         'This function will remove the right parenthesis and all characters after it.
         Try
-            Dim tempstring As String
             Dim Holding As Short
             Holding = invalue.IndexOf("(")
             If Holding = -1 Then
                 Holding = invalue.IndexOf(")")
-                tempstring = invalue.Substring(0, Holding)
-                Fix_IsRightParentheses = tempstring
+                Fix_IsRightParentheses = invalue.Substring(0, Holding)
             Else
                 Return invalue
             End If
@@ -406,13 +402,11 @@ nextrecord:
     ''' </summary>
     Private Function Fix_IsNumeric(ByVal invalue As String) As String
         Try
-            Dim tempstring As String
             Dim Holding As Int16
             Dim Holding2 As Int16
             Holding = invalue.IndexOf("(")
             Holding2 = invalue.IndexOf(")")
-            tempstring = invalue.Substring(Holding + 1, Holding2 - (Holding + 1))
-            Fix_IsNumeric = tempstring
+            Fix_IsNumeric = invalue.Substring(Holding + 1, Holding2 - (Holding + 1))
 
             Exit Function
         Catch ex As Exception

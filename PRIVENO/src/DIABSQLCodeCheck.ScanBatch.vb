@@ -24,7 +24,7 @@ Partial Public Class DIABSQLCodeCheck
         Dim Cmd As SqlCommand
         Dim DeclarePos, StartPos As Integer
         Dim RowNum As Integer
-        Dim SqlText, StmtText As String
+        Dim StmtText As String
         Dim TableScanPos, EndPos As Integer
         Dim TableName As String
         Dim ParenPos, ObjPos As Integer
@@ -310,11 +310,10 @@ Partial Public Class DIABSQLCodeCheck
             cn.Open()
             ' SET SHOWPLAN_ALL must be the only statement in its batch, so it is sent alone. While
             ' it is on, the server returns plan rows instead of running the script.
-            SqlText = "set showplan_all on; "
             Cmd = New SqlCommand
             With Cmd
                 .Connection = cn
-                .CommandText = SqlText
+                .CommandText = "set showplan_all on; "
             End With
             Try
                 Cmd.ExecuteNonQuery()
@@ -344,7 +343,7 @@ Partial Public Class DIABSQLCodeCheck
                             ScanType = ""
                         End If
                         If ScanType <> "" Then
-                            StmtText = Reader.GetString(0).ToString
+                            StmtText = Reader.GetString(0)
                             ' The 8 skips "OBJECT:(". For "OBJECT:([Db].[dbo].[Orders])" the third
                             ' "[" opens the table part, and TableName becomes Orders.
                             ObjPos = StmtText.IndexOf("OBJECT:") + 8

@@ -13,7 +13,6 @@ Partial Public Class DIABSQLCodeCheck
             Dim NextJoinPosition As Integer
             Dim EnteredIntoTableName As Boolean
             Dim TableName As String
-            Dim LineNumber As Int32
             Dim EndPosition As Integer
             Dim [Alias] As Integer
             Dim NextAlias As Integer
@@ -100,8 +99,7 @@ Partial Public Class DIABSQLCodeCheck
                             Table_Names_Array(Colcnt, 0) = TableName
                             ' The offset is relative to WorkAreaText, which starts at StartSearch
                             ' within MarkedTextBox.
-                            LineNumber = getlinenumber_Holdtext(WorkAreaText, I - 4)
-                            Table_Names_Array(Colcnt, 2) = LineNumber
+                            Table_Names_Array(Colcnt, 2) = getlinenumber_Holdtext(WorkAreaText, I - 4)
                             'Save the table info in the table listing grid
                             dt.Rows.Add(New Object() {TableName, TableAlias, Table_Names_Array(Colcnt, 2)})
 

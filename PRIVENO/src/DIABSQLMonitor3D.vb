@@ -241,7 +241,6 @@ Public Class DIABSQLMonitor3D
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim j As Short
-        Dim LocalErr As System.Exception
         Dim MsgAns As MsgBoxResult
         Try
             ' IntTime is the last column index, so it must stay one less than the grid's
@@ -306,12 +305,11 @@ Public Class DIABSQLMonitor3D
                 End If
             Next j
         Catch ex As Exception
-            LocalErr = ex
             ' The timer is stopped before the MsgBox appears. A message box keeps processing
             ' messages, so without this, further ticks could fail and stack up more dialogs. Retry
             ' restarts sampling and Cancel closes the form.
             Timer1.Enabled = False
-            MsgAns = MsgBox("There was a problem collecting the data Error: " & LocalErr.Message, MsgBoxStyle.RetryCancel, "Warning")
+            MsgAns = MsgBox("There was a problem collecting the data Error: " & ex.Message, MsgBoxStyle.RetryCancel, "Warning")
             If MsgAns = MsgBoxResult.Cancel Then
                 Me.Close()
             Else
@@ -350,11 +348,10 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "User Connections")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             ' The timer is stopped so no tick samples a counter array whose setup has failed
             ' before the form closes.
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the User Connections counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the User Connections counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -370,9 +367,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Thread Count")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Thread Count counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Thread Count counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -386,9 +382,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Full Scans/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Full Scans/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Full Scans/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -402,9 +397,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Index Searches/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Page Index Searches/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Page Index Searches/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -418,9 +412,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Range Scans/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Page Range Scans counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Page Range Scans counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -434,9 +427,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Page Splits/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Page Splits/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Page Splits/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -450,9 +442,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Lock Timeouts/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Lock Timeouts/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Lock Timeouts/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -466,9 +457,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Locks: Avg Wait Time (ms)")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Avg Wait Time (ms) counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Avg Wait Time (ms) counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -482,9 +472,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Lock Requests/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Lock Requests/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Lock Requests/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -498,9 +487,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Batch requests/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Batch requests/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Batch requests/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -514,9 +502,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Auto-Param Attempts/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Auto-Param Attempts/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Auto-Param Attempts/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -530,9 +517,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "SQL Compilations/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the SQL Compilations/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the SQL Compilations/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
             Exit Sub
         End Try
@@ -546,9 +532,8 @@ Public Class DIABSQLMonitor3D
             ChartDiag.ChartGroups(0).ChartData.SetGrid.RowCount = InstanceCount + 1
             ChartDiag.ChartGroups.RowLabels.Add(InstanceCount, "Transactions/sec")
         Catch ex As Exception
-            Dim ex2 As Exception = ex
             Timer1.Enabled = False
-            MsgBox("There was a problem Initializing the Transactions/sec counter ERROR: " & ex2.Message, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("There was a problem Initializing the Transactions/sec counter ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
             Me.Close()
         End Try
     End Sub

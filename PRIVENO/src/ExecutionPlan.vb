@@ -85,7 +85,6 @@ Public Class ExecutionPlan
 
         'Query Table New Rows to Adjust Parent Node Cost
         Dim dtNewRows() As DataRow
-        Dim Select_Condition As String
 
         ' First pass rewrites column 12 so a parent row holds its subtree cost minus its children,
         ' e.g. parent 0.50 with children 0.20 and 0.10 becomes 0.20. The first child row after a
@@ -98,9 +97,8 @@ Public Class ExecutionPlan
                 If blnSkipNode = False Then
                     blnSkipNode = False
                     ParentID = row(3)
-                    Select_Condition = "NodeId = " & ParentID
                     'Get Parent Node Total Cost
-                    dtNewRows = dtPlan.Select(Select_Condition)
+                    dtNewRows = dtPlan.Select("NodeId = " & ParentID)
                     CostNode = CDbl(row(12))
                     ParentStepTotal = CDbl(dtNewRows(0).Item(12))
                     CostParentPct = ParentStepTotal - CostNode
