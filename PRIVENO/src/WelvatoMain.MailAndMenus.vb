@@ -354,9 +354,8 @@ Partial Public Class WelvatoMain
         Dim ButtonWithError As Button
 
 
-        Dim int_Location As Point = Me.Location
         ' A toolbar pushed off the left edge is moved back to (10, 10) before it is resized.
-        If int_Location.X < 1 Then
+        If Me.Location.X < 1 Then
             Location = New Point(10, 10)
         Else
         End If

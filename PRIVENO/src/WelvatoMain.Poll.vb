@@ -509,7 +509,7 @@ Partial Public Class WelvatoMain
                         If strArray(Me.LoopCnt).FullBackups.Length > 2 Then
                             ExpectedCount = 1
                         End If
-                        ExpectedCount = ExpectedCount + CharCount(CStr(strArray(Me.LoopCnt).FullBackups.ToString), ",", False)
+                        ExpectedCount = ExpectedCount + CharCount(strArray(Me.LoopCnt).FullBackups, ",", False)
 
                         If BackupCount < ExpectedCount Then
                             Dim c1, c2 As Color

@@ -197,15 +197,12 @@ Partial Public Class WelvatoMain
 
             Dim ReturnedValue As Int64
             Dim AvailableBytes As New PerformanceCounter
-            '* Tot Mem is global from being looked at in the windows section.
-            Dim tmpTotMem As Int64
 
             '* Check the Available Bytes Counter
             AvailableBytes.MachineName = CurrentDB
             AvailableBytes.CategoryName = "Memory"
             AvailableBytes.CounterName = "Available Bytes"
             ReturnedValue = CLng(AvailableBytes.NextValue())
-            tmpTotMem = CurrentTotMem
             ' Percent of memory in use. For example, 2 GB available of 8 GB total gives 100 - 25 =
             ' 75. A total of zero makes the conversion throw, so 0 is logged and returned.
             ReturnedValue = CLng(Math.Round((100 - ((ReturnedValue / CurrentTotMem) * 100)), 1))
@@ -227,7 +224,6 @@ Partial Public Class WelvatoMain
         Try
 
 
-            Dim ReturnedValue As Int16
             Dim DiskQueueCounter As New PerformanceCounter
 
             '* Check the Disk Queue Counter
@@ -236,9 +232,7 @@ Partial Public Class WelvatoMain
             DiskQueueCounter.CounterName = "Current Disk Queue Length"
             DiskQueueCounter.InstanceName = "_Total"
             ' An instantaneous queue length is read once, with no resampling.
-            ReturnedValue = CShort(DiskQueueCounter.NextValue())
-
-            Return ReturnedValue
+            Return CShort(DiskQueueCounter.NextValue())
 
         Catch ex As Exception
 
@@ -258,8 +252,6 @@ Partial Public Class WelvatoMain
             Dim CPUQueueCounter As PerformanceCounter
             Dim CPUWaitCmd As New SqlCommand
 
-            Dim WaitStatistic As Int16
-
             ' LoopCnt must index the strArray entry for the server being checked. The two branches
             ' return different units: a percentage on newer servers and a queue length on version
             ' 2000.
@@ -276,9 +268,7 @@ Partial Public Class WelvatoMain
                 ' connection.
                 CPUWaitCmd.Connection = CN
                 CPUWaitCmd.CommandText = strCPUQuery
-                WaitStatistic = CShort(CPUWaitCmd.ExecuteScalar)
-
-                Return WaitStatistic
+                Return CShort(CPUWaitCmd.ExecuteScalar)
 
             Else
 
@@ -507,16 +497,16 @@ Partial Public Class WelvatoMain
                     For j = 0 To dvw1.Count - 1
                         '
                         strJobName = dvw1(j)("Job_Name").ToString
-                        strJobName = strJobName.ToString.Replace(",", ",,")
+                        strJobName = strJobName.Replace(",", ",,")
                         '* Since some job names have apostrophe's in them, I need to find them 
                         '  and get rid of them, or they crash the insert. 12/18/09
-                        strJobName = strJobName.ToString.Replace("'", "''")
+                        strJobName = strJobName.Replace("'", "''")
 
                         strMessage = dvw1(j)("message").ToString
-                        strMessage = strMessage.ToString.Replace(",", ",,")
+                        strMessage = strMessage.Replace(",", ",,")
                         '* Since some message have apostrophe's in them, I need to find them 
                         '  and get rid of them, or they crash the insert. 12/18/09
-                        strMessage = strMessage.ToString.Replace("'", "''")
+                        strMessage = strMessage.Replace("'", "''")
 
                         cmdInsert.CommandText = " insert into WELVATO_FailedJobsHistory  " &
                             " ( [ServerName], " &
@@ -583,9 +573,7 @@ SkipCheck:
         Dim Week As DateTime
 
         Week = DateAdd(DateInterval.Day, -7, Now)
-        Dim AcceptableDate As String = Week.ToString("yyyyMMdd")
-
-        Dim AcceptableDateInt = CInt(AcceptableDate)
+        Dim AcceptableDateInt = CInt(Week.ToString("yyyyMMdd"))
 
         Try
             CNCheck = New OleDb.OleDbConnection

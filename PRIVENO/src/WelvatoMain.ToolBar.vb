@@ -215,7 +215,7 @@ NewErr:
                 ' "HOST\INST" splits into CurrentDB "HOST" and CurrentInstance "INST". A name
                 ' without a backslash keeps the whole name and sets the instance to "NA".
                 linedelim = InStr(CurrentDBInstance, "\")
-                If linedelim <> CInt(0) Then
+                If linedelim <> 0 Then
                     CurrentDB = Microsoft.VisualBasic.Left(CurrentDBInstance, linedelim - 1)
                     CurrentInstance = Microsoft.VisualBasic.Mid(CurrentDBInstance, linedelim + 1)
                 Else
@@ -527,8 +527,7 @@ NewErr:
         ' The drive letter is passed without a colon, so "C" becomes deviceid="C:".
         Dim disk As Management.ManagementObject = New Management.ManagementObject(String.Format("win32_logicaldisk.deviceid=""{0}:""", strDriveLetter))
         disk.Get()
-        Dim volumeSerial As String = disk("VolumeSerialNumber").ToString()
-        Return volumeSerial
+        Return disk("VolumeSerialNumber").ToString()
     End Function
 
     Friend Function GetMotherBoardID() As String

@@ -463,12 +463,10 @@ Partial Public Class WelvatoSvrSetup
                 aPara(5) = Nothing
                 aPara(6) = TxtScanHistAcct.Text
                 aPara(7) = TxtScanHistPwd.Text
-                Dim ChangeUser As String
                 ' The WMI path must name the same service as ChkScanhistService uses (WELVATO
                 ' Database Scanner), or the account change and the start/stop buttons act on
                 ' different services.
-                ChangeUser = "Win32_Service.Name='WELVATO Database Scanner'"
-                Dim objScanService As New ManagementObject(ChangeUser)
+                Dim objScanService As New ManagementObject("Win32_Service.Name='WELVATO Database Scanner'")
                 Dim Result As Long
                 Result = (objScanService.InvokeMethod("Change", aPara))
                 If Result <> 0 Then
@@ -575,7 +573,6 @@ Partial Public Class WelvatoSvrSetup
     End Sub
 
     Private Sub CmdStartService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdStartService.Click
-        Dim m_DBC As New SqlCommand
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         Try
             ' The branch keys on the button caption, so the captions set here and in

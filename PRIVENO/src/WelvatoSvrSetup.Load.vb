@@ -40,8 +40,7 @@ Partial Public Class WelvatoSvrSetup
             End If
             ' WMI Win32_Service.StartName is the account the service logs on as. A missing service
             ' or a null value throws here, and the label shows Unknown.
-            Dim path As String = "Win32_Service.Name='WELVATO Database Scanner'"
-            Dim classInstance As New System.Management.ManagementObject(path)
+            Dim classInstance As New System.Management.ManagementObject("Win32_Service.Name='WELVATO Database Scanner'")
             TxtScanHistAcct.Text = classInstance.Properties("StartName").Value.ToString
 
         Catch ex As Exception

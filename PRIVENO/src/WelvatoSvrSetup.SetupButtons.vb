@@ -244,7 +244,6 @@ Partial Public Class WelvatoSvrSetup
         Dim bwidth As Long
         Dim ErrorMessage As String
         Dim PerformanceCategory As String
-        Dim strError As String
         Dim objResult As Object
         Dim ObjInstance As Object
         Dim SQLTypeCmd As SqlCommand
@@ -479,8 +478,7 @@ Partial Public Class WelvatoSvrSetup
         Catch ex4 As Exception
             ' An empty instance list shows no message. A category that cannot be opened ends the
             ' setup here.
-            strError = "Unable to load instances procedure = Build Instances, Error: " + ex4.Message
-            MsgBox(strError, MsgBoxStyle.OkOnly, "ERROR")
+            MsgBox("Unable to load instances procedure = Build Instances, Error: " + ex4.Message, MsgBoxStyle.OkOnly, "ERROR")
             Exit Sub
         End Try
         Cursor.Current = Cursors.Default
