@@ -950,7 +950,6 @@ TheExit:
         Dim ItemValue As String
         Dim Counter As Integer
         Dim BaselineID As Integer
-        Dim ItemTest As String
         CMD = New SqlCommand
 
         ' DS is set only after a run completes, so before any run this does nothing.
@@ -969,7 +968,6 @@ TheExit:
             CMD.Parameters.Clear()
             'Now lets save the detail records for this 
             For Counter = 0 To DV.Count - 1
-                ItemTest = DV.Item(Counter)("TestAmount").ToString
                 ItemValue = DV.Item(Counter)("TestAmount").ToString
                 ' Counter lines carry an amount but no time, and timing lines a time but no
                 ' amount. An empty amount is written as a database null rather than as text.

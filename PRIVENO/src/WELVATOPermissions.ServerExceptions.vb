@@ -22,11 +22,9 @@ Partial Public Class WELVATOPermissions
     Private Sub CmdExcludeChecked_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdExcludeChecked.Click
         'This will pass all of the checked values to the table.
         If CurRecordName <> "CmdDatabaseExceptions" And CurRecordName <> "CmdServerExceptions" Then Exit Sub
-        Dim q As Integer
         Dim DV As New DataView(DS.Tables("TableData"))
         Dim i As Integer
-        ' q is never assigned, so it is zero and every row of the view is visited.
-        For i = q To DV.Count - 1
+        For i = 0 To DV.Count - 1
             ' Exclude comes from the "select 0, ..." in the listing query, so only rows the user
             ' ticked in the grid are True here.
             If DV.Item(i).Item("Exclude") = True Then

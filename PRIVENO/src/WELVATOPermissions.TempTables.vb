@@ -319,7 +319,6 @@ Partial Public Class WELVATOPermissions
     ''' off; new rows come from the navigator's "+" or the New Record command.
     ''' </summary>
     Private Sub MngServers()
-        Dim SQL As String
         Dim CMD As New OleDbCommand
         Dim path As String
 
@@ -336,9 +335,7 @@ Partial Public Class WELVATOPermissions
         ' OleDbCommandBuilder derives UPDATE and DELETE from this select, so a primary key or
         ' unique column must be among the selected columns. The aliases only change the grid
         ' headings, not the generated column names.
-        SQL = "select ServerName as ""Server"", ServerVersion as ""SQL Version"" from WELVATO_Servers;"
-
-        CMD.CommandText = SQL
+        CMD.CommandText = "select ServerName as ""Server"", ServerVersion as ""SQL Version"" from WELVATO_Servers;"
 
         Try
             CMD.Connection = CNPerm

@@ -282,12 +282,10 @@ Partial Public Class WELVATOQkDiagnostics2
         ' Types are compared exactly, so subclasses of the listed controls keep their own colours.
         If strSkin <> "Default" Then
 
-            Dim chartColorset As C1.Win.C1Chart3D.ColorSetEnum
             Dim pcolorgen As C1.Win.C1Chart.ColorGeneration
             ' Declared outside the loops so that, after the group box loop, ctl3 still refers to
             ' the group box's last child.
             Dim ctl3 As Control = Nothing
-            chartColorset = CType(Pcolorset, C1.Win.C1Chart3D.ColorSetEnum)
             pcolorgen = CType(PcolorGeneration, C1.Win.C1Chart.ColorGeneration)
 
 
@@ -1966,12 +1964,10 @@ Partial Public Class WELVATOQkDiagnostics2
     Private Sub WELVATOHelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WELVATOHelpToolStripMenuItem.Click
         Try
 
-            Dim ProgPath As String
             ' The PDF is looked up in the process's current working directory, which need not be
             ' the program folder. Process.Start opens it with the viewer associated with the file
             ' type.
-            ProgPath = System.Environment.CurrentDirectory
-            Process.Start(ProgPath & "\WELVATOHelp.pdf")
+            Process.Start(System.Environment.CurrentDirectory & "\WELVATOHelp.pdf")
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try

@@ -532,8 +532,7 @@ Public Class WELVATOSearch
     ''' </summary>
     Private Sub HelpToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles HelpToolStripMenuItem.Click
         Try
-            Dim CurDir As String = Environment.CurrentDirectory
-            System.Diagnostics.Process.Start(CurDir & "\WELVATOHelp.pdf")
+            System.Diagnostics.Process.Start(Environment.CurrentDirectory & "\WELVATOHelp.pdf")
 
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf ERROR: " & ex.Message, vbOKOnly, "ERROR")

@@ -818,10 +818,9 @@ Public Class WELVATOServerCompare
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem.Click
         Try
-            Dim str As String = Environment.CurrentDirectory
             ' The PDF is looked up in the current working directory, which may differ from the
             ' program's folder.
-            System.Diagnostics.Process.Start(str & "\WELVATOHelp.pdf")
+            System.Diagnostics.Process.Start(Environment.CurrentDirectory & "\WELVATOHelp.pdf")
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf ERROR: " + ex.Message, vbOKOnly, "ERROR")
         End Try

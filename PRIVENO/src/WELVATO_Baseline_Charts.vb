@@ -660,7 +660,7 @@ Public Class WELVATO_Baseline_Charts
                 strTemp = FileReader.ReadLine
                 ' Mid(strTemp, 2, 7) = "Servers" excludes any header that begins with [Servers.
                 ' The name drops the first and last characters, so "[SQL01]" becomes "SQL01".
-                If CStr(Strings.Left(strTemp, 1)) = "[" And Not CStr(Mid(strTemp, 2, 7)) = "Servers" Then
+                If Strings.Left(strTemp, 1) = "[" And Not Mid(strTemp, 2, 7) = "Servers" Then
                     If intArrayCnt <= UBound(strArray, 1) Then intArrayCnt += 1
                     If intArrayCnt <= UBound(strArray, 1) Then strArray(intArrayCnt, 0) = Mid(strTemp, 2, Len(strTemp) - 2)
                 ElseIf Strings.Left(strTemp, 9) = "ServerVer" AndAlso intArrayCnt >= 0 AndAlso intArrayCnt <= UBound(strArray, 1) Then

@@ -12,7 +12,6 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
     ''' or WMI failure here is not caught, so it aborts the load.
     ''' </summary>
     Private Sub WELVATO_Perf_Hist_Cnfg_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim ServiceKey As String
         Dim ServiceObject As ManagementObject
         Dim PerfCMD As New SqlClient.SqlCommand
         Dim ChartColorGeneration As C1.Win.C1Chart.ColorGeneration
@@ -80,9 +79,7 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
 
         ' WMI object paths key Win32_Service by its service name, so this must match the
         ' ServiceName used above.
-        ServiceKey = "Win32_Service.Name='WELVATO History Collector'"
-
-        ServiceObject = New ManagementObject(ServiceKey)
+        ServiceObject = New ManagementObject("Win32_Service.Name='WELVATO History Collector'")
         'txtServiceAccount
         TxtServiceAccount.Text = ServiceObject.Properties.Item("StartName").Value.ToString
         ' Cleared again once the account is shown, so only an edit is sent by Save Changes.

@@ -18,8 +18,7 @@ Friend Class WELVATO_Tip
         Try
             CN_TIP.Open()
         Catch ex As Exception
-            Dim errmessage As String = ex.Message
-            SendErrorLog(errmessage)
+            SendErrorLog(ex.Message)
             Close_complete = True
             Dispose()
             Close()
@@ -35,8 +34,7 @@ Friend Class WELVATO_Tip
                 ' CInt of Nothing gives 0 when no row has nextup = 1.
                 TIPID = CInt(cmd.ExecuteScalar)
             Catch ex As Exception
-                Dim errmessage As String = ex.Message
-                SendErrorLog("Unable to retrieve the WELVATO_Tips_ID, Error = " & errmessage)
+                SendErrorLog("Unable to retrieve the WELVATO_Tips_ID, Error = " & ex.Message)
                 Me.Close()
             End Try
         End If

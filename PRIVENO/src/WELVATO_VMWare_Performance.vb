@@ -597,8 +597,7 @@ Public Class WELVATO_VMWare_Performance
             ' Converting to Decimal makes ToString print plain digits. Single.ToString switches to
             ' exponent form beyond seven significant digits, so 12345678 prints as 1.234568E+07
             ' directly but as 12345680 through Decimal.
-            Dim megabytes As Decimal = CDec(PerfCnt8.NextValue())
-            LblProcLimitamt.Text = megabytes.ToString
+            LblProcLimitamt.Text = CDec(PerfCnt8.NextValue()).ToString
         Catch ex As Exception
             MsgBox("This machine cannot create an instance of the VM Processor Limit in MHz. " & vbNewLine & _
                    "Please insure this machine is a virtual and that VM performance counters " & vbNewLine & _
@@ -663,8 +662,7 @@ Public Class WELVATO_VMWare_Performance
             PerfCnt12.CategoryName = "VM Memory"
             PerfCnt12.CounterName = "Memory Limit in MB"
             PerfCnt12.InstanceName = ""
-            Dim megabytes2 As Decimal = CDec(PerfCnt12.NextValue())
-            LblMemLimitAmt.Text = megabytes2.ToString
+            LblMemLimitAmt.Text = CDec(PerfCnt12.NextValue()).ToString
         Catch ex As Exception
             MsgBox("This machine cannot create an instance of the VM Memory Limtit. " & vbNewLine & _
                    "Please insure this machine is a virtual and that VM performance counters " & vbNewLine & _
@@ -823,9 +821,7 @@ Public Class WELVATO_VMWare_Performance
             ' CurrentDirectory is the process working directory, which is not necessarily the
             ' executable's folder. Process.Start opens the PDF with the application the shell
             ' associates with it; a missing file or missing association is reported in the Catch.
-            Dim stringPath As String = System.Environment.CurrentDirectory
-
-            Process.Start(stringPath + "\WELVATOHelp.pdf")
+            Process.Start(System.Environment.CurrentDirectory + "\WELVATOHelp.pdf")
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf " & "ERROR: " & ex.Message, , "ERROR")
         End Try

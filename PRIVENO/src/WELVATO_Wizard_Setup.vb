@@ -1025,7 +1025,6 @@ Public Class WELVATO_Wizard_Setup
     End Sub
 
     Private Sub CmdAddServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdAddServer.Click
-        Dim incsvr As String
         If String.IsNullOrEmpty(TxtNewServer.Text) Then
             MsgBox("Missing Server name?", MsgBoxStyle.OkOnly, "Warning")
             Exit Sub
@@ -1033,8 +1032,7 @@ Public Class WELVATO_Wizard_Setup
         ' AddRow splits the text on ";" into Instance and Enabled, so a new server starts enabled.
         ' A name already in the grid is not checked for, and a duplicate yields a second section
         ' with the same header.
-        incsvr = TxtNewServer.Text & ";true"
-        GrdServers.AddRow(incsvr)
+        GrdServers.AddRow(TxtNewServer.Text & ";true")
 
     End Sub
 
@@ -1117,7 +1115,6 @@ Public Class WELVATO_Wizard_Setup
         Dim strObjectCategory As String = "computer"
         Dim ComputerName As String
         Dim entry As DirectoryEntry
-        Dim tmp As String
         Dim search As DirectorySearcher
         Dim result As SearchResult
         Try
@@ -1156,8 +1153,7 @@ Public Class WELVATO_Wizard_Setup
                         ' whose name starts with MSSQL. Only one row with the bare host name is
                         ' added per computer, so named instances must be edited by hand.
                         If service.ServiceName.StartsWith("MSSQL") Then
-                            tmp = ComputerName + ";true"
-                            GrdServers.AddRow(tmp)
+                            GrdServers.AddRow(ComputerName + ";true")
                             Exit For
                         End If
                     Next
@@ -1238,14 +1234,13 @@ Public Class WELVATO_Wizard_Setup
             Dim inparams As Object() = New Object(7) {Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, TxtScanHistAcct.Text, TxtScanHistPwd.Text}
             Dim mgObj As ManagementObject
 
-            Dim MgtPath As String = "Win32_Service.Name='WELVATO Database Scanner'"
-            mgObj = New ManagementObject(MgtPath)
+            mgObj = New ManagementObject("Win32_Service.Name='WELVATO Database Scanner'")
             ' Win32_Service.Change takes DisplayName, PathName, ServiceType, ErrorControl,
             ' StartMode, DesktopInteract, StartName and StartPassword in that order. Nothing
             ' leaves a setting unchanged, so only the logon account and password are set. A return
             ' of 0 means success. The path names no machine, so the service on the local computer
             ' is changed.
-            Dim result As Long = mgObj.InvokeMethod("Change", CType(inparams, Object()))
+            Dim result As Long = mgObj.InvokeMethod("Change", inparams)
             If result <> 0 Then
                 MsgBox("This account for WELVATO Database Scanner is either invalid or lacks the permissions to run the service." & Chr(13) & Chr(10) & _
                         "Check that the user/password is correct. " & Chr(13) & Chr(10) & _
@@ -1319,9 +1314,8 @@ Public Class WELVATO_Wizard_Setup
             review.ExecuteNonQuery()
 
             Dim mgObj2 As ManagementObject
-            Dim MgtPath2 As String = "Win32_Service.Name='WELVATO History Collector'"
-            mgObj2 = New ManagementObject(MgtPath2)
-            Dim result2 As Long = mgObj2.InvokeMethod("Change", CType(inparams, Object()))
+            mgObj2 = New ManagementObject("Win32_Service.Name='WELVATO History Collector'")
+            Dim result2 As Long = mgObj2.InvokeMethod("Change", inparams)
             If result2 <> 0 Then
                 ' 22 is the Change return code for an invalid service account. Any failure here
                 ' leaves the Scanner service already changed and the configuration update already

@@ -1116,8 +1116,7 @@ Public Class WelvatoCubeMonitor
         Try
             ' CurrentDirectory is the process working directory, which need not be the folder of
             ' the executable. The PDF is looked up there.
-            Dim Stringpath As String = Environment.CurrentDirectory
-            Process.Start(Stringpath & "\WELVATOHelp.pdf")
+            Process.Start(Environment.CurrentDirectory & "\WELVATOHelp.pdf")
 
         Catch ex As Exception
             ' A missing file, or no program registered to open a PDF, ends up here.

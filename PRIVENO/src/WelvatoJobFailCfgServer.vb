@@ -240,7 +240,6 @@ Public Class WelvatoJobFailCfgServer
     End Sub
     Private Sub CmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdSave.Click
         Dim strServerName As String
-        Dim strArray As String
         Dim i As Integer
         Dim j As Short
         ' The save colour is reset first, so a failed validation below leaves it neutral rather
@@ -250,7 +249,6 @@ Public Class WelvatoJobFailCfgServer
         'insure all servers being added already exist in monitored servers
         For j = i To intSvrCnt - 1
             strServerName = strSvrArray(j)
-            strArray = strServerNames
             ' This is a case-insensitive substring test against strServerNames, so a name found
             ' anywhere inside that string passes. An empty name always passes.
             If strServerNames.ToUpper.Contains(strServerName.ToUpper) Then

@@ -195,13 +195,11 @@ Public Class WelvatoJobFailEdit
         Dim ResolutionCmd As OleDb.OleDbCommand
         Dim strSQL As String
         Dim Apostrophy As String = "','"
-        Dim ResolutionText As String
-        ' The text is stored as typed, and an empty box saves an empty string.
-        ResolutionText = TxtResolution.Text
         ' OleDb matches "?" placeholders by position and ignores the parameter names, so the three
         ' AddWithValue calls below must stay in the order Resolution, Resolved, ID.
         ResolutionCmd = New OleDbCommand("update WELVATO_failedjobshistory set Resolution = ?,Resolved = ? where ID_WELVATO_FailedJobsHistory = ?", DlkCN)
-        ResolutionCmd.Parameters.AddWithValue("@Resolution", ResolutionText)
+        ' The text is stored as typed, and an empty box saves an empty string.
+        ResolutionCmd.Parameters.AddWithValue("@Resolution", TxtResolution.Text)
         ' CheckState converts to 0 when unchecked and 1 when checked, and that integer is what is
         ' stored in Resolved.
         ResolutionCmd.Parameters.AddWithValue("@Resolved", CInt(ChkResolved.CheckState))

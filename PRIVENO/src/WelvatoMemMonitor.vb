@@ -1205,9 +1205,7 @@ Public Class WelvatoMemMonitor
     Private Sub AdministratorsGuideToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AdministratorsGuideToolStripMenuItem.Click
         Try
             ' call help file 
-            Dim myStr As String
-            myStr = System.Environment.CurrentDirectory
-            System.Diagnostics.Process.Start(myStr + "\WELVATOHelp.pdf")
+            System.Diagnostics.Process.Start(System.Environment.CurrentDirectory + "\WELVATOHelp.pdf")
 
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
@@ -1218,9 +1216,7 @@ Public Class WelvatoMemMonitor
     Private Sub HelpWithMemoryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpWithMemoryToolStripMenuItem.Click
         Try
             ' call help file 
-            Dim myStr As String
-            myStr = System.Environment.CurrentDirectory
-            System.Diagnostics.Process.Start(myStr + "\WELVATO Memory Performance.pdf")
+            System.Diagnostics.Process.Start(System.Environment.CurrentDirectory + "\WELVATO Memory Performance.pdf")
 
         Catch ex As Exception
             MsgBox("Unable to locate WELVATO Memory Performance.pdf ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")

@@ -1123,14 +1123,11 @@ Public Class WelvatoSQLMonitor
     End Sub
 
     Private Sub HelpToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles HelpToolStripMenuItem.Click
-        Dim strpath As String
-
         Try
             ' The PDF is looked for in the current working directory, which can differ from the
             ' folder holding the program.
-            strpath = Environment.CurrentDirectory()
             'http://stackoverflow.com/questions/27483528/vb-net-open-word-document-using-process-start
-            System.Diagnostics.Process.Start(strpath & "\WELVATOHelp.pdf")
+            System.Diagnostics.Process.Start(Environment.CurrentDirectory() & "\WELVATOHelp.pdf")
         Catch ex As Exception
             MsgBox("Unable to locate WELVATOHelp.pdf ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "ERROR")
         End Try
