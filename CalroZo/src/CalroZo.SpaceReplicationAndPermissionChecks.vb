@@ -367,11 +367,11 @@ Partial Public Class CalroZo
                                             CN_SQL_WELVATODatabase.Close()
 
                                             ArticleVariance = Math.Abs(Source_ArticleCnt - Dest_ArticleCnt)
-                                            ' The allowed variance is converted to a number
-                                            ' here. Equality counts as a
-                                            ' failure: 1000 rows against 990 with an allowed
-                                            ' variance of 10 fails. A non-numeric value raises an
-                                            ' exception, which the handlers below catch.
+                                            ' The allowed variance is converted to a number here.
+                                            ' Equality counts as a failure: 1000 rows against 990
+                                            ' with an allowed variance of 10 fails. A non-numeric
+                                            ' value raises an exception, which the handlers below
+                                            ' catch.
                                             If ArticleVariance >= strAllowedVariance Then 'compare to the variance allowed 
                                                 ReplError = "Failed"
                                                 T3_msg_back = "Replication is out of Sync. "

@@ -291,9 +291,8 @@ Partial Public Class WelvatoMain
             For Each objItem In objItems
                 FreeSpace = objItem.FreeSpace
                 Disksize = objItem.Size
-                ' The percentage used: for example, 20 GB free of 100
-                ' GB gives 100 - 20 = 80. A zero-size disk gives NaN, CLng throws, and the error
-                ' is logged below.
+                ' The percentage used: for example, 20 GB free of 100 GB gives 100 - 20 = 80. A
+                ' zero-size disk gives NaN, CLng throws, and the error is logged below.
                 PercentUsed = CLng(100 - ((FreeSpace / Disksize) * 100))
                 ' The threshold comes from the entry at LoopCnt, so LoopCnt must point at the
                 ' server being checked. A value equal to the threshold does not raise the flag.
