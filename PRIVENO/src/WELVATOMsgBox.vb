@@ -571,7 +571,12 @@ Public Class WELVATOMsgBox
 
 
         ' Each plan request opens a new connection and stores it in MSGCN.
-        Call MsgBoxConnection()
+        Try
+            Call MsgBoxConnection()
+        Catch ex As Exception
+            MsgBox("There was a problem connecting to " & CurrentDBInstance & " ERROR: " & ex.Message, MsgBoxStyle.OkOnly, "Error")
+            Exit Sub
+        End Try
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
@@ -596,8 +601,10 @@ Public Class WELVATOMsgBox
 
         Catch exsql As SqlException
             ErrorSQL(exsql)
+            Exit Sub
         Catch ex As Exception
             MsgBox("Their was a problem setting showplan" & ex.ToString, MsgBoxStyle.OkOnly, "Error")
+            Exit Sub
         End Try
 
         strSQL = RichTextBox1.Text
