@@ -36,9 +36,8 @@ Partial Public Class WELVATO_Perf_Hist_Cnfg
 
         PerfCN = New SqlClient.SqlConnection
         ' Integrated Security runs the reads under the Windows account of whoever runs the form.
-        ' Connect Timeout is in seconds, so 1500 lets Open wait up to 25 minutes for an
-        ' unreachable server.
-        PerfCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 1500"
+        ' Connect Timeout is in seconds, so Open waits up to 10 seconds for an unreachable server.
+        PerfCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 10"
         PerfCN.Open()
 
         PerfCMD.Connection = PerfCN
