@@ -107,7 +107,7 @@ Public Class PerfHist_Service_Test
             WelvatoServiceCN = New SqlConnection
 
             ' Connect Timeout is in seconds.
-            WelvatoServiceCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 1500"
+            WelvatoServiceCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 10"
 
 
             WelvatoServiceCN.Open()
@@ -117,7 +117,7 @@ Public Class PerfHist_Service_Test
 
             ReaderCN = New SqlConnection
 
-            ReaderCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 1500"
+            ReaderCN.ConnectionString = "Data Source=" & strWELVATOServer & ";Initial Catalog=WELVATO;Integrated Security = SSPI;Connect Timeout = 10"
             ReaderCN.Open()
             EventLog1.WriteEntry("WELVATO connection ReaderCN Openend")
 
