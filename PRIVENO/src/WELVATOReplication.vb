@@ -643,7 +643,8 @@ Public Class WELVATOReplication
                             CurChar = Mid(Articles, i, 1)
                             If CurChar = "," Then
                                 Linecounter = i - EndPos
-                                ' The third field only fills the [server] column of the result.
+                                ' The third field names the subscriber server that the count
+                                ' is compared with.
                                 DestServer = Mid(Articles, EndPos, Linecounter)
                                 EndPos = i + 1
                                 Do
@@ -656,14 +657,14 @@ Public Class WELVATOReplication
                                             EndPos = i + 1
                                             'Make database connection
                                             CN_Subscription = New SqlConnection
-                                            ' The subscriber connection comes from the combo
-                                            ' boxes, not from the entry's fields, and a new
-                                            ' connection is opened for every entry.
-                                            Dim AlternateConnection1 As String = GetAlternateConnection(CboServers.Text)
+                                            ' The subscriber connection comes from the entry's
+                                            ' server and database, and a new connection is
+                                            ' opened for every entry.
+                                            Dim AlternateConnection1 As String = GetAlternateConnection(DestServer)
                                             If AlternateConnection1 <> "" Then
                                                 CN_Subscription.ConnectionString = AlternateConnection1
                                             Else
-                                                CN_Subscription.ConnectionString = "Data Source=" & CboServers.Text & ";Initial Catalog=" & CboDatabases.Text & ";Integrated Security=True;Connect Timeout=60"
+                                                CN_Subscription.ConnectionString = "Data Source=" & DestServer & ";Initial Catalog=" & ArticleDatabase & ";Integrated Security=True;Connect Timeout=60"
                                             End If
                                             CN_Subscription.Open()
                                             'Get counts from Publisher
