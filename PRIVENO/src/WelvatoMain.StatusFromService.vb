@@ -114,6 +114,7 @@ Partial Public Class WelvatoMain
             End Try
         Next
 EndOfPass:
+        conn.Close()
         If ShowErrorsOnly Then
             ToolBarErrorsOnly()
         End If
