@@ -231,6 +231,7 @@ Partial Public Class WelvatoMain
         Catch ex As Exception
             SendErrorLog("WELVATO had a problem with GetDIABserviceStatus in WELVATOMain. ERROR:" & ex.Message)
         End Try
+        conInfo.Close()
     End Sub
     Private Sub cmdfocus(ByVal cmdcolor As Color, cmdForColor As Color, ByVal cmdName As String, ByVal cmderr As String, ByVal ServerName As String)
         ' Buttons are matched by the name "CMD" + alias. Only controls placed directly on the form
