@@ -353,7 +353,7 @@ Partial Public Class DIABSQLCodeCheck
 
                 Dim TestLngth As Integer = Cleantext.IndexOf(vbLf, endPosition)
 
-                If TestLngth > length - 2 Then
+                If TestLngth > length - 2 Or TestLngth = -1 Then
                     TestLngth = length - 2
                 End If
 
