@@ -163,14 +163,15 @@ Partial Public Class WelvatoMain
             DriveAccessTime.CategoryName = "PhysicalDisk"
             DriveAccessTime.CounterName = "Avg. Disk sec/Transfer"
             DriveAccessTime.InstanceName = "_Total"
-            ReturnedValue = CLng(DriveAccessTime.NextValue())
+            ' The counter gives seconds; DriveAccessTimeMax is in milliseconds.
+            ReturnedValue = CLng(DriveAccessTime.NextValue() * 1000)
             '...Sometimes the first number comes back with nothing. Know of no reason just that it happens
             ' a couple times a week. I am therefore resampling 3 times if the value comes back nothing until I
             ' Get a figure.
             If ReturnedValue = 0 Then
-                ReturnedValue = CLng(DriveAccessTime.NextValue)
+                ReturnedValue = CLng(DriveAccessTime.NextValue * 1000)
                 If ReturnedValue = 0 Then
-                    ReturnedValue = CLng(DriveAccessTime.NextValue)
+                    ReturnedValue = CLng(DriveAccessTime.NextValue * 1000)
                 End If
             End If
             CheckDriveAccessTime = ReturnedValue
