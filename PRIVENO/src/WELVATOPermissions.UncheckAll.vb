@@ -242,6 +242,7 @@ Partial Public Class WELVATOPermissions
                     CNExcep.Open()
                 Catch ex As Exception
                     MsgBox("Unable to open a connection for Exceptions Error = " & ex.Message.ToString, MsgBoxStyle.OkOnly, "ERROR")
+                    Exit Sub
                 End Try
             Else
                 MsgBox("You must have a server and database selected", MsgBoxStyle.OkOnly, "Error")
