@@ -43,6 +43,7 @@ Partial Public Class CalroZo
         Dim SplitIOError As String
         Dim FragmentError As String
         Dim DriveAccessTimeError As String
+        Dim ConnectionTypeError As String
         Dim FullBackupAge As String
         Dim TranBackupAge As String
         Dim NICName As String

@@ -364,13 +364,15 @@ Partial Public Class CalroZo
                     End If
                     ' The saved CNError was overwritten with this pass's connect result above.
                     ' This therefore compares against that result, so a non-OK ConnectionStatus is
-                    ' recorded on every pass it lasts.
+                    ' recorded on every pass it lasts. Its recovery is recorded once, against the
+                    ' connection type's own saved status.
                     If CNError = "Failed" And strArray(LoopCnt).CNError = "OK" Then
                         'Update DB Scanner database with server status
                         T2_UpdateWELVATOServerStatus("Failed", CurrentDBInstance, CurrentServer, 18, 1, currentdate, "Unable to connect TCP/IP defaulting to Named Pipes at " & Now.ToString, "N")
-                    ElseIf CNError = "OK" And strArray(LoopCnt).CNError = "Failed" Then
+                    ElseIf CNError = "OK" And strArray(LoopCnt).ConnectionTypeError = "Failed" Then
                         T2_UpdateWELVATOServerStatus("OK", CurrentDBInstance, CurrentServer, 18, 1, currentdate, "TCP/IP is OK", "N")
                     End If
+                    strArray(LoopCnt).ConnectionTypeError = CNError
                 End If
 
             End If 'all server checks
