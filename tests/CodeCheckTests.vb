@@ -39,6 +39,15 @@ Public Class CodeCheckTests
     End Sub
 
     <Fact>
+    Public Sub AGrantInABlockCommentClosedOnTheLastLineIsNotListed()
+        Using checker As DIABSQLCodeCheck = Check("GRANT SELECT ON Orders TO Sales" & vbLf & "select 1 /* grant select on Items to Sales */")
+            Dim listing As String = GetField(checker, "RichTextBox2").Text
+            Assert.Equal(1, listing.Split({"Line Number: "}, StringSplitOptions.RemoveEmptyEntries).Length)
+            Assert.StartsWith("Line Number: 0  Found ""grant """, listing)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TwoJoinedTablesAreListedWithTheirAliasesAndACommentIsLeftOutOfTheirRelation()
         Using checker As DIABSQLCodeCheck = Check("select o.id, i.qty" & vbLf & "from Orders o" & vbLf & "inner join Items i on i.orderid = /* key */ o.id" & vbLf & "where o.id = 5" & vbLf & "select @s = 'abc'" & vbLf & "select x.id from Sales x where x.id = 7")
             Dim tables As DataTable = GetField(checker, "DG_TableNames").DataSource

@@ -90,6 +90,16 @@ Public Class DBStatsTests
     End Sub
 
     <Fact>
+    Public Sub ShowPlanOnAServerThatIsDownShowsTheConnectionFailure()
+        SetGlobals("CurrentDBInstance", "127.0.0.1," & ClosedPort(), "CurrentDatabase", "WELVATO", "CurrentTimeOut", "2", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), StandIn(), 25))
+        Using box As New WELVATOMsgBox
+            box.Show()
+            Dim boxes As List(Of Form) = WithDialogs("MessageBoxForm", Sub() CallPrivate(box, "CmdShowPlan_Click", Nothing, EventArgs.Empty))
+            Assert.StartsWith("There was a problem connecting to 127.0.0.1,", MessageText(boxes.Single()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheTraceWindowConnectsToItsServerAndStartsItsTrace()
         Dim server As String = StandIn()
         SetGlobals("CurrentDBInstance", server, "CurrentTimeOut", "5", "CurrentTraceType", "All", "g_strINIFilePath", WriteIni(Path.GetTempFileName(), server, 25, server))

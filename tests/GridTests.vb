@@ -31,6 +31,19 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub TheArticleScanReachesTheSubscriberItsEntryNamesWithNoServerPicked()
+        Dim server As String = StandIn()
+        Dim ini As String = WriteIni(Path.GetTempFileName(), server, 25, "SUB")
+        IO.File.WriteAllText(ini, IO.File.ReadAllText(ini).Replace("Connection=" & vbLf, "Connection=Data Source=" & server & ";Initial Catalog=WELVATO;User ID=sa;Password=x" & vbLf))
+        SetGlobals("CurrentDBInstance", server, "CurrentConnection", "", "CurrentTimeOut", "5", "strSkin", "Default", "g_strINIFilePath", ini, "CurrentArticles", "WELVATO_Configuration,WELVATO,SUB,100")
+        Using frm As New PRIVENO.WELVATOReplication
+            frm.Show()
+            ' The stand-in keeps no # tables, so the grid stays empty; a failed count shows its error box.
+            Assert.Empty(WithDialogs("MessageBoxForm", Sub() CType(frm.Controls.Find("CmdScanForError", True)(0), Button).PerformClick()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ServerFinderListsADefaultInstanceByHostAndANamedOneAsHostBackslashInstance()
         Dim found As New DataTable
         found.Columns.Add("ServerName")

@@ -164,4 +164,23 @@ Public Class MainWindowTests
             main.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub InServiceModeEachReadGivesItsWelvatoConnectionBackToThePool()
+        Dim main As WelvatoMain = StartMain()
+        Try
+            For Each read As String In {"GetWELVATOServiceStatus", "GetDBStatusFromService"}
+                Using cn As New Data.SqlClient.SqlConnection("Data Source=" & StandIn() & ";Initial Catalog=WELVATO;Integrated Security=True;Connect Timeout= 10")
+                    cn.Open()
+                    Dim pooled As Guid = cn.ClientConnectionId
+                    cn.Close()
+                    CallPrivate(main, read)
+                    cn.Open()
+                    Assert.Equal(pooled, cn.ClientConnectionId)
+                End Using
+            Next
+        Finally
+            main.Close()
+        End Try
+    End Sub
 End Class

@@ -145,6 +145,18 @@ Public Class PerfHistConfigTests
     End Sub
 
     <Fact>
+    Public Sub SettingsWindowWithTheWelvatoServerDownGivesUpWithinSeconds()
+        SetGlobals("strWELVATOServer", "127.0.0.1," & ClosedPort())
+        ThreadErrors.Clear()
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        Using f As New PRIVENO.WELVATO_Perf_Hist_Cnfg
+            WithDialogs("MessageBoxForm", AddressOf f.Show)
+        End Using
+        Assert.InRange(watch.Elapsed.TotalSeconds, 0, 60)
+        Assert.IsType(Of SqlException)(ThreadErrors.Single())
+    End Sub
+
+    <Fact>
     Public Sub BeforeTheCollectorHasEverRunTheWindowShowsItStoppedAndStartServiceRunsIt()
         SetGlobals("strWELVATOServer", StandIn())
         Dim lock As String = Path.Combine(Path.GetTempPath(), "WELVATO_History_Collector.lock")
